@@ -1,0 +1,13 @@
+Imports Gssoft.Gscad.Runtime
+
+''' <summary>
+''' Licence record fields. Validity dates are kept as plain strings.
+''' </summary>
+Public Class LicenseInfo
+    Public Property product As String
+    Public Property licenseeName As String
+    Public Property licenseeEmail As String
+    Public Property licenseeCompany As String
+    Public Property validFrom As String
+    Public Property validTo As String
+End Class

@@ -1,11 +1,20 @@
 #!/bin/bash
-# The start: ./run.sh 007_CPactiveX starts that program; ./run.sh [--gstar] PART... starts the CAD host
-# with those plug-ins. Builds first when needed.
+# The start. ./run.sh 007_CPactiveX starts that program; ./run.sh [--gstar] PART... starts the CAD
+# host with those plug-ins (--gstar: the GstarCAD stand-in). Builds first when needed.
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-[ -f bin/CPactiveX.exe ] || dotnet build suite.sln -nologo -v q >&2 || exit 1
+[ -f bin/cadhost.exe ] || dotnet build suite.sln -nologo -v q >&2 || exit 1
 if [ "$1" = "007_CPactiveX" ]; then
     exec mono bin/CPactiveX.exe
 fi
-echo "No CAD host yet: only 007_CPactiveX starts." >&2
-exit 1
+args=()
+for part in "$@"; do
+    if [ "$part" = "--gstar" ]; then
+        args+=("$part")
+    else
+        project=$(ls "${part%/}"/src/*.vbproj 2>/dev/null | head -1)
+        [ -n "$project" ] || { echo "No part $part" >&2; exit 1; }
+        args+=("bin/$(basename "$project" .vbproj).dll")
+    fi
+done
+exec mono bin/cadhost.exe "${args[@]}"

@@ -15,6 +15,15 @@ Imports Bricscad.EditorInput
 Public Class frm_Ins_Pnt
 
     ''' <summary>
+    ''' VB's Str with the leading zero that it drops before the decimal point (" .5" gives " 0.5",
+    ''' "-.5" gives "-0.5"), as the list loaders write such values, so that coordinates between -1
+    ''' and 1 match their rows.
+    ''' </summary>
+    Private Function Str(ByVal value As Double) As String
+        Return Conversion.Str(value).Replace(" .", " 0.").Replace("-.", "-0.")
+    End Function
+
+    ''' <summary>
     ''' Focus is handed back to the CAD main window before the form closes.
     ''' </summary>
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click

@@ -1,5 +1,4 @@
 Option Explicit On
-Imports Microsoft.VisualBasic
 Imports System
 Imports System.Runtime.InteropServices
 Imports System.Math

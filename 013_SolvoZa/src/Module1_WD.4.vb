@@ -255,7 +255,7 @@ Partial Module Module1_WD
                                 ' The solid is tagged WDObjekt3D, which the selection filter also
                                 ' accepts. Running the command again erases old solids and
                                 ' rebuilds them from the lines.
-                                XDATA_upisi_u_objekt(solid.ObjectId, "WDObjekt3D", Oznaka, Naziv, tloc, vc, zavrz, bocni_preklop, cijev_duzine, kolicina, dodatna_duzina, KorEnerg, gmaterijal, kvaliteta, vo, profil, radionica)
+                                XDATA_upisi_u_objekt_PRORACUN(solid.ObjectId, "WDObjekt3D", Oznaka, Naziv, tloc, vc, zavrz, bocni_preklop, cijev_duzine, kolicina, dodatna_duzina, KorEnerg, gmaterijal, kvaliteta, vo, profil, radionica)
                                 izmjena_lejer_solida(solid.ObjectId, acLine.Layer)
                                 trans.Commit()
 

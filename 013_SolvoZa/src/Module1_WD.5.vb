@@ -344,7 +344,7 @@ Partial Module Module1_WD
                                 ' The line's fields are handed on under the app name "WDObjekt3D",
                                 ' which is one of the two names the selection filter accepts.
                                 ' aplikacija is not passed.
-                                XDATA_upisi_u_objekt(s.ObjectId, "WDObjekt3D", vrsta_objekta, oznaka_prikljucka, udaljenost_od_pocetne_tacke_cijevi, holA, holI, debljina, sirina, visina, promjer, dimenzija_promjer, tip_cijevi, podloga, tip_izolacije, tip_objekta, struktura_objekta)
+                                XDATA_upisi_u_objekt_PRORACUN(s.ObjectId, "WDObjekt3D", vrsta_objekta, oznaka_prikljucka, udaljenost_od_pocetne_tacke_cijevi, holA, holI, debljina, sirina, visina, promjer, dimenzija_promjer, tip_cijevi, podloga, tip_izolacije, tip_objekta, struktura_objekta)
 
                                 ' The new solid is given the source line's layer.
                                 izmjena_lejer_solida(s.ObjectId, ent_line.Layer)

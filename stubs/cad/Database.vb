@@ -177,6 +177,35 @@ Namespace Teigha.DatabaseServices
         End Sub
     End Class
 
+    Public Enum SubentityType
+        Null = 0
+        Face = 1
+        Edge = 2
+        Vertex = 3
+    End Enum
+
+    Public Structure SubentityId
+        Public ReadOnly Property Type As SubentityType
+        Public ReadOnly Property Index As Integer
+        Public Sub New(ByVal type As SubentityType, ByVal index As Integer)
+            Me.Type = type
+            Me.Index = index
+        End Sub
+    End Structure
+
+    ''' <summary>The path to a picked (sub)entity: the ids from the outermost to the entity.</summary>
+    Public Class FullSubentityPath
+        Private ReadOnly ids As ObjectId()
+        Public ReadOnly Property SubentId As SubentityId
+        Public Sub New(ByVal objectIds As ObjectId(), ByVal subentId As SubentityId)
+            ids = objectIds
+            Me.SubentId = subentId
+        End Sub
+        Public Function GetObjectIds() As ObjectId()
+            Return CType(ids.Clone(), ObjectId())
+        End Function
+    End Class
+
     Public Class DBObjectCollection
         Inherits List(Of DBObject)
         Implements IDisposable

@@ -230,6 +230,7 @@ Namespace Bricscad.EditorInput
         Friend Last As PromptPointResult
         Public Function AcquirePoint(ByVal options As JigPromptPointOptions) As PromptPointResult
             Last = Editor.ReadPoint(options.Message, options.Keywords, (options.UserInputControls And UserInputControls.NullResponseAccepted) <> 0)
+            If Last.Status = PromptStatus.OK Then CadHost.Documents.Active.Editor.MonitorPoint(Last.Value)
             Return Last
         End Function
         Public Function AcquirePoint(ByVal message As String) As PromptPointResult
@@ -270,6 +271,34 @@ Namespace Bricscad.EditorInput
         End Sub
     End Class
 
+    ''' <summary>Where the cursor is: the entities under it and a draw context for markers.</summary>
+    Public Class InputPointContext
+        Friend ReadOnly Picked As FullSubentityPath()
+        Public ReadOnly Property ComputedPoint As Point3d
+        Public ReadOnly Property DrawContext As New WorldDraw()
+        Friend Sub New(ByVal point As Point3d, ByVal picked As FullSubentityPath())
+            ComputedPoint = point
+            Me.Picked = picked
+        End Sub
+        Public Function GetPickedEntities() As FullSubentityPath()
+            Return CType(Picked.Clone(), FullSubentityPath())
+        End Function
+    End Class
+
+    Public Class PointMonitorEventArgs
+        Inherits EventArgs
+        Friend ReadOnly ToolTip As New System.Text.StringBuilder()
+        Public ReadOnly Property Context As InputPointContext
+        Friend Sub New(ByVal context As InputPointContext)
+            Me.Context = context
+        End Sub
+        Public Sub AppendToolTipText(ByVal text As String)
+            ToolTip.Append(text)
+        End Sub
+    End Class
+
+    Public Delegate Sub PointMonitorEventHandler(ByVal sender As Object, ByVal e As PointMonitorEventArgs)
+
     Public Class Editor
         Private ReadOnly owner As Document
         Friend PreviousSelection As ObjectId() = {}
@@ -286,6 +315,27 @@ Namespace Bricscad.EditorInput
         End Property
 
         Public Property CurrentUserCoordinateSystem As Matrix3d = Matrix3d.Identity
+
+        ''' <summary>Raised for each point typed in a jig, as the cursor reaches it.</summary>
+        Public Event PointMonitor As PointMonitorEventHandler
+
+        ' The entities within the pick box (3 units) of the point: lines by their segment, others by their first point.
+        Friend Sub MonitorPoint(ByVal p As Point3d)
+            Dim picked As New List(Of FullSubentityPath)
+            For Each ent In owner.Database.ModelSpaceEntities()
+                Dim near As Boolean
+                If TypeOf ent Is Line Then
+                    Dim l = CType(ent, Line), d = l.StartPoint.GetVectorTo(l.EndPoint)
+                    Dim t = If(d.Length = 0, 0, Math.Max(0, Math.Min(1, l.StartPoint.GetVectorTo(p).DotProduct(d) / (d.Length * d.Length))))
+                    near = (l.StartPoint + d * t).DistanceTo(p) <= 3
+                Else
+                    Dim q = ent.DxfValue(10)
+                    near = TypeOf q Is Point3d AndAlso CType(q, Point3d).DistanceTo(p) <= 3
+                End If
+                If near Then picked.Add(New FullSubentityPath({ent.ObjectId}, New SubentityId(SubentityType.Null, picked.Count)))
+            Next
+            RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(New InputPointContext(p, picked.ToArray())))
+        End Sub
 
         Public Sub WriteMessage(ByVal message As String)
             CadHost.Write(message)

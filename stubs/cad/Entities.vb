@@ -1039,4 +1039,67 @@ Namespace Teigha.DatabaseServices
         End Function
     End Class
 
+    Public Enum SweepOptionsAlignOption
+        NoAlignment = 0
+        AlignSweepEntityToPath = 1
+        TranslateSweepEntityToPath = 2
+        TranslatePathToSweepEntity = 3
+    End Enum
+
+    Public Class SweepOptions
+        Friend Align As SweepOptionsAlignOption
+        Friend BasePoint As Point3d
+        Friend Bank As Boolean
+    End Class
+
+    Public Class SweepOptionsBuilder
+        Public Property Align As SweepOptionsAlignOption
+        Public Property BasePoint As Point3d
+        Public Property Bank As Boolean
+        Public Function ToSweepOptions() As SweepOptions
+            Return New SweepOptions() With {.Align = Align, .BasePoint = BasePoint, .Bank = Bank}
+        End Function
+    End Class
+
+    Public Structure Solid3dMassProperties
+        Public ReadOnly Property Centroid As Point3d
+        Public ReadOnly Property Volume As Double
+        Friend Sub New(ByVal centroid As Point3d, ByVal volume As Double)
+            Me.Centroid = centroid
+            Me.Volume = volume
+        End Sub
+    End Structure
+
+    ''' <summary>A solid made by sweeping a circle along a straight path: a round pipe from the
+    ''' path's start to its end (the profile aligned to the path).</summary>
+    Public Class Solid3d
+        Inherits Entity
+        Private p1, p2 As Point3d
+        Private r As Double
+        Public Sub New()
+        End Sub
+        Public Sub CreateSweptSolid(ByVal sweepEntity As Entity, ByVal sweepPath As Entity, ByVal options As SweepOptions)
+            Dim profile = TryCast(sweepEntity, Circle)
+            Dim path = TryCast(sweepPath, Curve)
+            If profile Is Nothing OrElse path Is Nothing OrElse profile.Radius <= 0 Then Throw New Runtime.Exception(Runtime.ErrorStatus.InvalidInput)
+            r = profile.Radius
+            p1 = path.StartPoint
+            p2 = path.EndPoint
+        End Sub
+        Public ReadOnly Property MassProperties As Solid3dMassProperties
+            Get
+                Return New Solid3dMassProperties(New Point3d((p1.X + p2.X) / 2, (p1.Y + p2.Y) / 2, (p1.Z + p2.Z) / 2), Math.PI * r * r * p1.DistanceTo(p2))
+            End Get
+        End Property
+        Public Overrides Sub TransformBy(ByVal m As Matrix3d)
+            MyBase.TransformBy(m)
+            p1 = p1.TransformBy(m)
+            p2 = p2.TransformBy(m)
+            r *= m.ScaleFactor
+        End Sub
+        Friend Overrides Function Describe() As String
+            Return "swept radius " & Point2d.Fmt(r) & " from " & p1.ToString() & " to " & p2.ToString()
+        End Function
+    End Class
+
 End Namespace

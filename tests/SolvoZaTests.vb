@@ -82,4 +82,74 @@ Public Class SolvoZaTests
                    Assert.Equal("P;1K;2K", Info(c)(0))
                End Sub)
     End Sub
+
+    ' A SAN pipe (line with SolvoZa xdata: [1] run, [4] size) or fixture (block with [2] type, [3] count).
+    Private Shared Function Pipe(ByVal a As Point3d, ByVal b As Point3d, ByVal size As String) As String
+        Dim l = New Line(a, b) With {.Layer = "SolvoZa_SAN_HL_VOD"}
+        l.XData = New ResultBuffer(New TypedValue(1001, "SolvoZa"), New TypedValue(1000, "HL1"), New TypedValue(1000, "0"), New TypedValue(1000, "0"), New TypedValue(1000, size), New TypedValue(1000, "JEDNA_LINIJA"))
+        Return GstarCad.Add(l).Handle.ToString()
+    End Function
+
+    Private Shared Function Fixture(ByVal type As String, ByVal db As Database) As String
+        Dim b As BlockTableRecord
+        Using tr = db.TransactionManager.StartTransaction()
+            Dim bt = CType(tr.GetObject(db.BlockTableId, OpenMode.ForWrite), BlockTable)
+            b = New BlockTableRecord() With {.Name = type}
+            bt.Add(b)
+            tr.AddNewlyCreatedDBObject(b, True)
+            tr.Commit()
+        End Using
+        Dim r = New BlockReference(New Point3d(500, 500, 0), b.ObjectId)
+        r.XData = New ResultBuffer(New TypedValue(1001, "SolvoZa"), New TypedValue(1000, "S1"), New TypedValue(1000, type), New TypedValue(1000, "1"))
+        Return GstarCad.Add(r).Handle.ToString()
+    End Function
+
+    ' Runs the counter on the SAN network with the mode (RadioButton1 plan, 2 3D) and the selection
+    ' typed; returns the table's rows.
+    Private Shared Function Count(ByVal mode As String, ByVal selection As String) As String
+        GstarCad.Command("Form_brojac1")
+        Dim f = Application.OpenForms.OfType(Of Form_brojac1)().Last()
+        Ctl(Of RadioButton)(f, "RadioButton3").Checked = True
+        Ctl(Of RadioButton)(f, mode).Checked = True
+        Gssoft.Gscad.ApplicationServices.CadHost.Type(selection)
+        Click(f, "Button2")
+        f.Close()
+        Return String.Join(" ", Ctl(Of DataGridView)(frm_b_pub, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & "=" & r.Cells(1).Value))
+    End Function
+
+    <Fact>
+    Public Sub CounterBooksPipesFittingsAndFixturesInBothModes()
+        Ui.Run(Sub()
+                   Dim db = GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   Pipe(New Point3d(0, 0, 0), New Point3d(100, 0, 0), "32")
+                   Pipe(New Point3d(100, 0, 0), New Point3d(100, 200, 0), "32")
+                   Pipe(New Point3d(100, 200, 0), New Point3d(100, 200, 300), "25")
+                   Fixture("WC", db)
+                   Fixture("UMIVAONIK", db)
+                   Assert.Equal("CIJEV d32=3 CIJEV d25=0 LUK d32=2 T komad d32=1 T komad d25=1 Redukcija d32/25=1 WC=1 UMIVAONIK=1", Count("RadioButton1", "ALL"))
+                   Assert.Equal("CIJEV d32=3 CIJEV d25=3 LUK d32=2 T komad d32=1 T komad d25=1 Redukcija d32/25=1 WC=1 UMIVAONIK=1", Count("RadioButton2", "ALL"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CounterShowsFixturesWithoutPipes()
+        Ui.Run(Sub()
+                   Dim db = GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   Dim wc = Fixture("WC", db)
+                   Assert.Equal("WC=1", Count("RadioButton1", wc))
+                   Assert.Equal("WC=1", Count("RadioButton2", wc))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CounterDoesNotDependOnSelectionOrder()
+        Ui.Run(Sub()
+                   GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   Dim a = Pipe(New Point3d(0, 0, 0), New Point3d(100, 0, 0), "32")
+                   Dim b = Pipe(New Point3d(100, 0, 0), New Point3d(200, 0, 0), "32")
+                   For Each mode In {"RadioButton1", "RadioButton2"}
+                       Assert.Equal(Count(mode, b & " " & a), Count(mode, a & " " & b))
+                   Next
+               End Sub)
+    End Sub
 End Class

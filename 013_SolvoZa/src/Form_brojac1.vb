@@ -600,11 +600,9 @@ Partial Public Class Form_brojac1
                             ' lista_t_komad under that size.
                             If cijevid1 = 0 Then
                                 ' An empty tablice means this start point was already consumed
-                                ' while another line was handled. Continue For then skips the rest
-                                ' of this line, the end-point scan below included. This line's end
-                                ' point is left to be picked up from a neighbouring line's side,
-                                ' or not at all.
-                                If tablice = "" Then Continue For
+                                ' while another line was handled. The jump goes on to this line's
+                                ' end point.
+                                If tablice = "" Then GoTo kraj_pocetka_3D
                                 If InStr(1, tablice, ";", 0) = 0 Then
                                     lista_t_komad.Add(tablice)
                                 End If
@@ -612,9 +610,8 @@ Partial Public Class Form_brojac1
                             ' Two pipes meet: one elbow, plus reducers when the sizes differ.
                             If cijevid1 = 1 Then
                                 ' cijevid1 = 1 with no ";" means the own start entry had already
-                                ' been consumed. Like every Continue For in this loop, it also
-                                ' skips this line's end point.
-                                If InStr(1, tablice, ";", 0) = 0 Then Continue For
+                                ' been consumed. The jump goes on to this line's end point.
+                                If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_3D
                                 Dim iastring() As String = tablice.Split(CChar(";"))
                                 ' Exactly two sizes are needed: the own entry and one neighbour,
                                 ' in list order, so either "32;25" or "25;32".
@@ -743,7 +740,7 @@ Partial Public Class Form_brojac1
                             ' Three pipes at one point: a tee under the largest size, plus a
                             ' reduction from that size to each of the other two branches.
                             If cijevid1 = 2 Then
-                                If InStr(1, tablice, ";", 0) = 0 Then Continue For
+                                If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_3D
                                 Dim iastring() As String = tablice.Split(CChar(";"))
                                 ' Exactly three sizes are needed. If the own start entry was
                                 ' already consumed, only two sizes are present and nothing is
@@ -878,7 +875,7 @@ Partial Public Class Form_brojac1
                             ' 3). Any other count books nothing here, though every entry found at
                             ' the point stays consumed.
                             If cijevid1 >= 3 Then
-                                If InStr(1, tablice, ";", 0) = 0 Then Continue For
+                                If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_3D
                                 Dim iastring() As String = tablice.Split(CChar(";"))
                                 If UBound(iastring) = 3 Then
                                     If CDbl(iastring(0)) = CDbl(iastring(1)) And CDbl(iastring(0)) = CDbl(iastring(2)) And CDbl(iastring(0)) = CDbl(iastring(3)) Then
@@ -1007,6 +1004,7 @@ Partial Public Class Form_brojac1
                             ' Same matching for the end point, collected in tablice2 and counted
                             ' in cijevid2. The own end entry is consumed here exactly as the start
                             ' entry was above.
+                        kraj_pocetka_3D:
                             For i = 0 To (lista_objectid.Count - 1)
                                 If lista_objectid(i) = objLine.ObjectId Then
 
@@ -1399,10 +1397,9 @@ Partial Public Class Form_brojac1
                 End Using
             End If
 
-            ' The table is filled and shown only in the Else branch, that is, when at least one
-            ' pipe length, elbow, tee, cross or reducer was found. If none was, the handler shows
-            ' nothing, even if fixture blocks were counted. The grid stays cleared and this form
-            ' stays hidden.
+            ' With no pipe length, elbow, tee, cross or reducer and no fixture block, the handler
+            ' shows nothing: the grid stays cleared and this form stays hidden. Otherwise the
+            ' table is filled and shown.
             If lista_duzcij.Count = 0 And
                 lista_kut_luka.Count = 0 And
                 lista_t_komad.Count = 0 And
@@ -1427,7 +1424,7 @@ Partial Public Class Form_brojac1
                         lista_trocadero.Count = 0 And
                         lista_holender.Count = 0 And
                         lista_bojler.Count = 0) Then Exit Sub
-            Else
+            End If
                 ' i1 is the index of the next new row. It is right only because the grid was
                 ' cleared before the selection, so row i1 is always the row that Rows.Add() just
                 ' created. The grid must get no rows from elsewhere while this runs.
@@ -1681,7 +1678,6 @@ Partial Public Class Form_brojac1
 
                 ' Shown modeless, so the CAD window stays usable while the table is open.
                 Gssoft.Gscad.ApplicationServices.Application.ShowModelessDialog(frm_b_pub)
-            End If
 
         End If
 
@@ -2192,16 +2188,16 @@ Partial Public Class Form_brojac1
                             Next
                             ' Free end: only the own size is present and goes to lista_t_komad.
                             If cijevid1 = 0 Then
-                                ' The start point was already consumed; Continue For also skips
+                                ' The start point was already consumed; the jump goes on to
                                 ' this line's end point.
-                                If tablice = "" Then Continue For
+                                If tablice = "" Then GoTo kraj_pocetka_tlocrt
                                 If InStr(1, tablice, ";", 0) = 0 Then
                                     lista_t_komad.Add(tablice)
                                 End If
                             End If
                             ' Elbow plus reducers, as in the 3D count.
                             If cijevid1 = 1 Then
-                                If InStr(1, tablice, ";", 0) = 0 Then Continue For
+                                If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_tlocrt
                                 Dim iastring() As String = tablice.Split(CChar(";"))
                                 If UBound(iastring) = 1 Then
                                     If CDbl(iastring(0)) = CDbl(iastring(1)) Then
@@ -2303,7 +2299,7 @@ Partial Public Class Form_brojac1
 
                             ' Tee under the largest size, plus reductions to both other branches.
                             If cijevid1 = 2 Then
-                                If InStr(1, tablice, ";", 0) = 0 Then Continue For
+                                If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_tlocrt
                                 Dim iastring() As String = tablice.Split(CChar(";"))
                                 If UBound(iastring) = 2 Then
                                     If CDbl(iastring(0)) = CDbl(iastring(1)) And CDbl(iastring(0)) = CDbl(iastring(2)) Then
@@ -2420,7 +2416,7 @@ Partial Public Class Form_brojac1
                             End If
                             ' Cross only when exactly four sizes are present.
                             If cijevid1 >= 3 Then
-                                If InStr(1, tablice, ";", 0) = 0 Then Continue For
+                                If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_tlocrt
                                 Dim iastring() As String = tablice.Split(CChar(";"))
                                 If UBound(iastring) = 3 Then
                                     If CDbl(iastring(0)) = CDbl(iastring(1)) And CDbl(iastring(0)) = CDbl(iastring(2)) And CDbl(iastring(0)) = CDbl(iastring(3)) Then
@@ -2543,6 +2539,7 @@ Partial Public Class Form_brojac1
                                 End If
                             End If
                             ' End-point matching, consuming entries as at the start point.
+                        kraj_pocetka_tlocrt:
                             For i = 0 To (lista_objectid.Count - 1)
                                 If lista_objectid(i) = objLine.ObjectId Then
 
@@ -2943,8 +2940,7 @@ Partial Public Class Form_brojac1
                 lista_visina_vertik.Count = 0 And
                 lista_prom_visine.Count = 0 Then
 
-                ' As in the 3D count, a selection with fixtures but no pipe results shows no
-                ' table.
+                ' As in the 3D count, only a selection with no fixtures either shows no table.
                 If (lista_ventili.Count = 0 And
                         lista_hidranti.Count = 0 And
                         lista_vodomjer.Count = 0 And
@@ -2961,7 +2957,7 @@ Partial Public Class Form_brojac1
                         lista_trocadero.Count = 0 And
                         lista_holender.Count = 0 And
                         lista_bojler.Count = 0) Then Exit Sub
-            Else
+            End If
                 ' i1 again relies on the grid having been cleared at the start of the handler.
                 Dim i1 As Integer = 0
                 Dim i2 As Integer = 0
@@ -3246,7 +3242,6 @@ Partial Public Class Form_brojac1
                 ' Shown modeless, as in the 3D count.
                 Gssoft.Gscad.ApplicationServices.Application.ShowModelessDialog(frm_b_pub)
 
-            End If
         End If
     End Sub
 End Class

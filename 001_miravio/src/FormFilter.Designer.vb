@@ -292,6 +292,7 @@ Partial Class FormFilter
         Me.Controls.Add(Me.ListView1)
         Me.Controls.Add(Me.Button1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "FormFilter"

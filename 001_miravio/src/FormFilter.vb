@@ -552,13 +552,13 @@ Public Class FormFilter
             If ListView1.Items(i).Text = "Block Rotation" Then
                 Dim rotat As String
                 rotat = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Angle, rotat), i)
+                tvs.SetValue(New TypedValue(DxfCode.Angle, CDbl(rotat)), i)
 
             End If
             If ListView1.Items(i).Text = "Color" Then
                 Dim color As String
                 color = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Color, color), i)
+                tvs.SetValue(New TypedValue(DxfCode.Color, CShort(color)), i)
 
             End If
             If ListView1.Items(i).Text = "Line Start" Then
@@ -600,19 +600,19 @@ Public Class FormFilter
             If ListView1.Items(i).Text = "Circle Radius" Then
                 Dim g_rad As String
                 g_rad = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Real, g_rad), i)
+                tvs.SetValue(New TypedValue(DxfCode.Real, CDbl(g_rad)), i)
 
             End If
             If ListView1.Items(i).Text = "Elevation" Then
                 Dim g_elev As String
                 g_elev = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Elevation, g_elev), i)
+                tvs.SetValue(New TypedValue(DxfCode.Elevation, CDbl(g_elev)), i)
 
             End If
             If ListView1.Items(i).Text = "Thickness" Then
                 Dim g_thick As String
                 g_thick = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Thickness, g_thick), i)
+                tvs.SetValue(New TypedValue(DxfCode.Thickness, CDbl(g_thick)), i)
 
             End If
             If ListView1.Items(i).Text = "Arc Center" Then
@@ -630,7 +630,7 @@ Public Class FormFilter
             If ListView1.Items(i).Text = "Arc Radius" Then
                 Dim g_rad As String
                 g_rad = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Real, g_rad), i)
+                tvs.SetValue(New TypedValue(DxfCode.Real, CDbl(g_rad)), i)
 
             End If
             If ListView1.Items(i).Text = "Text Position" Then
@@ -648,7 +648,7 @@ Public Class FormFilter
             If ListView1.Items(i).Text = "Text Height" Then
                 Dim g_hieght As String
                 g_hieght = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Real, g_hieght), i)
+                tvs.SetValue(New TypedValue(DxfCode.Real, CDbl(g_hieght)), i)
 
             End If
             If ListView1.Items(i).Text = "Text Value" Then
@@ -668,7 +668,7 @@ Public Class FormFilter
             If ListView1.Items(i).Text = "Text Rotation" Then
                 Dim g_rot As String
                 g_rot = Mid$(ListView1.Items(i).SubItems(1).Text, 3)
-                tvs.SetValue(New TypedValue(DxfCode.Angle, g_rot), i)
+                tvs.SetValue(New TypedValue(DxfCode.Angle, CDbl(g_rot)), i)
 
             End If
             If ListView1.Items(i).Text = "Text Style Name" Then
@@ -801,7 +801,7 @@ Public Class FormFilter
         End If
 
         If ComboBox1.Text = "Block Name" Or ComboBox1.Text = "Text Style Name" _
-            Or ComboBox1.Text = "Text Value" Or ComboBox1.Text = "Layer" Then
+            Or ComboBox1.Text = "Text Value" Or ComboBox1.Text = "Layer" Or ComboBox1.Text = "Linetype" Then
             If TextBox1.Text = "" Then
                 MsgBox("Please write the appropriate data", vbOKOnly, "Filter command")
                 Exit Sub
@@ -817,7 +817,7 @@ Public Class FormFilter
 
         If ComboBox1.Text = "Arc Radius" Or ComboBox1.Text = "Block Rotation" _
             Or ComboBox1.Text = "Circle Radius" Or ComboBox1.Text = "Color" _
-            Or ComboBox1.Text = "Elevation" Or ComboBox1.Text = "Linetype" _
+            Or ComboBox1.Text = "Elevation" _
             Or ComboBox1.Text = "Text Height" Or ComboBox1.Text = "Text Rotation" _
             Or ComboBox1.Text = "Thickness" Then
 
@@ -918,7 +918,7 @@ Public Class FormFilter
         TextBox3.Text = ""
 
         If ComboBox1.Text = "Block Name" Or ComboBox1.Text = "Text Style Name" _
-            Or ComboBox1.Text = "Text Value" Or ComboBox1.Text = "Layer" Then
+            Or ComboBox1.Text = "Text Value" Or ComboBox1.Text = "Layer" Or ComboBox1.Text = "Linetype" Then
             TextBox1.Enabled = True
             TextBox2.Enabled = False
             TextBox3.Enabled = False
@@ -942,7 +942,7 @@ Public Class FormFilter
 
         If ComboBox1.Text = "Arc Radius" Or ComboBox1.Text = "Block Rotation" _
             Or ComboBox1.Text = "Circle Radius" Or ComboBox1.Text = "Color" _
-            Or ComboBox1.Text = "Elevation" Or ComboBox1.Text = "Linetype" _
+            Or ComboBox1.Text = "Elevation" _
             Or ComboBox1.Text = "Text Height" Or ComboBox1.Text = "Text Rotation" _
             Or ComboBox1.Text = "Thickness" Then
             TextBox1.Enabled = True
@@ -979,7 +979,7 @@ Public Class FormFilter
         TextBox2.Text = ""
         TextBox3.Text = ""
         If ListView1.SelectedItems(0).Text = "Block Name" Or ListView1.SelectedItems(0).Text = "Text Style Name" _
-            Or ListView1.SelectedItems(0).Text = "Text Value" Or ListView1.SelectedItems(0).Text = "Layer" Then
+            Or ListView1.SelectedItems(0).Text = "Text Value" Or ListView1.SelectedItems(0).Text = "Layer" Or ListView1.SelectedItems(0).Text = "Linetype" Then
             TextBox1.Enabled = True
             TextBox2.Enabled = False
             TextBox3.Enabled = False
@@ -989,7 +989,7 @@ Public Class FormFilter
 
         If ListView1.SelectedItems(0).Text = "Arc Radius" Or ListView1.SelectedItems(0).Text = "Block Rotation" _
             Or ListView1.SelectedItems(0).Text = "Circle Radius" Or ListView1.SelectedItems(0).Text = "Color" _
-            Or ListView1.SelectedItems(0).Text = "Elevation" Or ListView1.SelectedItems(0).Text = "Linetype" _
+            Or ListView1.SelectedItems(0).Text = "Elevation" _
             Or ListView1.SelectedItems(0).Text = "Text Height" Or ListView1.SelectedItems(0).Text = "Text Rotation" _
             Or ListView1.SelectedItems(0).Text = "Thickness" Then
             TextBox1.Enabled = True
@@ -1027,7 +1027,7 @@ Public Class FormFilter
         End If
 
         If ComboBox1.Text = "Block Name" Or ComboBox1.Text = "Text Style Name" _
-            Or ComboBox1.Text = "Text Value" Or ComboBox1.Text = "Layer" Then
+            Or ComboBox1.Text = "Text Value" Or ComboBox1.Text = "Layer" Or ComboBox1.Text = "Linetype" Then
             If TextBox1.Text = "" Then
                 MsgBox("Please write the appropriate data", vbOKOnly, "Filter command")
                 Exit Sub
@@ -1068,7 +1068,7 @@ Public Class FormFilter
 
         If ComboBox1.Text = "Arc Radius" Or ComboBox1.Text = "Block Rotation" _
             Or ComboBox1.Text = "Circle Radius" Or ComboBox1.Text = "Color" _
-            Or ComboBox1.Text = "Elevation" Or ComboBox1.Text = "Linetype" _
+            Or ComboBox1.Text = "Elevation" _
             Or ComboBox1.Text = "Text Height" Or ComboBox1.Text = "Text Rotation" _
             Or ComboBox1.Text = "Thickness" Then
             If TextBox1.Text = "" Then

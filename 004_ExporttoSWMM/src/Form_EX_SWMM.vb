@@ -354,10 +354,10 @@ Public Class Form_EX_SWMM
                                 tdd.Add(Math.Round(TDD1, 2))
                                 oms1.Add(1) 'broj okana
                                 iCount = iCount + 1
-                                ' Keeps the layer name after its first 10 characters. For example,
-                                ' a 14-character layer name yields its last 4 characters. This
-                                ' value is what the ";" lists in ispust are matched against.
-                                Dim _Name As String = Microsoft.VisualBasic.Right(insertt.Layer, insertt.Layer.Length - 10)
+                                ' Keeps the channel number after the layer prefix "TELVILIO_KANAL_"
+                                ' (15 characters): "TELVILIO_KANAL_2" yields "2". This value is
+                                ' what the ";" lists in ispust are matched against.
+                                Dim _Name As String = Microsoft.VisualBasic.Right(insertt.Layer, insertt.Layer.Length - 15)
                                 pnid.Add(_Name) 'postojeniPN
                                 ispust.Add(s22)
                                 slo.Add(s23)

@@ -197,7 +197,7 @@ Namespace Bricscad.ApplicationServices
             Select Case name.ToUpperInvariant()
                 Case "QUIT", "EXIT" : Return False
                 Case "LIST" : List() : Return True
-                Case "LINE", "CIRCLE", "POINT", "TEXT", "LAYER", "COLOR" : Draw(name.ToUpperInvariant()) : Return True
+                Case "LINE", "CIRCLE", "POINT", "TEXT", "INSERT", "LAYER", "COLOR", "XDATA" : Draw(name.ToUpperInvariant()) : Return True
             End Select
             Dim m As MethodInfo = Nothing
             If Not commands.TryGetValue(name, m) Then
@@ -224,7 +224,9 @@ Namespace Bricscad.ApplicationServices
         ''' <summary>The LISP that the parts send: (sssetfirst nil (ssget "_P")) makes the previous
         ''' selection the current one.</summary>
         Private Shared Sub Lisp(ByVal expression As String)
+            ' Spaces inside the parentheses count for nothing, as in LISP: (ssget "_P" )) is the same.
             Dim compact = String.Join(" ", expression.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToLowerInvariant()
+            compact = System.Text.RegularExpressions.Regex.Replace(compact, "\( | \)", Function(m) m.Value.Trim())
             If compact = "(sssetfirst nil (ssget ""_p""))" Then
                 Dim ed = Documents.Active.Editor
                 ed.ImpliedSelection = ed.PreviousSelection.Where(Function(i) Not i.IsErased).ToArray()
@@ -235,8 +237,9 @@ Namespace Bricscad.ApplicationServices
         End Sub
 
         ''' <summary>The CAD program's own drawing commands, so that a drawing can be made by hand:
-        ''' LINE, CIRCLE, POINT, TEXT on the current layer and colour; LAYER makes a layer current
-        ''' (adding it if new); COLOR sets the current colour index.</summary>
+        ''' LINE, CIRCLE, POINT, TEXT, INSERT (of a block, defined empty if new) on the current layer
+        ''' and colour; LAYER makes a layer current (adding it if new); COLOR sets the current colour
+        ''' index; XDATA gives an entity an application's strings, one a line up to an empty line.</summary>
         Private Shared Sub Draw(ByVal command As String)
             Dim db = Documents.Active.Database
             Dim ed = Documents.Active.Editor
@@ -258,6 +261,28 @@ Namespace Bricscad.ApplicationServices
                     Dim h = If(p.Status = PromptStatus.OK, Ask("Height:"), Nothing)
                     Dim t = If(Val(h) > 0, Ask("Text:"), Nothing)
                     If t IsNot Nothing Then ent = New DBText() With {.Position = p.Value, .Height = Val(h), .TextString = t}
+                Case "INSERT"
+                    Dim n = Ask("Block name:")
+                    Dim p = If(n = "" OrElse IsCancel(n), Nothing, ed.GetPoint("Insertion point:"))
+                    If p Is Nothing OrElse p.Status <> PromptStatus.OK Then Return
+                    Dim bt = CType(db.BlockTableId.Obj, SymbolTable)
+                    ent = New BlockReference(p.Value, If(bt.Has(n), bt(n), bt.Add(New BlockTableRecord() With {.Name = n})))
+                Case "XDATA"
+                    Dim e = ed.GetEntity("Select object:")
+                    Dim app = If(e.Status = PromptStatus.OK, Ask("Application name:"), Nothing)
+                    If app = "" OrElse IsCancel(app) Then Return
+                    Dim apps = CType(db.RegAppTableId.Obj, SymbolTable)
+                    If Not apps.Has(app) Then apps.Add(New RegAppTableRecord() With {.Name = app})
+                    Dim rb As New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, app))
+                    Dim v = Ask("String:")
+                    While v <> "" AndAlso Not IsCancel(v)
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, v))
+                        v = Ask("String:")
+                    End While
+                    Dim target = CType(e.ObjectId.Obj, Entity)
+                    target.XData = rb
+                    Write(Describe(target) & vbLf)
+                    Return
                 Case "LAYER"
                     Dim n = Ask("Layer name:")
                     If n = "" OrElse IsCancel(n) Then Return

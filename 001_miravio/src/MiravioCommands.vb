@@ -1,0 +1,12 @@
+Imports Bricscad.ApplicationServices
+Imports Teigha.Runtime
+
+''' <summary>
+''' The start of the selection filter: nothing else opens the dialog.
+''' </summary>
+Public Class MiravioCommands
+    <CommandMethod("FormFilter")> _
+    Public Sub ShowFormFilter()
+        Application.ShowModalDialog(New FormFilter)
+    End Sub
+End Class

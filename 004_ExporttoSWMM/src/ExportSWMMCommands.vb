@@ -1,0 +1,16 @@
+Imports Bricscad.ApplicationServices
+Imports Teigha.Runtime
+
+''' <summary>
+''' The start of the SWMM export: nothing else opens the dialog.
+''' </summary>
+Public Class ExportSWMMCommands
+    <CommandMethod("Form_EX_SWMM")> _
+    Public Sub PokreniIzvoz()
+        Application.ShowModalDialog(New Form_EX_SWMM)
+    End Sub
+End Class
+
+Public Module ExportSWMMModule
+    Public Declare Auto Function SetFocus Lib "user32.dll" (ByVal hWnd As IntPtr) As IntPtr
+End Module

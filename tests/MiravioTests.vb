@@ -1,0 +1,31 @@
+Imports Teigha.DatabaseServices
+Imports Teigha.Geometry
+
+' 001_miravio: the selection filter dialog.
+Public Class MiravioTests
+    <Fact>
+    Public Sub FilterSelectsTheMatchingEntities()
+        Dim picked As Entity = Nothing
+        Dim ed As Bricscad.EditorInput.Editor = Nothing
+        Ui.Run(Sub()
+                   NewDrawing(GetType(miravio.MiravioCommands))
+                   picked = Add(New Line(Point3d.Origin, New Point3d(1, 0, 0)) With {.Layer = "A", .ColorIndex = 1})
+                   Add(New Circle(Point3d.Origin, Vector3d.ZAxis, 1) With {.Layer = "A", .ColorIndex = 3})
+                   Add(New Line(Point3d.Origin, New Point3d(0, 1, 0)) With {.Layer = "B", .ColorIndex = 1})
+                   Add(New Line(Point3d.Origin, New Point3d(0, 2, 0)) With {.Layer = "A", .ColorIndex = 1, .Linetype = "DASHED"})
+                   OnForm(Sub(f)
+                              For Each row In {"Layer=A", "Color=1", "Linetype=ByLayer"}
+                                  f.Controls.Find("ComboBox1", True).Single().Text = row.Split("="c)(0)
+                                  f.Controls.Find("TextBox1", True).Single().Text = row.Split("="c)(1)
+                                  Click(f, "Button3")
+                              Next
+                              Bricscad.ApplicationServices.CadHost.Type("ALL")
+                              Click(f, "Button9")
+                          End Sub)
+                   Command("FormFilter")
+                   ed = Bricscad.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
+               End Sub)
+        Assert.Equal({picked.ObjectId}, ed.SelectImplied().Value.GetObjectIds())
+        Assert.Contains("1 objects selected", Bricscad.ApplicationServices.CadHost.Output.ToString())
+    End Sub
+End Class

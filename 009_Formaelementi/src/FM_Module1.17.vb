@@ -6,7 +6,6 @@ Imports Teigha.BoundaryRepresentation
 Imports Bricscad.EditorInput
 Imports Bricscad.Runtime
 Imports System.Drawing
-Imports Microsoft.VisualBasic
 Imports Bricscad.Internal
 
 Partial Module FM_Module1

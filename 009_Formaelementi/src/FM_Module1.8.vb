@@ -31,14 +31,14 @@ Partial Module FM_Module1
             tr.GetObject(db.BlockTableId, OpenMode.ForRead)
 
             ' Create the block definition if the block name is not in use yet
-            If Not btl.Has("Norvoza" + NAREDBA + IME_LEJERA) Then
+            If Not btl.Has("Vcad" + NAREDBA + IME_LEJERA) Then
 
                 ' The table was opened for read. Adding a record needs it open for write.
                 btl.UpgradeOpen()
 
                 Dim blkDef As New BlockTableRecord()
 
-                blkDef.Name = "Norvoza" + NAREDBA + IME_LEJERA
+                blkDef.Name = "Vcad" + NAREDBA + IME_LEJERA
                 'block is not explodable
                 blkDef.Explodable = False
                 btl.Add(blkDef)
@@ -97,12 +97,12 @@ Partial Module FM_Module1
                     rat = CType(tr.GetObject(db.RegAppTableId, OpenMode.ForRead), RegAppTable)
                     'open RegAppTable for write if the regapp haven't yet
                     'been registered
-                    If Not rat.Has("NorvozaShema") Then
+                    If Not rat.Has("VcadShema") Then
                         ' The regapp must be registered before XData naming it is assigned, or the
                         ' assignment fails.
                         rat.UpgradeOpen()
                         Dim ratr As New RegAppTableRecord()
-                        ratr.Name = "NorvozaShema"
+                        ratr.Name = "VcadShema"
                         rat.Add(ratr)
                         tr.AddNewlyCreatedDBObject(ratr, True)
                     End If
@@ -111,7 +111,7 @@ Partial Module FM_Module1
                     ' 11 items, indices 0 to 10. The regapp name must come first, followed by
                     ' object name, profile and working pressure in that order.
                     Dim values(10) As TypedValue
-                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "NorvozaShema"), 0)
+                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "VcadShema"), 0)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, IME_OBJEKTA), 1)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, PROFIL_OBJEKTA), 2)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, RADNI_TLAK), 3)
@@ -157,7 +157,7 @@ Partial Module FM_Module1
                 ' Edited geometry above only reaches drawings where this name does not exist yet.
                 Dim ms As BlockTableRecord
 
-                Dim blockName = "Norvoza" + NAREDBA + IME_LEJERA
+                Dim blockName = "Vcad" + NAREDBA + IME_LEJERA
                 Dim blockId As ObjectId
                 ' Has was checked above, so the lookup by name finds the record.
                 blockId = btl.Item(blockName)
@@ -177,17 +177,17 @@ Partial Module FM_Module1
                     rat = CType(tr.GetObject(db.RegAppTableId, OpenMode.ForRead), RegAppTable)
                     'open RegAppTable for write if the regapp haven't yet
                     'been registered
-                    If Not rat.Has("NorvozaShema") Then
+                    If Not rat.Has("VcadShema") Then
                         rat.UpgradeOpen()
                         Dim ratr As New RegAppTableRecord()
-                        ratr.Name = "NorvozaShema"
+                        ratr.Name = "VcadShema"
                         rat.Add(ratr)
                         tr.AddNewlyCreatedDBObject(ratr, True)
                     End If
                     ' Add an Xdata
                     Dim rb As ResultBuffer
                     Dim values(10) As TypedValue
-                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "NorvozaShema"), 0)
+                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "VcadShema"), 0)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, IME_OBJEKTA), 1)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, PROFIL_OBJEKTA), 2)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, RADNI_TLAK), 3)
@@ -243,13 +243,13 @@ Partial Module FM_Module1
             tr.GetObject(db.BlockTableId, OpenMode.ForRead)
 
             ' Create the block definition if the block name is not in use yet
-            If Not btl.Has("Norvoza" + NAREDBA + IME_LEJERA) Then
+            If Not btl.Has("Vcad" + NAREDBA + IME_LEJERA) Then
 
                 btl.UpgradeOpen()
 
                 Dim blkDef As New BlockTableRecord()
 
-                blkDef.Name = "Norvoza" + NAREDBA + IME_LEJERA
+                blkDef.Name = "Vcad" + NAREDBA + IME_LEJERA
                 'block is not explodable
                 blkDef.Explodable = False
                 btl.Add(blkDef)
@@ -303,10 +303,10 @@ Partial Module FM_Module1
                     rat = CType(tr.GetObject(db.RegAppTableId, OpenMode.ForRead), RegAppTable)
                     'open RegAppTable for write if the regapp haven't yet
                     'been registered
-                    If Not rat.Has("NorvozaShema") Then
+                    If Not rat.Has("VcadShema") Then
                         rat.UpgradeOpen()
                         Dim ratr As New RegAppTableRecord()
-                        ratr.Name = "NorvozaShema"
+                        ratr.Name = "VcadShema"
                         rat.Add(ratr)
                         tr.AddNewlyCreatedDBObject(ratr, True)
                     End If
@@ -315,7 +315,7 @@ Partial Module FM_Module1
                     ' Same 11-item layout as the 45° bend, so code reading these items sees one
                     ' format for both.
                     Dim values(10) As TypedValue
-                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "NorvozaShema"), 0)
+                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "VcadShema"), 0)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, IME_OBJEKTA), 1)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, PROFIL_OBJEKTA), 2)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, RADNI_TLAK), 3)
@@ -355,7 +355,7 @@ Partial Module FM_Module1
             Else
                 Dim ms As BlockTableRecord
 
-                Dim blockName = "Norvoza" + NAREDBA + IME_LEJERA
+                Dim blockName = "Vcad" + NAREDBA + IME_LEJERA
                 Dim blockId As ObjectId
                 blockId = btl.Item(blockName)
                 ' Create a block reference pointing to block definition block.
@@ -373,17 +373,17 @@ Partial Module FM_Module1
                     rat = CType(tr.GetObject(db.RegAppTableId, OpenMode.ForRead), RegAppTable)
                     'open RegAppTable for write if the regapp haven't yet
                     'been registered
-                    If Not rat.Has("NorvozaShema") Then
+                    If Not rat.Has("VcadShema") Then
                         rat.UpgradeOpen()
                         Dim ratr As New RegAppTableRecord()
-                        ratr.Name = "NorvozaShema"
+                        ratr.Name = "VcadShema"
                         rat.Add(ratr)
                         tr.AddNewlyCreatedDBObject(ratr, True)
                     End If
                     ' Add an Xdata
                     Dim rb As ResultBuffer
                     Dim values(10) As TypedValue
-                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "NorvozaShema"), 0)
+                    values.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "VcadShema"), 0)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, IME_OBJEKTA), 1)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, PROFIL_OBJEKTA), 2)
                     values.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, RADNI_TLAK), 3)

@@ -49,7 +49,7 @@ Partial Module FM_Module1
     'Brojevi za nacrtaj txCaption naredbu:
     Public strTocka As String
     Public int_Ispis_Teksta As Integer
-    Public dbl_Vel_Ispis_Teksta As Double
+    Public dbl_Vel_Ispis_Teksta As Double = 1
 
     ''' <summary>
     ''' Rotates bmp about its own centre by angle, given in degrees as GDI+ expects. The result is

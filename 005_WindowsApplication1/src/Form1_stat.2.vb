@@ -11,7 +11,7 @@ Partial Public Class Form1_stat
 
     Function izracun_statike(ByVal lejer As String, ByVal d_iskopa As Double, ByVal int_kote As Integer, ByVal br_kanala As String)
         ' Reads the manhole and pipe xdata of channel br_kanala, lets the user place the statics
-        ' table, then calls izracun_statike2 once per pipe section. Returns False when no ElneVo
+        ' table, then calls izracun_statike2 once per pipe section. Returns False when no ESScad
         ' block exists, when a matched entity lacks its xdata, or when the table is not placed;
         ' otherwise True.
         Dim sloj_cijevi As String = "0"
@@ -67,10 +67,10 @@ Partial Public Class Form1_stat
         Dim kote(), kote2(), Identifikator_klikova(), Identifikator_klikova2(), R_CIJ_POS(), rr_visinaaa(), rr_metoda_glave_1(), promjer_OD_cijev(), Duzina(), Duzina2(), orginal_top() As String
 
         Dim XData_niz_trenutni(1) As TypedValue
-        ' Every block reference that carries ElneVo xdata is counted here, and that count is
+        ' Every block reference that carries ESScad xdata is counted here, and that count is
         ' used only to size the arrays.
         XData_niz_trenutni.SetValue(New TypedValue(DxfCode.Start, "INSERT"), 0)
-        XData_niz_trenutni.SetValue(New TypedValue(1001, "ElneVo"), 1)
+        XData_niz_trenutni.SetValue(New TypedValue(1001, "ESScad"), 1)
 
         Dim selection_filter As SelectionFilter
         selection_filter = New SelectionFilter(XData_niz_trenutni)
@@ -123,7 +123,7 @@ Partial Public Class Form1_stat
 
             Dim XData_niz_trenutni4(1) As TypedValue
             XData_niz_trenutni4.SetValue(New TypedValue(DxfCode.Start, "Circle,"), 0)
-            XData_niz_trenutni4.SetValue(New TypedValue(1001, "ElneVo_U" + br_kanala), 1)
+            XData_niz_trenutni4.SetValue(New TypedValue(1001, "ESScad_U" + br_kanala), 1)
             Dim selection_filter4 As SelectionFilter
             selection_filter4 = New SelectionFilter(XData_niz_trenutni4)
 
@@ -136,9 +136,9 @@ Partial Public Class Form1_stat
 
             Dim XData_niz_trenutni6(1) As TypedValue
             XData_niz_trenutni6.SetValue(New TypedValue(DxfCode.Start, "Circle,"), 0)
-            ' The channel is kept on a circle whose xdata application name is ElneVo_KANAL
-            ' followed by the channel number, for example ElneVo_KANAL3 for br_kanala "3".
-            XData_niz_trenutni6.SetValue(New TypedValue(1001, "ElneVo_KANAL" + br_kanala), 1)
+            ' The channel is kept on a circle whose xdata application name is ESScad_KANAL
+            ' followed by the channel number, for example ESScad_KANAL3 for br_kanala "3".
+            XData_niz_trenutni6.SetValue(New TypedValue(1001, "ESScad_KANAL" + br_kanala), 1)
             Dim selection_filter6 As SelectionFilter
             selection_filter6 = New SelectionFilter(XData_niz_trenutni6)
 
@@ -164,7 +164,7 @@ Partial Public Class Form1_stat
                     xd_j_sitni_kanali6 = 0
                     Dim data_buffer As ResultBuffer
 
-                    data_buffer = ent5.GetXDataForApplication("ElneVo_KANAL" + br_kanala)
+                    data_buffer = ent5.GetXDataForApplication("ESScad_KANAL" + br_kanala)
                     ' A matched circle without this application's xdata aborts the whole
                     ' calculation.
                     If data_buffer Is Nothing Then
@@ -193,8 +193,8 @@ Partial Public Class Form1_stat
                                 oid_collection_cijev_trenutna = New ObjectIdCollection()
                                 'prvo cijev
                                 Dim XData_niz_trenutni2(1) As TypedValue
-                                XData_niz_trenutni2.SetValue(New TypedValue(1001, "ElneVo"), 0)
-                                ' The filter carries two application names: ElneVo and the
+                                XData_niz_trenutni2.SetValue(New TypedValue(1001, "ESScad"), 0)
+                                ' The filter carries two application names: ESScad and the
                                 ' current identifier.
                                 XData_niz_trenutni2.SetValue(New TypedValue(1001, xData_cijevi_stringovi5(m5)), 1)
                                 Dim selection_filter2 As SelectionFilter
@@ -222,9 +222,9 @@ Partial Public Class Form1_stat
 
                                         Dim data_buffer3 As ResultBuffer
 
-                                        data_buffer3 = ent4.GetXDataForApplication("ElneVo")
+                                        data_buffer3 = ent4.GetXDataForApplication("ESScad")
 
-                                        ' A matched entity without ElneVo xdata ends the run,
+                                        ' A matched entity without ESScad xdata ends the run,
                                         ' and the transaction is disposed without a commit.
                                         If data_buffer3 Is Nothing Then
 

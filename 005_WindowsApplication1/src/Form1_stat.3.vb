@@ -17,11 +17,11 @@ Partial Public Class Form1_stat
 
     ''' <summary>
     ''' Runs the whole load case twice, first with short-term and then with long-term material
-    ''' values, and then draws one A4 result sheet into model space of the active drawing. Most
-    ''' inputs are read straight from the form controls, so the form state at call time decides the
-    ''' result. dimenzija_cijevi, sn_string_cijevi and the diameter box are parsed with CDbl, which
-    ''' follows the current culture and throws on empty or non-numeric text. Every path that reaches
-    ''' the end returns False.
+    ''' values, and then draws one A4 result sheet into model space of the active drawing. The pipe
+    ''' (material, size, SN, wall) is the section's; the soil, traffic and water inputs are read
+    ''' straight from the form controls, so the form state at call time decides them.
+    ''' dimenzija_cijevi and sn_string_cijevi are parsed with CDbl, which follows the current culture
+    ''' and throws on empty or non-numeric text. Every path that reaches the end returns False.
     ''' </summary>
     Public Function izracun_statike2(ByVal broj_lista As Double, ByVal dubina_bez_posteljice As Double, ByVal dubina_s_posteljicom As Double, ByVal dimenzija_cijevi As String, ByVal sn_string_cijevi As String, ByVal materijal_cijevi As String, ByVal RO1 As String, ByVal RO2 As String, ByVal dn_unut_cijevi As String, ByVal DEB_ST As String)
         ' kut_beta is a field, not a local. kut_pokosa later reads the same control, so trench
@@ -126,7 +126,7 @@ Partial Public Class Form1_stat
 
                 Dim vanjski_promjer As Double
                 ' The text is taken as outer diameter in mm and divided by 1000 below.
-                vanjski_promjer = CDbl(ComboBox2.Text)
+                vanjski_promjer = CDbl(dimenzija_cijevi)
                 ' 5.0 mm is kept when the lookup returns 0. In that corrugated case it still
                 ' enters the section area, section modulus, self-weight terms and the inner
                 ' radius.
@@ -403,16 +403,16 @@ Partial Public Class Form1_stat
                 Dim mod_stjenke As Double = 0.0
                 ' SN 4, 8, 12 and 16 give index 0–3. Only the corrugated branch reads it; any
                 ' other value keeps 0, the SN 4 stiffness.
-                If NumericUpDown1.Value = 4 Then
+                If CDbl(sn_string_cijevi) = 4 Then
                     mod_stjenke = 0.0
                 End If
-                If NumericUpDown1.Value = 8 Then
+                If CDbl(sn_string_cijevi) = 8 Then
                     mod_stjenke = 1.0
                 End If
-                If NumericUpDown1.Value = 12 Then
+                If CDbl(sn_string_cijevi) = 12 Then
                     mod_stjenke = 2.0
                 End If
-                If NumericUpDown1.Value = 16 Then
+                If CDbl(sn_string_cijevi) = 16 Then
                     mod_stjenke = 3.0
                 End If
 
@@ -552,21 +552,26 @@ Partial Public Class Form1_stat
                 End If
 
                 If stupanj_zbijenosti_z_mod = 1 Then
+                    E1 = ct_get_modulus(CInt(vrsta_tla_mod), "P90")
+                    E2 = ct_get_modulus(CInt(vrsta_tla_mod), "P90")
+                End If
+
+                If stupanj_zbijenosti_z_mod = 2 Then
                     E1 = ct_get_modulus(CInt(vrsta_tla_mod), "P92")
                     E2 = ct_get_modulus(CInt(vrsta_tla_mod), "P92")
                 End If
 
-                If stupanj_zbijenosti_z_mod = 2 Then
+                If stupanj_zbijenosti_z_mod = 3 Then
                     E1 = ct_get_modulus(CInt(vrsta_tla_mod), "P95")
                     E2 = ct_get_modulus(CInt(vrsta_tla_mod), "P95")
                 End If
 
-                If stupanj_zbijenosti_z_mod = 3 Then
+                If stupanj_zbijenosti_z_mod = 4 Then
                     E1 = ct_get_modulus(CInt(vrsta_tla_mod), "P97")
                     E2 = ct_get_modulus(CInt(vrsta_tla_mod), "P97")
                 End If
 
-                If stupanj_zbijenosti_z_mod = 4 Then
+                If stupanj_zbijenosti_z_mod = 5 Then
                     E1 = ct_get_modulus(CInt(vrsta_tla_mod), "P100")
                     E2 = ct_get_modulus(CInt(vrsta_tla_mod), "P100")
                 End If
@@ -576,18 +581,22 @@ Partial Public Class Form1_stat
                 End If
 
                 If stupanj_zbijenosti_b_mod = 1 Then
-                    E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P92")
+                    E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P90")
                 End If
 
                 If stupanj_zbijenosti_b_mod = 2 Then
-                    E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P95")
+                    E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P92")
                 End If
 
                 If stupanj_zbijenosti_b_mod = 3 Then
-                    E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P97")
+                    E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P95")
                 End If
 
                 If stupanj_zbijenosti_b_mod = 4 Then
+                    E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P97")
+                End If
+
+                If stupanj_zbijenosti_b_mod = 5 Then
                     E3 = ct_get_modulus(CInt(vrsta_tla_bocno_mod), "P100")
                 End If
 

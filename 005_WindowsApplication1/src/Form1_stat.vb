@@ -88,6 +88,7 @@ Partial Public Class Form1_stat
                 PPO1.Message = vbLf & "Oznacite gornju lijevu tocku tablice (ili pritisnite ESC za izlaz): "
                 ' The picked point becomes the upper-left corner of the whole sheet.
                 Dim PPR1 As Bricscad.EditorInput.PromptPointResult = acadApp.Editor.GetPoint(PPO1)
+                If PPR1.Status <> Bricscad.EditorInput.PromptStatus.OK Then Exit Sub
                 Dim PtS1 As Point3d = PPR1.Value
                 ' Z is forced to 0 so every entity lies in the XY plane, whatever elevation
                 ' was picked.
@@ -293,18 +294,22 @@ Partial Public Class Form1_stat
                         mP = ct_get_modulus(CInt(tlo_nasip1), "P85")
                     End If
                     If tlo_bok_nasip1 = 1 Then
+                        mQ = ct_get_modulus(CInt(tlo_nasip1), "P90")
+                        mP = ct_get_modulus(CInt(tlo_nasip1), "P90")
+                    End If
+                    If tlo_bok_nasip1 = 2 Then
                         mQ = ct_get_modulus(CInt(tlo_nasip1), "P92")
                         mP = ct_get_modulus(CInt(tlo_nasip1), "P92")
                     End If
-                    If tlo_bok_nasip1 = 2 Then
+                    If tlo_bok_nasip1 = 3 Then
                         mQ = ct_get_modulus(CInt(tlo_nasip1), "P95")
                         mP = ct_get_modulus(CInt(tlo_nasip1), "P95")
                     End If
-                    If tlo_bok_nasip1 = 3 Then
+                    If tlo_bok_nasip1 = 4 Then
                         mQ = ct_get_modulus(CInt(tlo_nasip1), "P97")
                         mP = ct_get_modulus(CInt(tlo_nasip1), "P97")
                     End If
-                    If tlo_bok_nasip1 = 4 Then
+                    If tlo_bok_nasip1 = 5 Then
                         mQ = ct_get_modulus(CInt(tlo_nasip1), "P100")
                         mP = ct_get_modulus(CInt(tlo_nasip1), "P100")
                     End If
@@ -312,15 +317,18 @@ Partial Public Class Form1_stat
                         mV = ct_get_modulus(CInt(tip_nasip1), "P85")
                     End If
                     If vk1 = 1 Then
-                        mV = ct_get_modulus(CInt(tip_nasip1), "P92")
+                        mV = ct_get_modulus(CInt(tip_nasip1), "P90")
                     End If
                     If vk1 = 2 Then
-                        mV = ct_get_modulus(CInt(tip_nasip1), "P95")
+                        mV = ct_get_modulus(CInt(tip_nasip1), "P92")
                     End If
                     If vk1 = 3 Then
-                        mV = ct_get_modulus(CInt(tip_nasip1), "P97")
+                        mV = ct_get_modulus(CInt(tip_nasip1), "P95")
                     End If
                     If vk1 = 4 Then
+                        mV = ct_get_modulus(CInt(tip_nasip1), "P97")
+                    End If
+                    If vk1 = 5 Then
                         mV = ct_get_modulus(CInt(tip_nasip1), "P100")
                     End If
                     ' mVO is always the P100 column of the ComboBox6 soil row, whatever
@@ -955,6 +963,7 @@ Partial Public Class Form1_stat
                             etaStranaKratko = Round(eta_strana, 2)
                             etaDnoKratko = Round(eta_dno, 2)
                             etaMatKratkoTxt = CStr(Round(S2, 2))
+                            etaMinKratko = Round(S2, 2)
                         End If
                     Else
                         qvDugoTxt = CStr(Round(rsigma11, 2))
@@ -980,6 +989,7 @@ Partial Public Class Form1_stat
                             etaStranaDugo = Round(eta_strana, 2)
                             etaDnoDugo = Round(eta_dno, 2)
                             etaMatDugoTxt = CStr(Round(S2, 2))
+                            etaMinDugo = Round(S2, 2)
                         End If
                     End If
                 Next ex1

@@ -106,6 +106,7 @@ Namespace Bricscad.EditorInput
         Public Property MessageForAdding As String = "Select objects:"
         Public Property MessageForRemoval As String = "Remove objects:"
         Public Property AllowDuplicates As Boolean
+        ''' <summary>The prompt ends after one selection operation: here every answer is one line.</summary>
         Public Property SingleOnly As Boolean
         Public Property SinglePickInSpace As Boolean
         Public Property RejectObjectsOnLockedLayers As Boolean
@@ -451,7 +452,6 @@ Namespace Bricscad.EditorInput
             Next
             Dim found = chosen.Distinct().ToList()
             Dim accepted = found.Where(Function(e) filter Is Nothing OrElse filter.Accepts(e)).ToList()
-            If options.SingleOnly Then accepted = accepted.Take(1).ToList()
             CadHost.Write(found.Count & " found" & If(found.Count > accepted.Count, ", " & (found.Count - accepted.Count) & " filtered out", "") & vbLf)
             Return Selected(accepted)
         End Function

@@ -11,10 +11,10 @@ Imports System.Windows.Forms
 
 Partial Module Module1_n
 
-    Public SAMING_K As List(Of Double)
-    Public SAMING_Q As List(Of Double)
-    Public DIN_1986 As List(Of Double)
-    Public HRN As List(Of Double)
+    Public SAMING_K As New List(Of Double)
+    Public SAMING_Q As New List(Of Double)
+    Public DIN_1986 As New List(Of Double)
+    Public HRN As New List(Of Double)
 
     ''' <summary>
     ''' Fills the coefficient list for the standard chosen in mypalleteWD: SAMING_K with SAMING_Q,

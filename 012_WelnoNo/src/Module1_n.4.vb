@@ -48,7 +48,7 @@ Public Sub ISPUNI_LISTVIEW_SA_PROFILIMA(opcija As String)
     t = 0
     ' If several items are orange, the last one wins.
     For i = t To mypalleteWD.ListView2.Items.Count - 1
-        If mypalleteWD.ListView2.Items(i).SubItems(0).BackColor = Color.Orange Then
+        If mypalleteWD.ListView2.Items(i).SubItems(0).BackColor = System.Drawing.Color.Orange Then
             odabrani_profil = mypalleteWD.ListView2.Items(i).SubItems(0).Text
         End If
     Next
@@ -232,13 +232,13 @@ Public Sub ISPUNI_LISTVIEW_SA_PROFILIMA(opcija As String)
     ima_orange = 0
     For m = 0 To mypalleteWD.ListView2.Items.Count - 1
         If mypalleteWD.ListView2.Items(m).SubItems(0).Text = odabrani_profil Then
-            mypalleteWD.ListView2.Items(m).SubItems(0).BackColor = Color.Orange
+            mypalleteWD.ListView2.Items(m).SubItems(0).BackColor = System.Drawing.Color.Orange
             ima_orange = 1
         End If
     Next
     ' The fallback is the first item, for example "DN 40/32" for reducers or "DN 32/32" for
     ' branches.
-    If ima_orange = 0 Then mypalleteWD.ListView2.Items(0).SubItems(0).BackColor = Color.Orange
+    If ima_orange = 0 Then mypalleteWD.ListView2.Items(0).SubItems(0).BackColor = System.Drawing.Color.Orange
 
 End Sub
 

@@ -48,7 +48,7 @@ Partial Public Class Paleta1
     ''' Switches between the main view set (GroupBox1 to GroupBox3, Label7, Label8) and GroupBox4.
     ''' After each change exactly one of the two sets is visible.
     ''' </summary>
-    Private Sub CheckBox3_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub CheckBox3_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox3.CheckedChanged
         If CheckBox3.Checked = True Then
             mypalleteWD.GroupBox1.Visible = False
             mypalleteWD.GroupBox2.Visible = False
@@ -160,7 +160,7 @@ Partial Public Class Paleta1
     ''' Switches the selected fitting to its next variant and reloads both previews at the current
     ''' angle.
     ''' </summary>
-    Private Sub Button47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button47.Click
 
         ' Siphons cycle through variants 1, 2, 3, 4, 5 and back to 1. The radio buttons shown
         ' follow the new variant: 10 and 11 for 1, up to 12 for 2 to 4, and up to 13 for 5.
@@ -239,7 +239,7 @@ Partial Public Class Paleta1
                 If mypalleteWD.CheckBox1.Checked = True Then
                     ' Image.FromFile throws if the PNG for this name is missing, and it keeps the
                     ' file open for as long as the image lives.
-                    Dim target_png As Image = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+                    Dim target_png As Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
                     mypalleteWD.ImageList2.Images.Clear()
                     mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
                     If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -280,7 +280,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox1.Image = mypalleteWD.ImageList1.Images(0)
             rotacija_PICTUREBOX1(mypalleteWD.ImageList1.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
-            Dim target_png As Image = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            Dim target_png As Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -306,7 +306,7 @@ Partial Public Class Paleta1
                 Dim tempY As String = Microsoft.VisualBasic.Left(IME_OBJEKTA_3D_2, IME_OBJEKTA_3D_2.Length - 1)
                 IME_OBJEKTA_3D_2 = tempY & "1"
             End If
-            Dim target_png As Image = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+            Dim target_png As Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -417,7 +417,7 @@ Partial Public Class Paleta1
         ' Setting BackColor marks Button34 as the selected fitting by making
         ' UseVisualStyleBackColor False. Resetting the other buttons to True clears their mark,
         ' and Button37, Button38 and Button47 test this flag.
-        mypalleteWD.Button34.BackColor = Color.LightSkyBlue
+        mypalleteWD.Button34.BackColor = System.Drawing.Color.LightSkyBlue
         mypalleteWD.Button36.UseVisualStyleBackColor = True
         mypalleteWD.Button35.UseVisualStyleBackColor = True
         mypalleteWD.Button39.UseVisualStyleBackColor = True
@@ -450,7 +450,7 @@ Partial Public Class Paleta1
         mypalleteWD.PictureBox1.Image = mypalleteWD.ImageList1.Images(0)
         rotacija_PICTUREBOX1(mypalleteWD.ImageList1.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
         If mypalleteWD.CheckBox1.Checked = True Then        '--------------- || GLAVNI OBJEKT 
-            Dim target_png As Image = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            Dim target_png As Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -470,7 +470,7 @@ Partial Public Class Paleta1
             IME_OBJEKTA_3D_2 = "V1_Luk_451"
             ROTACIJA_OBJEKTA_3D = 0
             kut_3D = 0
-            Dim target_png As Image = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+            Dim target_png As Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then

@@ -84,7 +84,7 @@ Partial Public Class Paleta1
 
             ' Image.FromFile throws when the .png is missing and keeps the file open for as long
             ' as the image exists.
-            Dim image2 As Drawing.Image = Drawing.Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            Dim image2 As Drawing.Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -111,7 +111,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = 0
             kut_3D = 0
 
-            Dim image3 As Drawing.Image = Drawing.Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+            Dim image3 As Drawing.Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -131,7 +131,7 @@ Partial Public Class Paleta1
 
     End Sub
 
-    Private Sub CheckBox1_Click(sender As Object, e As EventArgs)
+    Private Sub CheckBox1_Click(sender As Object, e As EventArgs) Handles CheckBox1.Click
 
         ' The two boxes act as a pair, so the check below always holds. CheckBox1 selects the
         ' horizontal view, CheckBox2 the vertical one.
@@ -238,7 +238,7 @@ Partial Public Class Paleta1
 
 
             'PICTUREBOX 2
-            Dim image2 As Drawing.Image = Drawing.Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            Dim image2 As Drawing.Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
 
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
@@ -394,7 +394,7 @@ Partial Public Class Paleta1
 
                 'PICTUREBOX 2
 
-                Dim image2 As Drawing.Image = Drawing.Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+                Dim image2 As Drawing.Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
                 mypalleteWD.ImageList2.Images.Clear()
                 mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
                 If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -490,7 +490,7 @@ Partial Public Class Paleta1
         'PICTUREBOX 2
         If mypalleteWD.CheckBox1.Checked = True Then
 
-            Dim image2 As Drawing.Image = Drawing.Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            Dim image2 As Drawing.Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -518,7 +518,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = 0
             kut_3D = 0
 
-            Dim image3 As Drawing.Image = Drawing.Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+            Dim image3 As Drawing.Image = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then

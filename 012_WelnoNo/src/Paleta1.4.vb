@@ -88,7 +88,7 @@ Partial Public Class Paleta1
         If mypalleteWD.CheckBox1.Checked = True Then
             ' The optional picture is a PNG with the same name in the Slike folder; Image.FromFile
             ' throws if that file is missing, and the rest of the handler is then skipped.
-            Image2 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
+            Image2 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
             '
             ' Add an icon to our list
             '
@@ -128,7 +128,7 @@ Partial Public Class Paleta1
 
             ' If this PNG is missing, Image.FromFile throws before focus goes back to the drawing
             ' window.
-            Image3 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
+            Image3 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
             '
             ' Add an icon to our list
             '
@@ -217,7 +217,7 @@ Partial Public Class Paleta1
 
 
         If mypalleteWD.CheckBox1.Checked = True Then
-            Image2 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
+            Image2 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
             '
             ' Add an icon to our list
             '
@@ -245,7 +245,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = Nothing
             kut_3D = Nothing
 
-            Image3 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
+            Image3 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
             '
             ' Add an icon to our list
             '
@@ -332,7 +332,7 @@ Partial Public Class Paleta1
         rotacija_PICTUREBOX1(mypalleteWD.ImageList1.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
 
         If mypalleteWD.CheckBox1.Checked = True Then
-            Image2 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
+            Image2 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
             '
             ' Add an icon to our list
             '
@@ -360,7 +360,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = Nothing
             kut_3D = Nothing
 
-            Image3 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
+            Image3 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
             '
             ' Add an icon to our list
             '
@@ -443,7 +443,7 @@ Partial Public Class Paleta1
 
 
         If mypalleteWD.CheckBox1.Checked = True Then
-            Image2 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
+            Image2 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D + ".png")
             '
             ' Add an icon to our list
             '
@@ -472,7 +472,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = Nothing
             kut_3D = Nothing
 
-            Image3 = Image.FromFile(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
+            Image3 = UcitajSliku(Putanja_Glavnog_Foldera + "3D_Blokovi\Slike\" + IME_OBJEKTA_3D_2 + ".png")
             '
             ' Add an icon to our list
             '

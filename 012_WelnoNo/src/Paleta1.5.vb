@@ -79,7 +79,7 @@ Partial Public Class Paleta1
             Dim img As Image
             ' Image.FromFile throws if the png is missing, and the file stays locked while the
             ' image is in use.
-            img = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            img = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -104,7 +104,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = 0
             kut_3D = 0
             Dim img2 As Image
-            img2 = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+            img2 = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -177,7 +177,7 @@ Partial Public Class Paleta1
 
         If mypalleteWD.CheckBox1.Checked = True Then
             Dim img As Image
-            img = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            img = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -198,7 +198,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = 0
             kut_3D = 0
             Dim img2 As Image
-            img2 = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+            img2 = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -269,7 +269,7 @@ Partial Public Class Paleta1
 
         If mypalleteWD.CheckBox1.Checked = True Then
             Dim img As Image
-            img = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            img = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -289,7 +289,7 @@ Partial Public Class Paleta1
             ROTACIJA_OBJEKTA_3D = 0
             kut_3D = 0
             Dim img2 As Image
-            img2 = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
+            img2 = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D_2 & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -310,7 +310,7 @@ Partial Public Class Paleta1
     ''' empty. On Error Resume Next makes any error continue with the next statement instead of
     ''' stopping the handler.
     ''' </summary>
-    Private Sub ListView2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ListView2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListView2.SelectedIndexChanged
         On Error Resume Next
         Dim i, a As Integer
         For i = 0 To ListView2.Items.Count - 1
@@ -325,7 +325,7 @@ Partial Public Class Paleta1
     ''' Starts the placement command in the active drawing, using the fitting and angle stored by
     ''' the last fitting button.
     ''' </summary>
-    Private Sub Button46_Click(sender As Object, e As EventArgs)
+    Private Sub Button46_Click(sender As Object, e As EventArgs) Handles Button46.Click
         ' Focus goes to the CAD window first, so the queued text reaches its command line.
         SetFocus(Application.MainWindow.Handle)
         ' There has to be an active drawing to send the command to.
@@ -342,7 +342,7 @@ Partial Public Class Paleta1
     ''' <summary>
     ''' Siphon: only radio buttons 10 and 11 are shown, and the profile list is filled from "SIFON".
     ''' </summary>
-    Private Sub Button48_Click(sender As Object, e As EventArgs)
+    Private Sub Button48_Click(sender As Object, e As EventArgs) Handles Button48.Click
 
         If mypalleteWD.NumericUpDown4.Value = 0 Then
             KUT_H = 0
@@ -401,7 +401,7 @@ Partial Public Class Paleta1
 
         If mypalleteWD.CheckBox1.Checked = True Then
             Dim img As Image
-            img = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            img = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then
@@ -421,7 +421,7 @@ Partial Public Class Paleta1
     ''' Coupling: all radio buttons are hidden and the insert button gets its own label. The profile
     ''' list is filled from "LUK".
     ''' </summary>
-    Private Sub Button49_Click(sender As Object, e As EventArgs)
+    Private Sub Button49_Click(sender As Object, e As EventArgs) Handles Button49.Click
 
         If mypalleteWD.NumericUpDown4.Value = 0 Then
             KUT_H = 0
@@ -472,7 +472,7 @@ Partial Public Class Paleta1
 
         If mypalleteWD.CheckBox1.Checked = True Then
             Dim img As Image
-            img = Image.FromFile(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
+            img = UcitajSliku(Putanja_Glavnog_Foldera & "3D_Blokovi\Slike\" & IME_OBJEKTA_3D & ".png")
             mypalleteWD.ImageList2.Images.Clear()
             mypalleteWD.ImageList2.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList2.Images.Count = 0 Then

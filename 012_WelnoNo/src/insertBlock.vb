@@ -47,6 +47,23 @@ Public Class insertBlock
     End Function
 
     ''' <summary>
+    ''' Takes the cursor point as tocka_ubacaja, where WorldDraw draws; a move under 0.01 changes
+    ''' nothing. (Written as in 013's copy of this jig.)
+    ''' </summary>
+    Protected Overrides Function Sampler(ByVal prompts As JigPrompts) As SamplerStatus
+        Dim o As New JigPromptPointOptions("Oznaci tocku :")
+        o.UserInputControls = (UserInputControls.Accept3dCoordinates Or UserInputControls.NullResponseAccepted)
+        Dim per As PromptPointResult = prompts.AcquirePoint(o)
+        If per.Value.IsEqualTo(BasePt, New Tolerance(0.01, 0.01)) Then
+            Return SamplerStatus.NoChange
+        Else
+            BasePt = per.Value
+            tocka_ubacaja = BasePt
+            Return SamplerStatus.OK
+        End If
+    End Function
+
+    ''' <summary>
     ''' Runs on each preview redraw. The nine circles share one center and divide the outer radius,
     ''' so 1.6 gives 1.6, about 1.33, 1.14, 1.0, 0.89, 0.8, 0.53, 0.4 and 0.32.
     ''' </summary>

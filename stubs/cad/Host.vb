@@ -149,8 +149,9 @@ Namespace Bricscad.ApplicationServices
         End Function
 
         ''' <summary>Moves the next queued string into the typed input: ESC characters dropped, a
-        ''' space or newline ends each word, a LISP expression stays one word.</summary>
-        Private Shared Sub TakePending()
+        ''' space or newline ends each word, a LISP expression stays one word. False when it held
+        ''' only ESC (a cancel): the lines typed ahead then stay for the next command's prompts.</summary>
+        Private Shared Function TakePending() As Boolean
             Dim text = pending.Dequeue().Replace(ChrW(27), "").Replace(vbCr, "")
             Dim words As New List(Of String)
             Dim current As New StringBuilder()
@@ -169,14 +170,14 @@ Namespace Bricscad.ApplicationServices
             For i = words.Count - 1 To 0 Step -1
                 typed.AddFirst(words(i))
             Next
-        End Sub
+            Return words.Count > 0
+        End Function
 
         ''' <summary>Runs one command line, then whatever it queued. False after QUIT.</summary>
         Public Shared Function Execute(ByVal line As String) As Boolean
             Dim result = RunOne(line)
             While result AndAlso pending.Count > 0
-                TakePending()
-                If typed.Count > 0 Then result = RunOne(WaitLine(False))
+                If TakePending() Then result = RunOne(WaitLine(False))
             End While
             Return result
         End Function

@@ -1,12 +1,14 @@
 ' CAD stand-in: the drawing itself (Database) and its symbol tables: blocks, layers, registered
-' applications, text styles, linetypes.
+' applications, text styles, linetypes. Its drawing files are text (see ReadDwgFile).
 #If GSTAR Then
 Imports Gssoft.Gscad.Geometry
 Imports Gssoft.Gscad.Colors
+Imports Gssoft.Gscad.EditorInput
 Namespace Gssoft.Gscad.DatabaseServices
 #Else
 Imports Teigha.Geometry
 Imports Teigha.Colors
+Imports Bricscad.EditorInput
 Namespace Teigha.DatabaseServices
 #End If
 
@@ -238,6 +240,30 @@ Namespace Teigha.DatabaseServices
             Next
             Return id
         End Function
+
+        ''' <summary>Reads a drawing file into model space. The stand-in's drawing files are text,
+        ''' one entity a line: "LINE x1,y1,z1 x2,y2,z2" or "CIRCLE x,y,z radius"; a line starting
+        ''' with ";" is a note. The path may use "\" as on Windows.</summary>
+        Public Sub ReadDwgFile(ByVal fileName As String, ByVal fileSharing As IO.FileShare, ByVal allowCPConversion As Boolean, ByVal password As String)
+            Dim onDisk = fileName.Replace("\"c, IO.Path.DirectorySeparatorChar)
+            If Not IO.File.Exists(onDisk) Then Throw New Runtime.Exception(Runtime.ErrorStatus.FileNotFound, "eFileNotFound: " & fileName)
+            If Not CType(blocks.Obj, SymbolTable).Has(BlockTableRecord.ModelSpace) Then BuildDefaults()
+            Dim ms = CType(CurrentSpaceId.Obj, BlockTableRecord)
+            For Each entry In IO.File.ReadAllLines(onDisk)
+                Dim w = entry.Split({" "c, vbTab(0)}, StringSplitOptions.RemoveEmptyEntries)
+                If w.Length = 0 OrElse w(0).StartsWith(";") Then Continue For
+                Dim p1, p2 As Point3d
+                Dim r As Double
+                If w(0).ToUpperInvariant() = "LINE" AndAlso w.Length = 3 AndAlso Editor.TryParsePoint(w(1), p1) AndAlso Editor.TryParsePoint(w(2), p2) Then
+                    ms.AppendEntity(New Line(p1, p2))
+                ElseIf w(0).ToUpperInvariant() = "CIRCLE" AndAlso w.Length = 3 AndAlso Editor.TryParsePoint(w(1), p1) AndAlso Double.TryParse(w(2), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, r) Then
+                    ms.AppendEntity(New Circle(p1, Vector3d.ZAxis, r))
+                Else
+                    Throw New Runtime.Exception(Runtime.ErrorStatus.InvalidInput, "eInvalidInput: " & fileName & ": " & entry)
+                End If
+            Next
+            Me.Filename = fileName
+        End Sub
 
         Public Sub CloseInput(ByVal closeFile As Boolean)
         End Sub

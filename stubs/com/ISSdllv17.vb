@@ -1,5 +1,5 @@
 ' Stand-in for the COM class ISSdllv17.klasa_racunanje1 (the MELREMEX/ISScad component): its
-' installation probe, the machine code and the settings readers.
+' installation probe, the machine code, the settings readers and the coefficient writers.
 Namespace ISSdllv17
     <ProgId("ISSdllv17.klasa_racunanje1")>
     Public Class klasa_racunanje1
@@ -47,5 +47,29 @@ Namespace ISSdllv17
         Public Function ocitaj_HRN50() As String
             Return MachineCode.Setting("ISSdllv17", "HRN50")
         End Function
+
+        Public Sub upisi_saming_K(ByVal value As String)
+            MachineCode.Store("ISSdllv17", "saming_K", value)
+        End Sub
+
+        Public Sub upisi_saming_Q(ByVal value As String)
+            MachineCode.Store("ISSdllv17", "saming_Q", value)
+        End Sub
+
+        Public Sub upisi_din(ByVal value As String)
+            MachineCode.Store("ISSdllv17", "din", value)
+        End Sub
+
+        Public Sub upisi_HRN100(ByVal value As String)
+            MachineCode.Store("ISSdllv17", "HRN100", value)
+        End Sub
+
+        Public Sub upisi_HRN70(ByVal value As String)
+            MachineCode.Store("ISSdllv17", "HRN70", value)
+        End Sub
+
+        Public Sub upisi_HRN50(ByVal value As String)
+            MachineCode.Store("ISSdllv17", "HRN50", value)
+        End Sub
     End Class
 End Namespace

@@ -16,4 +16,11 @@ Friend Module MachineCode
         If Not IO.File.Exists(file) Then Throw New COMException("Setting " & name & " of " & component & " is not stored.")
         Return IO.File.ReadAllText(file).Trim()
     End Function
+
+    ''' <summary>Stores a setting for a component, where Setting finds it.</summary>
+    Sub Store(ByVal component As String, ByVal name As String, ByVal value As String)
+        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), component)
+        Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(Path.Combine(folder, name & ".txt"), value)
+    End Sub
 End Module

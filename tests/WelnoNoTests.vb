@@ -1,0 +1,133 @@
+Imports Bricscad.ApplicationServices
+Imports Teigha.DatabaseServices
+Imports Teigha.Geometry
+
+' 012_WelnoNo: the storeys of the palette and the insertion of a 3D fitting.
+Public Class WelnoNoTests
+    ' A drawing whose marker circle holds three storeys (names, levels, then the x and y of three
+    ' points), and the palette shown on its storeys (or, with trodimenzionalno, on its 3D objects).
+    Private Shared Function Otvori(ByVal trodimenzionalno As Boolean) As Circle
+        NewDrawing(GetType(WelnoNo.WelnoNoCommands))
+        Dim krug = Add(New Circle(Point3d.Origin, Vector3d.ZAxis, 1))
+        krug.XData = New ResultBuffer({New TypedValue(1001, "ISScad_INFO")}.Concat({"Prizemlje;Kat1;Kat2", "0.00;3.20;6.40", "0;0;0", "0;0;0", "10;10;10", "10;10;10", "5;6;7", "5;6;7"}.Select(Function(s) New TypedValue(1000, s))).ToArray())
+        Command("Paleta1")
+        Nadji(Of CheckBox)("CheckBox3").Checked = trodimenzionalno
+        Return krug
+    End Function
+
+    Private Shared Function Paleta() As Control
+        Return System.Windows.Forms.Application.OpenForms.Cast(Of Form)().SelectMany(Function(f) f.Controls.Find("Paleta1", True)).Single()
+    End Function
+
+    Private Shared Function Nadji(Of T As Control)(ByVal name As String) As T
+        Return CType(Paleta().Controls.Find(name, True).Single(), T)
+    End Function
+
+    ' A palette button, then the command it queued.
+    Private Shared Sub Gumb(ByVal name As String, ByVal ParamArray answers As String())
+        Click(Paleta(), name)
+        CadHost.Type(answers)
+        CadHost.RunPending()
+    End Sub
+
+    Private Shared Function Liste(ByVal krug As Circle) As String
+        Return String.Join(" | ", krug.GetXDataForApplication("ISScad_INFO").Cast(Of TypedValue)().Skip(1).Take(8).Select(Function(v) v.Value))
+    End Function
+
+    Private Shared Function Redovi() As String
+        Return String.Join(" ", Nadji(Of ListView)("ListView1").Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text & "@" & i.SubItems(2).Text))
+    End Function
+
+    <Fact>
+    Public Sub StoreyMovesUpAndDownInTheRowsAndInEveryList()
+        Dim krug As Circle = Nothing
+        Dim gore As String = Nothing, redovi_gore As String = Nothing
+        Ui.Run(Sub()
+                   krug = Otvori(False)
+                   Nadji(Of ListView)("ListView1").Items(2).Selected = True
+                   Gumb("Button3")
+                   gore = Liste(krug)
+                   redovi_gore = Redovi()
+                   Gumb("Button4")
+               End Sub)
+        Assert.Equal("Prizemlje;Kat2;Kat1 | 0.00;6.40;3.20 | 0;0;0 | 0;0;0 | 10;10;10 | 10;10;10 | 5;7;6 | 5;7;6", gore)
+        Assert.Equal("Prizemlje@0.00 Kat2@6.40 Kat1@3.20", redovi_gore)
+        Assert.Equal("Prizemlje;Kat1;Kat2 | 0.00;3.20;6.40 | 0;0;0 | 0;0;0 | 10;10;10 | 10;10;10 | 5;6;7 | 5;6;7", Liste(krug))
+    End Sub
+
+    <Fact>
+    Public Sub StoreyEditNeedsARowAndWritesTheStoreyBack()
+        Dim krug As Circle = Nothing
+        Dim prikazano As String = Nothing, redovi_sada As String = Nothing
+        Ui.Run(Sub()
+                   krug = Otvori(False)
+                   Gumb("Button2")
+                   OnForm(Sub(f)
+                              If Not TypeOf f Is WelnoNo.Form_n1 Then Return
+                              prikazano = String.Join(" ", {"TextBox1", "TextBox2", "TextBox3", "TextBox5", "TextBox8"}.Select(Function(n) f.Controls(n).Text))
+                              f.Controls("TextBox1").Text = "Kat 1"
+                              CType(f.Controls("NumericUpDown1"), NumericUpDown).Value = 3.3D
+                              f.Controls("TextBox5").Text = "12"
+                              Click(f, "Button1")
+                          End Sub)
+                   Nadji(Of ListView)("ListView1").Items(1).Selected = True
+                   Gumb("Button2")
+                   redovi_sada = Redovi()
+               End Sub)
+        Assert.Equal({"Označite etazu u izborniku prije pritiska na alat!"}, Ui.Messages)
+        Assert.Equal("Kat1 0 0 10 6", prikazano)
+        Assert.Equal("Prizemlje;Kat 1;Kat2 | 0.00;3.3;6.40 | 0;0;0 | 0;0;0 | 10;12;10 | 10;10;10 | 5;6;7 | 5;6;7", Liste(krug))
+        Assert.Equal("Prizemlje@0.00 Kat 1@3.3 Kat2@6.40", redovi_sada)
+    End Sub
+
+    <Fact>
+    Public Sub InsertPlacesTheFittingBlockAtTheChosenEndWithItsXdata()
+        Ui.Run(Sub()
+                   Otvori(True)
+                   Click(Paleta(), "Button34")
+                   Nadji(Of ListView)("ListView2").Items(3).Selected = True
+                   Nadji(Of RadioButton)("RadioButton11").Checked = True
+                   Gumb("Button46", "100,50")
+               End Sub)
+        Dim luk = Entities().OfType(Of BlockReference)().Single()
+        Assert.Equal("Luk_451_0 (112.73,50,0) 2", luk.Name & " " & luk.Position.ToString() & " " & CType(luk.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Count())
+        Assert.Equal("MELREMEXObjekt3D|0|0|0|0|0|0|DN 110|Netlacna|PVC|Vargon|L45|MELREMEXOe45_|0|MelremexObjekt|MelremexObjekt",
+                     String.Join("|", luk.GetXDataForApplication("MELREMEXObjekt3D").Cast(Of TypedValue)().Select(Function(v) v.Value)))
+    End Sub
+
+    <Fact>
+    Public Sub CoefficientDialogKeepsItsValuesForTheCalculation()
+        Dim datoteka = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ISSdllv17", "din.txt")
+        Dim prije = If(File.Exists(datoteka), File.ReadAllText(datoteka), Nothing)
+        Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ComStandIns.dll"))
+        Dim vrijednosti = Enumerable.Range(1, 15).Select(Function(i) (i / 2).ToString(Globalization.CultureInfo.InvariantCulture)).ToArray()
+        Dim ponovo As String() = Nothing
+        Dim otvaranja = 0
+        Try
+            Ui.Run(Sub()
+                       Otvori(False)
+                       ' The first showing takes the values and saves them, the second only shows them.
+                       OnForm(Sub(f)
+                                  If Not TypeOf f Is WelnoNo.Form_din Then Return
+                                  otvaranja += 1
+                                  Dim grid = CType(f.Controls("DataGridView1"), DataGridView)
+                                  If otvaranja = 1 Then
+                                      For i = 0 To 14
+                                          grid.Rows(i).Cells(1).Value = vrijednosti(i)
+                                      Next
+                                      Click(f, "Button1")
+                                  Else
+                                      ponovo = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                                      Click(f, "Button2")
+                                  End If
+                              End Sub)
+                       Click(Paleta(), "Button30")
+                       Click(Paleta(), "Button30")
+                   End Sub)
+            Assert.Equal(String.Join(";", vrijednosti), CallByName(CreateObject("ISSdllv17.klasa_racunanje1"), "ocitaj_din", CallType.Method))
+            Assert.Equal(vrijednosti, ponovo)
+        Finally
+            If prije Is Nothing Then File.Delete(datoteka) Else File.WriteAllText(datoteka, prije)
+        End Try
+    End Sub
+End Class

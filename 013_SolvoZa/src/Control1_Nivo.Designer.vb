@@ -114,7 +114,7 @@ Partial Public Class Control1_Nivo
         Me.Button13.Name = "Button13"
         Me.Button13.Location = New System.Drawing.Point(5, 292)
         Me.Button13.Size = New System.Drawing.Size(120, 25)
-        Me.Button13.Text = "3D model s lukovima"
+        Me.Button13.Text = "3D s lukovima"
         Me.Button27.Name = "Button27"
         Me.Button27.Location = New System.Drawing.Point(130, 292)
         Me.Button27.Size = New System.Drawing.Size(120, 25)

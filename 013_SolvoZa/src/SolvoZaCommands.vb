@@ -20,6 +20,7 @@ Public Class SolvoZaCommands
         If paleta Is Nothing Then
             paleta = New PaletteSet("SolvoZa")
             paleta.Add("SolvoZa", mypalleteWD)
+            paleta.Size = New System.Drawing.Size(300, 650)
         End If
         paleta.Visible = True
         mypalleteWD.ucitaj_etaze()

@@ -455,6 +455,8 @@ Partial Public Class Paleta1
         mypalleteWD.Button50.UseVisualStyleBackColor = True
         '<<< BITNE VARIJABLE *********************************
         IME_OBJEKTA_3D = "Spojnica"
+        ' The vertical view names the coupling as CheckBox2_Click does, not as the last fitting.
+        If mypalleteWD.CheckBox2.Checked = True Then IME_OBJEKTA_3D_2 = "Spojnica"
         ROTACIJA_OBJEKTA_3D = 0
         kut_3D = 0
         Dim putanja As String

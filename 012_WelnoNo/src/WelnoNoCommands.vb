@@ -80,6 +80,9 @@ Public Class WelnoNoCommands
         For Each item As ListViewItem In mypalleteWD.ListView2.Items
             If item.SubItems(0).BackColor = System.Drawing.Color.Orange Then PROFIL_PUBLIC = item.SubItems(0).Text.Replace("DN ", "")
         Next
+        ' crtaj_blok tags the block by either name, so in the plan view the V1_ name of an earlier
+        ' vertical choice must not stay.
+        If Not mypalleteWD.CheckBox2.Checked Then IME_OBJEKTA_3D_2 = ""
         Dim ime_bloka As String = If(mypalleteWD.CheckBox2.Checked, IME_OBJEKTA_3D_2, IME_OBJEKTA_3D)
         crtaj_blok(ime_bloka & ".dwg", Mat_kan)
     End Sub

@@ -6,7 +6,6 @@ Imports Bricscad
 Imports Bricscad.ApplicationServices
 Imports Bricscad.EditorInput
 Imports System.Object
-Imports Microsoft.VisualBasic
 Imports System.IO
 Imports System.Data
 Public Class Form_h2
@@ -135,8 +134,8 @@ Public Class Form_h2
                             If selectionResult.Status = PromptStatus.OK Then
                                 oSelectionSet = selectionResult.Value
                                 acCol_ObjID = New ObjectIdCollection(oSelectionSet.GetObjectIds())
-                                For Each obj In acCol_ObjID
-                                    oEntity = acTrans.GetObject(obj, OpenMode.ForWrite)
+                                For Each obj_kanala As Object In acCol_ObjID
+                                    oEntity = acTrans.GetObject(obj_kanala, OpenMode.ForWrite)
                                     Counter_ar = 0
                                     aRb = oEntity.GetXDataForApplication("ESScad_KANAL" & ime_kanala)
                                     If aRb Is Nothing Then
@@ -246,8 +245,8 @@ Public Class Form_h2
                             If selectionResult.Status = PromptStatus.OK Then
                                 oSelectionSet = selectionResult.Value
                                 acCol_ObjID = New ObjectIdCollection(oSelectionSet.GetObjectIds())
-                                For Each obj In acCol_ObjID
-                                    oEntity = acTrans.GetObject(obj, OpenMode.ForWrite)
+                                For Each obj_kanala As Object In acCol_ObjID
+                                    oEntity = acTrans.GetObject(obj_kanala, OpenMode.ForWrite)
                                     Counter_ar = 0
                                     aRb = oEntity.GetXDataForApplication("ESScad_KANAL" & ss_A(k))
                                     If aRb Is Nothing Then
@@ -938,7 +937,7 @@ sljedeci_dio_A:
 
         ' Runs only while a channel number is shown in TextBox1.
         If TextBox1.Text <> "" Then
-            torviria_1.Class1.ESSULT24(TextBox1.Text)
+            torviria_1.TELVILIOCommands.ESSULT24(TextBox1.Text)
         End If
 
     End Sub

@@ -10,14 +10,14 @@ Imports Bricscad.ApplicationServices
 Imports Bricscad.EditorInput
 Imports Bricscad.Runtime
 Partial Module Module1_h
-    Public LISTA_TIP_CVORA As List(Of String)
+    Public LISTA_TIP_CVORA As New List(Of String)
 
-    Public LISTA_DIMENZIJA, LISTA_MATERIJAL, LISTA_DIMENZIJA_POKLOPCA, LISTA_MATERIJAL_POKLOPCA As List(Of String),
-            LISTA_NOSIVOST, LISTA_SIFRA As List(Of String)
+    Public LISTA_DIMENZIJA, LISTA_MATERIJAL, LISTA_DIMENZIJA_POKLOPCA, LISTA_MATERIJAL_POKLOPCA As New List(Of String),
+            LISTA_NOSIVOST, LISTA_SIFRA As New List(Of String)
 
-    Public LISTA_KT, LISTA_KI, LISTA_KD As List(Of String)
-    Public LISTA_KU1, LISTA_KU2, LISTA_KU3, LISTA_KU4, LISTA_KU5, LISTA_KU6 As List(Of String)
-    Public LISTA_KK1, LISTA_KK2, LISTA_KK3, LISTA_KK4, LISTA_KK5, LISTA_KK6 As List(Of String)
+    Public LISTA_KT, LISTA_KI, LISTA_KD As New List(Of String)
+    Public LISTA_KU1, LISTA_KU2, LISTA_KU3, LISTA_KU4, LISTA_KU5, LISTA_KU6 As New List(Of String)
+    Public LISTA_KK1, LISTA_KK2, LISTA_KK3, LISTA_KK4, LISTA_KK5, LISTA_KK6 As New List(Of String)
 
 
     ''' <summary>
@@ -25,8 +25,8 @@ Partial Module Module1_h
     ''' the same channel. LISTA_IMENA_OKNA_IMENA and LISTA_IMENA_OKNA are likewise index-aligned,
     ''' pairing each channel name with one of its shaft names.
     ''' </summary>
-    Public LISTA_BROJEVA, LISTA_IMENA, LISTA_TIPA, LISTA_IMENA_OKNA, LISTA_IMENA_OKNA_IMENA As List(Of String)
-    Public LISTA_TOCAKA_OKNA As List(Of Point3d)
+    Public LISTA_BROJEVA, LISTA_IMENA, LISTA_TIPA, LISTA_IMENA_OKNA, LISTA_IMENA_OKNA_IMENA As New List(Of String)
+    Public LISTA_TOCAKA_OKNA As New List(Of Point3d)
 
     ''' <summary>
     ''' Rebuilds the shared channel lists from the open drawing. It finds every circle carrying
@@ -326,7 +326,7 @@ Partial Module Module1_h
                             Dim sve_oznake12 As String
                             ' The returned labels are split on ';'. Only labels beginning with "R"
                             ' are resolved to shaft names.
-                            sve_oznake12 = oibovi_postojeceg_kanala(naziv_kanal12)
+                            sve_oznake12 = v20_oibovi_kanala(naziv_kanal12)
                             Dim a12() As String = sve_oznake12.Split(";"c)
 
                             Dim pom_i12 As Integer
@@ -525,7 +525,7 @@ Partial Module Module1_h
 
 
                             Dim sve_oznake As String
-                            sve_oznake = oibovi_postojeceg_kanala(a1(pom_i))
+                            sve_oznake = v20_oibovi_kanala(a1(pom_i))
                             Dim a10() As String = sve_oznake.Split(";"c)
 
                             Dim pom_i1 As Integer

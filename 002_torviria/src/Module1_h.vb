@@ -351,7 +351,7 @@ Partial Module Module1_h
                             acEnt2.XData = rb11
 
                             'sada pozivamo funkcije koje ce unijeti nove vrijednosti dubine iskopa u attribute blokova tacaka
-                            Dim GEO As String = Right((LEJER_C), (LEJER_C.Length - 10))
+                            Dim GEO As String = Right((LEJER_C), (LEJER_C.Length - Len("TELVILIO_KANAL_")))
                             Dim UZ As String
                             UZ = oib_cijevi_poslije(NAME_P, GEO)
                             ' This runs after the line was moved, so the shifted end Y goes to the

@@ -14,9 +14,9 @@ Partial Module Module1_h
     ''' three together or to none. They must be created before ispuni_LISTE_kanalima runs, because
     ''' it calls Clear on them.
     ''' </summary>
-    Public LISTA_BROJEVA As List(Of String)
-    Public LISTA_IMENA As List(Of String)
-    Public LISTA_TIPA As List(Of String)
+    Public LISTA_BROJEVA As New List(Of String)
+    Public LISTA_IMENA As New List(Of String)
+    Public LISTA_TIPA As New List(Of String)
 
 
     ''' <summary>

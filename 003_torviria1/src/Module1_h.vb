@@ -257,9 +257,8 @@ Partial Module Module1_h
                             Dim xDataDV As New ResultBuffer(aTypesDV)
                             acLine.XData = xDataDV
 
-                            ' This drops the first 10 characters of the layer name. A layer name
-                            ' shorter than 10 characters makes Right throw.
-                            Dim oibc_tocka_ulaz As String = Right(LEJER_C, LEJER_C.Length - 10)
+                            ' The channel number: the layer name after "TELVILIO_KANAL_".
+                            Dim oibc_tocka_ulaz As String = Right(LEJER_C, LEJER_C.Length - Len("TELVILIO_KANAL_"))
 
                             ' The neighbour updates read the Y values after the move, so they must
                             ' stay below the point changes. The end point goes to the _L update

@@ -109,7 +109,7 @@ Public Class TELVILIOCommands
 
                     If InStr(1, vrijednost_broj, ";") = 0 Then 'JEDNA BROJCANA VRIJEDNOST
 
-                        If vrijednost_broj <> "" Then broj = CType(vrijednost_broj, Integer) Else broj = 0
+                        If vrijednost_broj <> "" AndAlso CType(vrijednost_broj, Integer) > broj Then broj = CType(vrijednost_broj, Integer)
                     Else
 
                         For Each aa As String In (vrijednost_broj.Split(New Char() {";"c}))
@@ -1181,7 +1181,7 @@ Public Class TELVILIOCommands
             Dim broj_s, naziv_kanala_1, tip_kanala, broj_slike As String
             doc = Application.DocumentManager.MdiActiveDocument
             db = doc.Database
-            broj_s = Mid(root_str, 11, root_str.ToString.Length - 10)
+            broj_s = Mid(root_str, Len("TELVILIO_KANAL_") + 1)
             naziv_kanala_1 = "Kanal_" & broj_s
             tip_kanala = "Mjesoviti"
             broj_slike = "0"

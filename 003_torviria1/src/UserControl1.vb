@@ -157,7 +157,6 @@ Public Class UserControl1
             ' nothing is found, the failing statements are skipped under On Error Resume Next.
             Dim thisNodeArray() As TreeNode = mypalleteWD.TreeView1.Nodes.Find(mypalleteWD.TreeView1.SelectedNode.Text, True)
 
-            MsgBox(thisNodeArray(0).ImageIndex)
             If thisNodeArray(0).ImageIndex = 0 Then
                 ContextMenuStrip1.Items.Item(0).Visible = True
                 ContextMenuStrip1.Items.Item(1).Visible = True

@@ -39,16 +39,16 @@ Public Class StatikaTests
     <Fact>
     Public Sub J1DrawsTheSheetOfOnePipe()
         Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
-        ' Ht 1 m; wall 5 mm; E 16 for mQ, mP, mV and 40 for mVO. The long-term safety factors fall
-        ' below the required 2.
+        ' Ht 1 m; wall 5.9 mm from the PVC table; E 16 for mQ, mP, mV and 40 for mVO. The long-term
+        ' safety factors fall below the required 2.
         Dim texts = Crtaj("Button2", {"10,20"}, "NumericUpDown3", 1)
         PoRedu({"Stranica 1 / 1", "Materijal cijevi : PVC", "Promjer cijevi : DN 200",
-                "qv = " & 11.24, "Pvc = " & 36.96, "qv = " & 10.53, "Pvc = " & 36.96,
-                "∆Dv = " & 1.66, "δv = " & 0.85, "< 5%", "U redu", "∆Dv = " & 2.09, "δv = " & 1.07, "< 5%", "U redu",
-                "σ = " & 23.18, "σ = " & 21.75, "σ = " & 24.94, "σ = " & 50, "U redu",
-                "σ = " & 23.08, "σ = " & 21.71, "σ = " & 24.82, "σ = " & 25, "U redu",
-                "η = " & 2.16, "η = " & 2.3, "η = " & 2, "η = " & 2, "U redu",
-                "η = " & 1.08, "η = " & 1.15, "η = " & 1.01, "η = " & 2, "Nije u redu"}, texts)
+                "qv = " & 11.8, "Pvc = " & 36.96, "qv = " & 11.19, "Pvc = " & 36.96,
+                "∆Dv = " & 1.4, "δv = " & 0.72, "< 5%", "U redu", "∆Dv = " & 1.68, "δv = " & 0.87, "< 5%", "U redu",
+                "σ = " & 16.63, "σ = " & 15.37, "σ = " & 17.9, "σ = " & 50, "U redu",
+                "σ = " & 16.52, "σ = " & 15.3, "σ = " & 17.78, "σ = " & 25, "U redu",
+                "η = " & 3.01, "η = " & 3.25, "η = " & 2.79, "η = " & 2, "U redu",
+                "η = " & 1.51, "η = " & 1.63, "η = " & 1.41, "η = " & 2, "Nije u redu"}, texts)
         Assert.Equal(New Point3d(10, 20, 0), Entities().OfType(Of Line)().First().StartPoint)
     End Sub
 
@@ -61,8 +61,8 @@ Public Class StatikaTests
 
     ' Each compaction reads its own column of the modulus table: 90 % gives E 6, 100 % gives 40.
     <Theory>
-    <InlineData("90 %", 1.68)>
-    <InlineData("100 %", 0.52)>
+    <InlineData("90 %", 1.46)>
+    <InlineData("100 %", 0.41)>
     Public Sub CompactionPicksItsModulus(ByVal zbijenost As String, ByVal deformacija As Double)
         Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
         Dim texts = Crtaj("Button2", {"0,0"}, "NumericUpDown3", 1, "ComboBox5", zbijenost, "ComboBox7", zbijenost)

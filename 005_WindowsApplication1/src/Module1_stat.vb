@@ -61,22 +61,27 @@ Module Module1_stat
     End Function
 
     ''' <summary>
-    ''' Wall thickness [mm] of the pipe: debljina_stjenke, the wall that the caller knows; 0 for a
-    ''' profiled pipe, whose ring stiffness then comes from its SN class: a "KOR" material, and
-    ''' HDPE, the dialog's name for the profiled PE-HD ("PE-HD KOR" in torviria_1; PEHD is the
-    ''' solid one). torviria_1's wall table per size takes over once that part is in the build.
+    ''' Wall thickness [mm] of a solid-wall pipe from the size tables of torviria_1 (outside-diameter
+    ''' sizes for PE, PEHD and PP, inside-diameter sizes for PVC, BC and GRP); debljina_stjenke
+    ''' (the wall that the caller knows) when the table has no such size. 0 for a profiled pipe, whose
+    ''' ring stiffness then comes from its SN class: a "KOR" material, and HDPE, the dialog's name for
+    ''' the profiled PE-HD ("PE-HD KOR" in the tables; PEHD is the solid one). The tables hold one
+    ''' wall per size, so the SN class does not change a solid wall.
     ''' </summary>
     Function snTOdeblinaStjenke(ByVal sn As Double, ByVal materijal As String, ByVal dimenzija As String, ByVal debljina_stjenke As Double) As Double
         If materijal = "HDPE" Or InStr(materijal, "KOR") > 0 Then Return 0
-        Return debljina_stjenke
+        Dim stjenka As Double = CDbl(torviria_1.Module1_h.vrati_debljinu_stjenke_cijevi(CDbl(dimenzija), materijal, If(materijal = "PVC" Or materijal = "BC" Or materijal = "GRP", "ID", "OD")))
+        If stjenka = 0 Then stjenka = debljina_stjenke
+        Return stjenka
     End Function
 
     ''' <summary>
-    ''' Outside diameter [mm] of a concrete (BC) pipe, whose size is its inside diameter. Until
-    ''' torviria_1's wall table is in the build, the size as it is.
+    ''' Outside diameter [mm] of a concrete (BC) pipe, whose size is its inside diameter: the size
+    ''' plus two walls of the torviria_1 table. Example: "300" gives "430"; a size that the table lacks
+    ''' stays as it is.
     ''' </summary>
     Function korekcija_dn(ByVal dimenzija As String, ByVal materijal As String) As String
-        Return dimenzija
+        Return (CDbl(dimenzija) + 2 * CDbl(torviria_1.Module1_h.vrati_debljinu_stjenke_cijevi(CDbl(dimenzija), materijal, "ID"))).ToString
     End Function
 
     ''' <summary>

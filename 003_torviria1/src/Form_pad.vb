@@ -41,9 +41,11 @@ Public Class Form_pad
             kreiraj_lejer(lejer)
             provjera_SP_lejera(lejer)
 
-            ' The arrow lies 0.3 to the left of the pipe's middle, 2 long, its head 0.4.
+            ' The text reads along the pipe from below or from the right; the arrow (2 long, its head
+            ' 0.4) lies 0.3 above the pipe's middle in that reading, the text above the arrow.
+            Dim citanje As Double = If(Math.Cos(kut) < -0.000001, kut + kut180, kut)
             Dim sredina As Point3d = New Point3d((cijev.StartPoint.X + cijev.EndPoint.X) / 2, (cijev.StartPoint.Y + cijev.EndPoint.Y) / 2, 0)
-            sredina = PolarPoint(sredina, kut + kut90, 0.3)
+            sredina = PolarPoint(sredina, citanje + kut90, 0.3)
             Dim vrh As Point3d = PolarPoint(sredina, kut, 1)
             Dim strelica As New Polyline()
             For Each t As Point3d In {PolarPoint(sredina, kut, -1), vrh, PolarPoint(vrh, kut + kut180 - 0.4, 0.4), vrh, PolarPoint(vrh, kut + kut180 + 0.4, 0.4)}
@@ -54,9 +56,8 @@ Public Class Form_pad
             tekst.SetDatabaseDefaults(doc.Database)
             tekst.HorizontalMode = TextHorizontalMode.TextCenter
             tekst.VerticalMode = TextVerticalMode.TextBottom
-            tekst.AlignmentPoint = PolarPoint(sredina, kut + kut90, 0.15)
-            ' Turned over when the arrow points left, so that the text reads from below or the right.
-            tekst.Rotation = If(Math.Cos(kut) < -0.000001, kut + kut180, kut)
+            tekst.AlignmentPoint = PolarPoint(sredina, citanje + kut90, 0.15)
+            tekst.Rotation = citanje
             tekst.Height = 0.25
             tekst.WidthFactor = 0.8
             If RadioButton5.Checked Then

@@ -2,7 +2,8 @@ Imports Gssoft.Gscad.DatabaseServices
 Imports Gssoft.Gscad.Geometry
 Imports SolvoZa
 
-' 013_SolvoZa: the floors (palette, edit, up, down, delete) and the counter.
+' 013_SolvoZa: the floors (palette, edit, up, down, delete), the counter, and the pipes: drawing,
+' labels, sizes, fixtures, flow, 3D, copy and move.
 Public Class SolvoZaTests
     ' A drawing whose floor circle holds three floors: names, heights and the boundary and base
     ' points, each a ";"-list.
@@ -150,6 +151,151 @@ Public Class SolvoZaTests
                    For Each mode In {"RadioButton1", "RadioButton2"}
                        Assert.Equal(Count(mode, b & " " & a), Count(mode, a & " " & b))
                    Next
+               End Sub)
+    End Sub
+
+    ' The values of an entity's xdata for the application, without its name.
+    Private Shared Function XD(ByVal e As Entity, ByVal app As String) As String()
+        Dim rb = e.GetXDataForApplication(app)
+        Return If(rb Is Nothing, Nothing, rb.AsArray().Skip(1).Select(Function(v) v.Value.ToString()).ToArray())
+    End Function
+
+    Private Shared Function Of_(Of T As Entity)() As List(Of T)
+        Return GstarCad.Entities().OfType(Of T)().ToList()
+    End Function
+
+    Private Shared Function Ends(ByVal l As Line) As String
+        Return String.Format("{0:0.##},{1:0.##} {2:0.##},{3:0.##}", l.StartPoint.X, l.StartPoint.Y, l.EndPoint.X, l.EndPoint.Y)
+    End Function
+
+    ' Two two-run pipes: A turns a corner, B ends on A's first HL line.
+    Private Shared Function TwoRunPipes() As List(Of Line)
+        GstarCad.NewDrawing(GetType(SolvoZaCommands))
+        GstarCad.Command("jig_din_crtanje_cijevovoda_2", "0,0", "200,0", "200,300", "")
+        GstarCad.Command("jig_din_crtanje_cijevovoda_2", "100,150", "100,0", "")
+        Return Of_(Of Line)()
+    End Function
+
+    <Fact>
+    Public Sub TwoRunPipeIsDrawnWithItsXdataCornersAndEnd()
+        Ui.Run(Sub()
+                   Dim l = TwoRunPipes()
+                   Assert.Equal({"0,0 200,0", "0,-9 191,-9", "200,0 200,300", "191,-9 191,300", "100,150 100,0", "91,150 91,-9"}, l.Select(AddressOf Ends))
+                   Dim id = "HL" & l(0).Handle.ToString()
+                   Assert.Equal({id, "0", "0", "20", "DVIJE_LINIJE"}, XD(l(0), "SolvoZa").Take(5))
+                   Assert.Equal({"SolvoZa_SAN_HL_VOD", "SolvoZa_SAN_TL_VOD"}, {l(0).Layer, l(1).Layer})
+                   Assert.Equal("TL" & id.Substring(2), XD(l(1), "SolvoZa")(0))
+                   Assert.NotNull(XD(l(1), "SolvoZa_CIJEV"))
+                   Assert.NotNull(XD(l(1), "TL" & id.Substring(2)))
+                   Assert.False(Ctl(Of Button)(mypalleteWD, "Button27").Enabled)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LabelsAndSizeOfATwoRunPipe()
+        Ui.Run(Sub()
+                   Dim l = TwoRunPipes()
+                   GstarCad.Command("tekstcijevi", l(0).Handle.ToString() & " " & l(1).Handle.ToString())
+                   Assert.Equal({"L=1.96m 97.75,1 TextCenter", "d20 79.75,-22 TextRight", "d20 115.75,-22 TextLeft"}, Of_(Of DBText)().Select(Function(t) String.Format("{0} {1:0.##},{2:0.##} {3}", t.TextString, t.AlignmentPoint.X, t.AlignmentPoint.Y, t.HorizontalMode)))
+
+                   GstarCad.Command("specijevi", l(1).Handle.ToString())
+                   Dim f = Application.OpenForms.OfType(Of Form_cijev)().Last()
+                   Assert.True(Ctl(Of RadioButton)(f, "RadioButton2").Checked And Ctl(Of RadioButton)(f, "RadioButton18").Checked)
+                   Assert.False(Ctl(Of GroupBox)(f, "GroupBox2").Enabled)
+                   Ctl(Of RadioButton)(f, "RadioButton4").Checked = True
+                   Ctl(Of RadioButton)(f, "RadioButton24").Checked = True
+                   Ctl(Of NumericUpDown)(f, "NumericUpDown4").Value = 28
+                   Click(f, "Button1")
+                   Assert.Equal({"32", "28", "20"}, {XD(l(0), "SolvoZa")(3), XD(l(1), "SolvoZa")(3), XD(l(2), "SolvoZa")(3)})
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FixturesAndFittingsAreInsertedAndEdited()
+        Ui.Run(Sub()
+                   GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   GstarCad.Command("Insert_Block2", "WC", "50,60")
+                   GstarCad.Command("insertBlock", "VENTIL", "70,60")
+                   Dim b = Of_(Of BlockReference)()
+                   Assert.Equal({"(50,60,0) SolvoZa_SAN_HL_VOD", "(70,60,0) SolvoZa_SAN_HL_VOD"}, b.Select(Function(r) r.Position.ToString() & " " & r.Layer))
+                   Assert.Equal({"WC", "1", "0", "0", "0", "0", "0", "0", "0"}, XD(b(0), "SolvoZa").Skip(1).Take(9))
+                   Assert.Equal({"VENTIL", "1", "20", "JEDNA_LINIJA"}, XD(b(1), "SolvoZa").Skip(1).Take(4))
+                   Assert.NotNull(XD(b(1), "SolvoZa_VENTIL"))
+
+                   GstarCad.Command("sanitarije", b(0).Handle.ToString())
+                   Dim frm_sanitarije = Application.OpenForms.OfType(Of Form_VRSTA_SAN)().Single()
+                   Assert.Equal(0.25D, Ctl(Of NumericUpDown)(frm_sanitarije, "NumericUpDown14").Value)
+                   Ctl(Of NumericUpDown)(frm_sanitarije, "NumericUpDown1").Value = 3
+                   Ctl(Of NumericUpDown)(frm_sanitarije, "NumericUpDown14").Value = 0.3D
+                   Click(frm_sanitarije, "Button1")
+                   Assert.Equal({"S" & b(0).Handle.ToString(), "WC", "3", "0", "0", "0", "0", "0", "0", "0.3"}, XD(b(0), "SolvoZa").Take(10))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FlowLabelShowsTheDiameterForTheFixtures()
+        Ui.Run(Sub()
+                   GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   For Each f In {"HOLENDER", "UMIVAONIK", "TUS"}
+                       GstarCad.Command("Insert_Block2", f, "10,10")
+                   Next
+                   Ctl(Of CheckBox)(mypalleteWD, "CheckBox8").Checked = True
+                   Try
+                       GstarCad.Command("proracun_", "ALL", "500,400")
+                   Finally
+                       Ctl(Of CheckBox)(mypalleteWD, "CheckBox8").Checked = False
+                   End Try
+                   Dim label = Of_(Of BlockReference)().Last()
+                   Assert.Equal("(500,400,0) SolvoZa_PRORACUN", label.Position.ToString() & " " & label.Layer)
+                   Assert.Equal({"0.5", "d32", "HOLENDER;UMIVAONIK;TUS", "2.5;0.5;1", "4", "1"}, XD(label, "WDproracun").Take(6))
+                   Assert.EndsWith("Hv", label.Name)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ThreeDMakesASolidPerPipeAndAFittingAtTheJoint()
+        Ui.Run(Sub()
+                   GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   GstarCad.Command("jig_din_crtanje_cijevovoda", "0,100", "100,100", "100,200", "")
+                   GstarCad.Command("otkrij_poziciju_luka", "ALL")
+                   Dim s = Of_(Of Solid3d)()
+                   Assert.Equal(3, s.Count)
+                   Assert.Equal({"20", "20", "20"}, s.Select(Function(x) XD(x, "WDObjekt3D")(3)))
+                   Assert.Equal({"LUK", "1"}, XD(s(2), "WDObjekt3D").Take(2))
+                   Assert.Equal("(99,101,0)", s(2).MassProperties.Centroid.ToString())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CopyToAFloorAndMove()
+        Ui.Run(Sub()
+                   Dim c = Floors()
+                   Dim p = Pipe(New Point3d(10, 10, 0), New Point3d(40, 10, 0), "25")
+                   GstarCad.Command("kopirajnaslojeve")
+                   Dim f = Application.OpenForms.OfType(Of Form_kopiraj_na_sloj)().Last()
+                   Ctl(Of DataGridView)(f, "DataGridView1").Rows(2).Cells(0).Value = True
+                   Gssoft.Gscad.ApplicationServices.CadHost.Type(p)
+                   Click(f, "Button1")
+                   Dim l = Of_(Of Line)()
+                   Assert.Equal({"10,10 40,10", "12,12 42,12"}, l.Select(AddressOf Ends))
+                   Assert.Equal("25", XD(l(1), "SolvoZa")(3))
+
+                   GstarCad.Command("pomakniobjekte", l(1).Handle.ToString(), "0,0", "5,-2")
+                   Assert.Equal("17,10 47,10", Ends(l(1)))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewFloorDrawsItsBoundary()
+        Ui.Run(Sub()
+                   GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   GstarCad.Command("jig_granica_obuhvata", "10,20", "310,220")
+                   Dim g = Of_(Of Polyline)().Single()
+                   Assert.Equal("SolvoZa_SIMBOLI", g.Layer)
+                   Assert.Equal({"10,20", "10,220", "310,220", "310,20"}, Enumerable.Range(0, 4).Select(Function(i) String.Format("{0},{1}", g.GetPoint2dAt(i).X, g.GetPoint2dAt(i).Y)))
+                   Assert.Equal({"10", "20", "310", "220", "10", "20"}, {Box(frm_nivo, "TextBox2").Text, Box(frm_nivo, "TextBox3").Text, Box(frm_nivo, "TextBox5").Text, Box(frm_nivo, "TextBox6").Text, Box(frm_nivo, "TextBox8").Text, Box(frm_nivo, "TextBox9").Text})
+                   Click(frm_nivo, "Button1")
+                   Assert.Equal("10;20;310;220;10;20", String.Join(";", XD(Of_(Of Circle)().Single(), "SolvoZa_INFO").Skip(2).Take(6)))
                End Sub)
     End Sub
 End Class

@@ -37,6 +37,12 @@ Partial Public Class Control1_Nivo
         Me.Button12 = New System.Windows.Forms.Button()
         Me.Button13 = New System.Windows.Forms.Button()
         Me.Button27 = New System.Windows.Forms.Button()
+        Me.Button14 = New System.Windows.Forms.Button()
+        Me.Button15 = New System.Windows.Forms.Button()
+        Me.Button16 = New System.Windows.Forms.Button()
+        Me.Button17 = New System.Windows.Forms.Button()
+        Me.Button18 = New System.Windows.Forms.Button()
+        Me.Button19 = New System.Windows.Forms.Button()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.RadioButton1 = New System.Windows.Forms.RadioButton()
         Me.RadioButton2 = New System.Windows.Forms.RadioButton()
@@ -203,6 +209,30 @@ Partial Public Class Control1_Nivo
         Me.CheckBox11.Location = New System.Drawing.Point(5, 529)
         Me.CheckBox11.Size = New System.Drawing.Size(250, 22)
         Me.CheckBox11.Text = "Cv jedan profil manji"
+        Me.Button14.Name = "Button14"
+        Me.Button14.Location = New System.Drawing.Point(5, 556)
+        Me.Button14.Size = New System.Drawing.Size(120, 25)
+        Me.Button14.Text = "Cijev"
+        Me.Button15.Name = "Button15"
+        Me.Button15.Location = New System.Drawing.Point(130, 556)
+        Me.Button15.Size = New System.Drawing.Size(120, 25)
+        Me.Button15.Text = "Dvije cijevi"
+        Me.Button16.Name = "Button16"
+        Me.Button16.Location = New System.Drawing.Point(5, 583)
+        Me.Button16.Size = New System.Drawing.Size(120, 25)
+        Me.Button16.Text = "Tri cijevi"
+        Me.Button17.Name = "Button17"
+        Me.Button17.Location = New System.Drawing.Point(130, 583)
+        Me.Button17.Size = New System.Drawing.Size(120, 25)
+        Me.Button17.Text = "Ubaci san. element"
+        Me.Button18.Name = "Button18"
+        Me.Button18.Location = New System.Drawing.Point(5, 610)
+        Me.Button18.Size = New System.Drawing.Size(120, 25)
+        Me.Button18.Text = "Ubaci armaturu"
+        Me.Button19.Name = "Button19"
+        Me.Button19.Location = New System.Drawing.Point(130, 610)
+        Me.Button19.Size = New System.Drawing.Size(120, 25)
+        Me.Button19.Text = "Nova etaža"
         Me.Controls.Add(Me.ListView1)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)
@@ -231,8 +261,14 @@ Partial Public Class Control1_Nivo
         Me.Controls.Add(Me.CheckBox10)
         Me.Controls.Add(Me.NumericUpDown4)
         Me.Controls.Add(Me.CheckBox11)
+        Me.Controls.Add(Me.Button14)
+        Me.Controls.Add(Me.Button15)
+        Me.Controls.Add(Me.Button16)
+        Me.Controls.Add(Me.Button17)
+        Me.Controls.Add(Me.Button18)
+        Me.Controls.Add(Me.Button19)
         Me.Name = "Control1_Nivo"
-        Me.Size = New System.Drawing.Size(260, 559)
+        Me.Size = New System.Drawing.Size(260, 640)
     End Sub
 
     Friend WithEvents ListView1 As System.Windows.Forms.ListView
@@ -250,6 +286,12 @@ Partial Public Class Control1_Nivo
     Friend WithEvents Button12 As System.Windows.Forms.Button
     Friend WithEvents Button13 As System.Windows.Forms.Button
     Friend WithEvents Button27 As System.Windows.Forms.Button
+    Friend WithEvents Button14 As System.Windows.Forms.Button
+    Friend WithEvents Button15 As System.Windows.Forms.Button
+    Friend WithEvents Button16 As System.Windows.Forms.Button
+    Friend WithEvents Button17 As System.Windows.Forms.Button
+    Friend WithEvents Button18 As System.Windows.Forms.Button
+    Friend WithEvents Button19 As System.Windows.Forms.Button
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton

@@ -93,4 +93,34 @@ Partial Public Class Control1_Nivo
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         posalji("otkrij_poziciju_luka")
     End Sub
+
+    Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        posalji("jig_din_crtanje_cijevovoda")
+    End Sub
+
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
+        posalji("jig_din_crtanje_cijevovoda_2")
+    End Sub
+
+    Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
+        posalji("jig_din_crtanje_cijevovoda_3")
+    End Sub
+
+    Private Sub Button17_Click(sender As Object, e As EventArgs) Handles Button17.Click
+        posalji("Insert_Block2")
+    End Sub
+
+    Private Sub Button18_Click(sender As Object, e As EventArgs) Handles Button18.Click
+        posalji("insertBlock")
+    End Sub
+
+    Private Sub Button19_Click(sender As Object, e As EventArgs) Handles Button19.Click
+        posalji("jig_granica_obuhvata")
+    End Sub
+
+    ' Kraj crtanja: ends the pipe drawing, as ESC does.
+    Private Sub Button27_Click(sender As Object, e As EventArgs) Handles Button27.Click
+        SetFocus(GcadApp.MainWindow.Handle)
+        GcadApp.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) + Chr(27), True, False, False)
+    End Sub
 End Class

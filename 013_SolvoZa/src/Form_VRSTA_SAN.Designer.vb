@@ -22,6 +22,7 @@ Partial Class Form_VRSTA_SAN
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
+        Me.Button1 = New System.Windows.Forms.Button()
         Me.RadioButton1 = New System.Windows.Forms.RadioButton()
         Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
         Me.NumericUpDown14 = New System.Windows.Forms.NumericUpDown()
@@ -337,7 +338,12 @@ Partial Class Form_VRSTA_SAN
         Me.Controls.Add(Me.NumericUpDown25)
         Me.Controls.Add(Me.RadioButton13)
         Me.Controls.Add(Me.NumericUpDown13)
-        Me.ClientSize = New System.Drawing.Size(280, 370)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Location = New System.Drawing.Point(10, 364)
+        Me.Button1.Size = New System.Drawing.Size(260, 28)
+        Me.Button1.Text = "Primijeni"
+        Me.Controls.Add(Me.Button1)
+        Me.ClientSize = New System.Drawing.Size(280, 400)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Sanitarni element (broj, protok l/s)"
@@ -381,4 +387,5 @@ Partial Class Form_VRSTA_SAN
     Friend WithEvents NumericUpDown25 As System.Windows.Forms.NumericUpDown
     Friend WithEvents RadioButton13 As System.Windows.Forms.RadioButton
     Friend WithEvents NumericUpDown13 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Button1 As System.Windows.Forms.Button
 End Class

@@ -22,6 +22,7 @@ Partial Class Form_cijev
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
+        Me.Button1 = New System.Windows.Forms.Button()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.RadioButton1 = New System.Windows.Forms.RadioButton()
         Me.RadioButton2 = New System.Windows.Forms.RadioButton()
@@ -211,7 +212,12 @@ Partial Class Form_cijev
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.GroupBox2)
         Me.Controls.Add(Me.GroupBox3)
-        Me.ClientSize = New System.Drawing.Size(460, 270)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Location = New System.Drawing.Point(10, 270)
+        Me.Button1.Size = New System.Drawing.Size(440, 28)
+        Me.Button1.Text = "Primijeni"
+        Me.Controls.Add(Me.Button1)
+        Me.ClientSize = New System.Drawing.Size(460, 305)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Promjer cijevi"
@@ -247,4 +253,5 @@ Partial Class Form_cijev
     Friend WithEvents RadioButton23 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButton24 As System.Windows.Forms.RadioButton
     Friend WithEvents NumericUpDown4 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Button1 As System.Windows.Forms.Button
 End Class

@@ -20,7 +20,7 @@ Public Class SolvoZaCommands
         If paleta Is Nothing Then
             paleta = New PaletteSet("SolvoZa")
             paleta.Add("SolvoZa", mypalleteWD)
-            paleta.Size = New System.Drawing.Size(300, 650)
+            paleta.Size = New System.Drawing.Size(300, 730)
         End If
         paleta.Visible = True
         mypalleteWD.ucitaj_etaze()
@@ -89,5 +89,38 @@ Public Class SolvoZaCommands
     <CommandMethod("sanitarije")>
     Public Sub sanitarije()
         Module1_WD_INSERT.sanitarije()
+    End Sub
+
+    ''' <summary>
+    ''' The pipe drawing, one command per jig: one run (HL), two (HL and TL), three (HL, TL, HT).
+    ''' </summary>
+    <CommandMethod("jig_din_crtanje_cijevovoda")>
+    Public Sub crtanje_1()
+        crtaj_cijevovod(1)
+    End Sub
+
+    <CommandMethod("jig_din_crtanje_cijevovoda_2")>
+    Public Sub crtanje_2()
+        crtaj_cijevovod(2)
+    End Sub
+
+    <CommandMethod("jig_din_crtanje_cijevovoda_3")>
+    Public Sub crtanje_3()
+        crtaj_cijevovod(3)
+    End Sub
+
+    <CommandMethod("Insert_Block2")>
+    Public Sub sanitarni_element()
+        ubaci_sanitarni_element()
+    End Sub
+
+    <CommandMethod("insertBlock")>
+    Public Sub armatura()
+        ubaci_armaturu()
+    End Sub
+
+    <CommandMethod("jig_granica_obuhvata")>
+    Public Sub granica_obuhvata()
+        nova_etaza()
     End Sub
 End Class

@@ -82,6 +82,14 @@ Namespace Bricscad.EditorInput
         End Sub
     End Class
 
+    Public Class PromptKeywordOptions
+        Inherits PromptOptions
+        Public Property AllowNone As Boolean
+        Public Sub New(ByVal message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
     Public Class PromptEntityOptions
         Inherits PromptOptions
         Friend ReadOnly Allowed As New List(Of KeyValuePair(Of Type, Boolean))
@@ -383,6 +391,20 @@ Namespace Bricscad.EditorInput
 
         Public Function GetPoint(ByVal options As PromptPointOptions) As PromptPointResult
             Return ReadPoint(options.Message, options.Keywords, options.AllowNone)
+        End Function
+
+        ''' <summary>One of the keywords (shown after the message); Enter gives the default one, if any.</summary>
+        Public Function GetKeywords(ByVal options As PromptKeywordOptions) As PromptResult
+            Dim message = options.Message
+            If options.AppendKeywordsToMessage Then message &= " [" & String.Join("/", options.Keywords.Select(Function(k) k.DisplayName)) & "]"
+            Do
+                Dim line = CadHost.Ask(message)
+                If CadHost.IsCancel(line) Then Return New PromptResult(PromptStatus.Cancel)
+                Dim kw = If(line = "", options.Keywords.Default, options.Keywords.Match(line))
+                If kw <> "" Then Return New PromptResult(PromptStatus.OK) With {.StringResult = kw}
+                If line = "" AndAlso options.AllowNone Then Return New PromptResult(PromptStatus.None)
+                CadHost.Write("Invalid option keyword." & vbLf)
+            Loop
         End Function
 
         Public Function GetEntity(ByVal message As String) As PromptEntityResult

@@ -747,7 +747,7 @@ Namespace Teigha.DatabaseServices
             unregistered.Clear()
         End Sub
 
-        Private Function Points() As List(Of Point3d)
+        Friend Function Points() As List(Of Point3d)
             If db Is Nothing Then Return unregistered.Select(Function(v) v.Position).ToList()
             Return VertexIds.Where(Function(i) Not i.IsErased).Select(Function(i) CType(i.Obj, PolylineVertex).Position).ToList()
         End Function
@@ -1070,11 +1070,11 @@ Namespace Teigha.DatabaseServices
         End Sub
     End Structure
 
-    ''' <summary>A solid made by sweeping a circle along a straight path: a round pipe from the
-    ''' path's start to its end (the profile aligned to the path).</summary>
+    ''' <summary>A solid made by sweeping a circle along a path: a round pipe from the path's start
+    ''' to its end (the profile aligned to the path), or through the vertices of a 3D polyline.</summary>
     Public Class Solid3d
         Inherits Entity
-        Private p1, p2 As Point3d
+        Private put As New List(Of Point3d)
         Private r As Double
         Public Sub New()
         End Sub
@@ -1083,22 +1083,31 @@ Namespace Teigha.DatabaseServices
             Dim path = TryCast(sweepPath, Curve)
             If profile Is Nothing OrElse path Is Nothing OrElse profile.Radius <= 0 Then Throw New Runtime.Exception(Runtime.ErrorStatus.InvalidInput)
             r = profile.Radius
-            p1 = path.StartPoint
-            p2 = path.EndPoint
+            put = If(TypeOf path Is VertexPolyline, CType(path, VertexPolyline).Points(), New List(Of Point3d) From {path.StartPoint, path.EndPoint})
         End Sub
+        ' The centroid is the middle of the path, each segment weighted by its length.
         Public ReadOnly Property MassProperties As Solid3dMassProperties
             Get
-                Return New Solid3dMassProperties(New Point3d((p1.X + p2.X) / 2, (p1.Y + p2.Y) / 2, (p1.Z + p2.Z) / 2), Math.PI * r * r * p1.DistanceTo(p2))
+                Dim l As Double = 0, x As Double = 0, y As Double = 0, z As Double = 0
+                For i = 1 To put.Count - 1
+                    Dim d = put(i - 1).DistanceTo(put(i))
+                    l += d
+                    x += d * (put(i - 1).X + put(i).X) / 2
+                    y += d * (put(i - 1).Y + put(i).Y) / 2
+                    z += d * (put(i - 1).Z + put(i).Z) / 2
+                Next
+                If l = 0 Then Return New Solid3dMassProperties(put(0), 0)
+                Return New Solid3dMassProperties(New Point3d(x / l, y / l, z / l), Math.PI * r * r * l)
             End Get
         End Property
         Public Overrides Sub TransformBy(ByVal m As Matrix3d)
             MyBase.TransformBy(m)
-            p1 = p1.TransformBy(m)
-            p2 = p2.TransformBy(m)
+            put = put.Select(Function(p) p.TransformBy(m)).ToList()
             r *= m.ScaleFactor
         End Sub
         Friend Overrides Function Describe() As String
-            Return "swept radius " & Point2d.Fmt(r) & " from " & p1.ToString() & " to " & p2.ToString()
+            If put.Count = 2 Then Return "swept radius " & Point2d.Fmt(r) & " from " & put(0).ToString() & " to " & put(1).ToString()
+            Return "swept radius " & Point2d.Fmt(r) & " through " & String.Join(" ", put.Select(Function(p) p.ToString()))
         End Function
     End Class
 

@@ -138,6 +138,11 @@ Namespace Bricscad.ApplicationServices
                     Return l
                 End If
                 If atCommand AndAlso pending.Count > 0 Then Return Nothing
+                ' A queued cancel (ESC only, as a palette's "end" button sends) cancels the running prompt.
+                If Not atCommand AndAlso pending.Count > 0 AndAlso pending.Peek().Trim(ChrW(27)) = "" Then
+                    pending.Dequeue()
+                    Return "ESC"
+                End If
                 If console Is Nothing OrElse inputEnded Then Return Nothing
                 Dim line As String = Nothing
                 If console.TryTake(line, 20) Then

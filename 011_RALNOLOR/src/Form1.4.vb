@@ -25,7 +25,7 @@ Partial Public Class Form1
     Private Sub Button31_MouseMove(sender As Object, e As MouseEventArgs)
     End Sub
 
-    Private Sub Form1_Shown(sender As Object, e As EventArgs)
+    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim scr As Screen
         Dim sReg As String = "0"
         ' GetValue returns Nothing when the key or value is missing, so sReg keeps "0" and the

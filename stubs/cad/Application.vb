@@ -138,7 +138,25 @@ Namespace Bricscad.ApplicationServices
         Public Function GetDocument(ByVal db As Database) As Document
             Return Documents.Find(Function(d) d.Database Is db)
         End Function
+
+        ''' <summary>Raised when a drawing becomes the active one.</summary>
+        Public Event DocumentBecameCurrent As DocumentCollectionEventHandler
+
+        Friend Sub MakeCurrent(ByVal doc As Document)
+            Active = doc
+            RaiseEvent DocumentBecameCurrent(Me, New DocumentCollectionEventArgs(doc))
+        End Sub
     End Class
+
+    Public Class DocumentCollectionEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Document As Document
+        Friend Sub New(ByVal doc As Document)
+            Document = doc
+        End Sub
+    End Class
+
+    Public Delegate Sub DocumentCollectionEventHandler(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
 
     Public Class DocumentLock
         Implements IDisposable

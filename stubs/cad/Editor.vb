@@ -325,7 +325,7 @@ Namespace Bricscad.EditorInput
 
         Public Property CurrentUserCoordinateSystem As Matrix3d = Matrix3d.Identity
 
-        ''' <summary>Raised for each point typed in a jig, as the cursor reaches it.</summary>
+        ''' <summary>Raised for each point typed in a jig or for GetPoint, as the cursor reaches it.</summary>
         Public Event PointMonitor As PointMonitorEventHandler
 
         ' The entities within the pick box (3 units) of the point: lines by their segment, others by their first point.
@@ -343,7 +343,10 @@ Namespace Bricscad.EditorInput
                 End If
                 If near Then picked.Add(New FullSubentityPath({ent.ObjectId}, New SubentityId(SubentityType.Null, picked.Count)))
             Next
-            RaiseEvent PointMonitor(Me, New PointMonitorEventArgs(New InputPointContext(p, picked.ToArray())))
+            Dim args As New PointMonitorEventArgs(New InputPointContext(p, picked.ToArray()))
+            RaiseEvent PointMonitor(Me, args)
+            ' The tooltip that the handlers made shows beside the cursor.
+            If args.ToolTip.Length > 0 Then CadHost.Write(args.ToolTip.ToString() & vbLf)
         End Sub
 
         Public Sub WriteMessage(ByVal message As String)
@@ -389,8 +392,11 @@ Namespace Bricscad.EditorInput
             Return GetPoint(New PromptPointOptions(message))
         End Function
 
+        ''' <summary>A point; the cursor reaches it, as in a jig (PointMonitor).</summary>
         Public Function GetPoint(ByVal options As PromptPointOptions) As PromptPointResult
-            Return ReadPoint(options.Message, options.Keywords, options.AllowNone)
+            Dim result = ReadPoint(options.Message, options.Keywords, options.AllowNone)
+            If result.Status = PromptStatus.OK Then MonitorPoint(result.Value)
+            Return result
         End Function
 
         ''' <summary>One of the keywords (shown after the message); Enter gives the default one, if any.</summary>

@@ -60,8 +60,8 @@ Namespace Bricscad.ApplicationServices
             Dim db As New Database(True, False)
             Dim doc As New Document("Drawing" & (Documents.Count + 1) & ".dwg", db)
             Documents.Documents.Add(doc)
-            Documents.Active = doc
             HostApplicationServices.WorkingDatabase = db
+            Documents.MakeCurrent(doc)
             typed.Clear()
             pending.Clear()
         End Sub

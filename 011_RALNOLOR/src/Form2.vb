@@ -104,7 +104,7 @@ Public Class Form2
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim dimm As String = "DN 50"
+        Dim dimm As String = Button2.Text
         decRazlika = 2.8125
         sirinaDN = 1.5625
         kf = 0.6
@@ -207,7 +207,7 @@ Public Class Form2
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        Dim dimm As String = "DN 75"
+        Dim dimm As String = Button3.Text
         decRazlika = 3.125
         sirinaDN = 2.34375
         kf = 0.6
@@ -310,7 +310,7 @@ Public Class Form2
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        Dim dimm As String = "DN 110"
+        Dim dimm As String = Button4.Text
         decRazlika = 3.4375
         sirinaDN = decRazlika
         kf = 0.6
@@ -518,7 +518,7 @@ Public Class Form2
     End Sub
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
-        Dim dimm As String = "DN 160"
+        Dim dimm As String = Button6.Text
         decRazlika = 5
         sirinaDN = decRazlika
         kf = 0.6

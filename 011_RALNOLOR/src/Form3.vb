@@ -3,7 +3,8 @@
 ''' frm and stores the spacing and scale values for that diameter pair in shared variables. Then it
 ''' calls the drawing routine named by strObjekat, passing the pair as text ("110/75") and as two
 ''' integers: DnPr is the larger run, DnDr the branch or smaller one. The button labels may follow
-''' the pipe material, but the values passed never change with it.
+''' the pipe material; the text passed is the label's, the integers and measures stay the standard
+''' pair's.
 ''' </summary>
 Public Class Form3
 
@@ -40,8 +41,8 @@ Public Class Form3
         kDN = 1
         kDNmanji = 1
 
-        ' ime is the pair without the "DN " prefix of the button label. It never follows the
-        ' material labels set in Form3_Load.
+        ' ime is the pair without the "DN " prefix of the button label; the buttons relabelled in
+        ' Form3_Load pass their label's pair.
         Dim ime As String = "32/32"
         ' DnPr is the larger or run diameter and DnDr is the branch diameter. For an equal pair
         ' both are the same.
@@ -187,7 +188,7 @@ Public Class Form3
         kDN = 1
         kDNmanji = 1.5625
 
-        Dim ime As String = "50/50"
+        Dim ime As String = Mid(Button2.Text, 4)
         Dim DnPr As Integer = 50
         Dim DnDr As Integer = 50
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -304,7 +305,7 @@ Public Class Form3
         kDN = 1
         kDNmanji = 2.34375
 
-        Dim ime As String = "75/75"
+        Dim ime As String = Mid(Button3.Text, 4)
         Dim DnPr As Integer = 75
         Dim DnDr As Integer = 75
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -419,7 +420,7 @@ Public Class Form3
         kDN = 1
         kDNmanji = 3.4375
 
-        Dim ime As String = "110/110"
+        Dim ime As String = Mid(Button4.Text, 4)
         Dim DnPr As Integer = 110
         Dim DnDr As Integer = 110
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -648,7 +649,7 @@ Public Class Form3
         kDN = 1
         kDNmanji = 5
 
-        Dim ime As String = "160/160"
+        Dim ime As String = Mid(Button6.Text, 4)
         Dim DnPr As Integer = 160
         Dim DnDr As Integer = 160
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -996,7 +997,7 @@ Public Class Form3
         kDNmanji = 1
 
         ' ime and the two diameters must match the button. DnPr is the larger value here.
-        Dim ime As String = "50/32"
+        Dim ime As String = Mid(Button9.Text, 4)
         Dim DnPr As Integer = 50
         Dim DnDr As Integer = 32
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1111,7 +1112,7 @@ Public Class Form3
         kDN = 1.5
         kDNmanji = 1.5625
 
-        Dim ime As String = "75/50"
+        Dim ime As String = Mid(Button10.Text, 4)
         Dim DnPr As Integer = 75
         Dim DnDr As Integer = 50
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1226,7 +1227,7 @@ Public Class Form3
         kDN = 2.2
         kDNmanji = 1.5625
 
-        Dim ime As String = "110/50"
+        Dim ime As String = Mid(Button11.Text, 4)
         Dim DnPr As Integer = 110
         Dim DnDr As Integer = 50
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1344,7 +1345,7 @@ Public Class Form3
         kDN = 22 / 15
         kDNmanji = 2.34375
 
-        Dim ime As String = "110/75"
+        Dim ime As String = Mid(Button12.Text, 4)
         Dim DnPr As Integer = 110
         Dim DnDr As Integer = 75
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1459,7 +1460,7 @@ Public Class Form3
         kDN = 5 / 3
         kDNmanji = 2.34375
 
-        Dim ime As String = "125/75"
+        Dim ime As String = Mid(Button13.Text, 4)
         Dim DnPr As Integer = 125
         Dim DnDr As Integer = 75
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1575,7 +1576,7 @@ Public Class Form3
         kDN = 25 / 22
         kDNmanji = 3.4375
 
-        Dim ime As String = "125/110"
+        Dim ime As String = Mid(Button14.Text, 4)
         Dim DnPr As Integer = 125
         Dim DnDr As Integer = 110
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1689,7 +1690,7 @@ Public Class Form3
         kDN = 16 / 11
         kDNmanji = 3.4375
 
-        Dim ime As String = "160/110"
+        Dim ime As String = Mid(Button15.Text, 4)
         Dim DnPr As Integer = 160
         Dim DnDr As Integer = 110
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1802,7 +1803,7 @@ Public Class Form3
         kDN = 1.28
         kDNmanji = 3.90625
 
-        Dim ime As String = "160/125"
+        Dim ime As String = Mid(Button16.Text, 4)
         Dim DnPr As Integer = 160
         Dim DnDr As Integer = 125
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -1916,7 +1917,7 @@ Public Class Form3
         kDN = 5 / 4
         kDNmanji = 5
 
-        Dim ime As String = "200/160"
+        Dim ime As String = Mid(Button17.Text, 4)
         Dim DnPr As Integer = 200
         Dim DnDr As Integer = 160
         ' This dispatch and its step order are the same as in Button1_Click.
@@ -2158,9 +2159,9 @@ Public Class Form3
     End Sub
 
     ''' <summary>
-    ''' Only the labels change with Mat_kan; the handlers always pass the same ime, DnPr and DnDr.
-    ''' For example, with "SML" Button3 reads "DN 80/80" but still draws 75/75 with DnPr = 75. With
-    ''' "As" Button2 reads "DN 56/56" but still passes 50. Button1, Button5, Button7, Button8 and
+    ''' The labels change with Mat_kan, and the handlers pass the label as ime; DnPr, DnDr and the
+    ''' measures stay those of the standard pair. For example, with "SML" Button3 reads "DN 80/80"
+    ''' and draws "80/80" at the measures of 75/75. Button1, Button5, Button7, Button8 and
     ''' Button18 keep their designer labels for every material.
     ''' </summary>
     Private Sub Form3_Load(sender As Object, e As EventArgs) Handles Me.Load

@@ -41,7 +41,7 @@ Public Class MelremexCommands
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -243,7 +243,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -424,7 +424,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -615,7 +615,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -779,7 +779,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -941,7 +941,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -1122,7 +1122,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -1289,7 +1289,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -1452,7 +1452,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -1614,7 +1614,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"
@@ -1776,7 +1776,7 @@ kraj_provjere:
 
             Err.Number = 0
 
-            Dim serial As String = USB_Serial2.USBinformacija("USB_SERIAL_LIST_PLACEHOLDER")
+            Dim serial As String = USB_Serial2.USBinformacija(USB_SERIJSKI)
             If serial = "KoRiSnIk" Then
 
                 VIPkorisnik = "DA"

@@ -106,4 +106,16 @@ Public Class MelremexTests
                    Assert.Equal({"DN 110/75", "Red"}, {Data(ref)(6), Data(ref)(10)})
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ClosedPaletteOpensAgain()
+        Ui.Run(Sub()
+                   NewMelremex()
+                   GstarCad.Command("ISSobjektO")
+                   frm.Close()
+                   Assert.False(frm.IsDisposed)
+                   GstarCad.Command("ISSobjektO")
+                   Assert.True(frm.Visible)
+               End Sub)
+    End Sub
 End Class

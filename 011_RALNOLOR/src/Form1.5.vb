@@ -20,6 +20,17 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' Closing the palette only hides it, as a palette does: frm is the one instance that
+    ''' ISSobjektO shows again.
+    ''' </summary>
+    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Takes the extra angle from a line of the drawing.
     ''' </summary>
     Private Sub Button30_Click(sender As Object, e As EventArgs) Handles Button30.Click

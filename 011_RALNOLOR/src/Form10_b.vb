@@ -51,6 +51,8 @@ Public Class Form10_b
 
         ' All lines and texts go into one transaction on model space. They are kept only by the
         ' Commit after the loop, so leaving before it adds nothing to the drawing.
+        ' Form10_b is modeless: the drawing is locked for the table.
+        Using lock As DocumentLock = doc.LockDocument()
         Using tr As Transaction = db.TransactionManager.StartTransaction
             AcBlkTab = tr.GetObject(db.BlockTableId, OpenMode.ForRead)
             AcBlkTblRcd = tr.GetObject(AcBlkTab.Item(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
@@ -529,6 +531,7 @@ Public Class Form10_b
 
             tr.Commit()
             tr.Dispose()
+        End Using
         End Using
 
 

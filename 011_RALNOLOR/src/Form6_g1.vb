@@ -80,6 +80,8 @@ Public Class Form6_g1
         End If
         Dim doc As Gssoft.Gscad.ApplicationServices.Document = Gssoft.Gscad.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Gssoft.Gscad.DatabaseServices.Database = doc.Database
+        ' Form6_g1 is modeless: the drawing is locked for the write.
+        Using lock As Gssoft.Gscad.ApplicationServices.DocumentLock = doc.LockDocument()
         Dim tr As Gssoft.Gscad.DatabaseServices.Transaction = db.TransactionManager.StartTransaction()
         Using tr
             Dim bt As Gssoft.Gscad.DatabaseServices.BlockTable = DirectCast(tr.GetObject(db.BlockTableId, Gssoft.Gscad.DatabaseServices.OpenMode.ForRead), Gssoft.Gscad.DatabaseServices.BlockTable)
@@ -123,6 +125,7 @@ Public Class Form6_g1
             regAppTable.Dispose()
             tr.Commit()
             tr.Dispose()
+        End Using
         End Using
         Module1.SetFocus(Gsce.Application.MainWindow.Handle)
         Me.Dispose()

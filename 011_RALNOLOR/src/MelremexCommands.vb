@@ -23,9 +23,8 @@ Public Class MelremexCommands
         If ROLLOVER_ = "1" Then
 
             Call UKLJUCI_ROLLOVER()
-            AddHandler Core.Application.DocumentManager.DocumentBecameCurrent, Sub()
-                                                                                   Call UKLJUCI_ROLLOVER()
-                                                                               End Sub
+            RemoveHandler Core.Application.DocumentManager.DocumentBecameCurrent, AddressOf UKLJUCI_ROLLOVER_dokumenta
+            AddHandler Core.Application.DocumentManager.DocumentBecameCurrent, AddressOf UKLJUCI_ROLLOVER_dokumenta
         End If
 
     End Sub

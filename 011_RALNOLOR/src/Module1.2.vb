@@ -35,11 +35,20 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' Turns the rollover off in the current drawing.
+    ''' Turns the rollover off in the current drawing, and in the drawings that become current.
     ''' </summary>
     Sub GASI_ROLLOVER()
         Dim ed As Editor = Core.Application.DocumentManager.MdiActiveDocument.Editor
         RemoveHandler ed.PointMonitor, AddressOf rollover_objekta
+        RemoveHandler Core.Application.DocumentManager.DocumentBecameCurrent, AddressOf UKLJUCI_ROLLOVER_dokumenta
+    End Sub
+
+    ''' <summary>
+    ''' ISSPROLL's handler: the rollover goes on in each drawing that becomes current, until
+    ''' GASI_ROLLOVER. One handler however often ISSPROLL runs.
+    ''' </summary>
+    Sub UKLJUCI_ROLLOVER_dokumenta(ByVal sender As Object, ByVal e As DocumentCollectionEventArgs)
+        UKLJUCI_ROLLOVER()
     End Sub
 
     ''' <summary>

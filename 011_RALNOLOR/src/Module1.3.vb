@@ -73,19 +73,33 @@ Partial Module Module1
                 ms.AppendEntity(ref)
                 tr.AddNewlyCreatedDBObject(ref, True)
 
-                Dim regapps As RegAppTable = tr.GetObject(db.RegAppTableId, OpenMode.ForRead)
-                If Not regapps.Has("MELREMEXObjekt") Then
-                    Dim app As New RegAppTableRecord()
-                    app.Name = "MELREMEXObjekt"
-                    regapps.UpgradeOpen()
-                    regapps.Add(app)
-                    tr.AddNewlyCreatedDBObject(app, True)
-                End If
-                Dim podaci As String() = {"0", "0", "0", "0", "0", "0", velicina, Tip_kan, Mat_kan, Pro_kan, tip, prefiks, "0", "MelremexObjekt", "MelremexObjekt"}
-                ref.XData = New ResultBuffer({New TypedValue(DxfCode.ExtendedDataRegAppName, "MELREMEXObjekt")}.Concat(podaci.Select(Function(p) New TypedValue(DxfCode.ExtendedDataAsciiString, p & ""))).ToArray())
+                upisi_podatke(tr, ref, velicina, tip, prefiks)
                 tr.Commit()
             End Using
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Gives a new MELREMEX object (a fitting or a pipe) its MELREMEXObjekt strings.
+    ''' </summary>
+    Private Sub upisi_podatke(ByVal tr As Transaction, ByVal ent As Entity, ByVal velicina As String, ByVal tip As String, ByVal prefiks As String)
+        zapisi_podatke(tr, ent, {"0", "0", "0", "0", "0", "0", velicina, Tip_kan, Mat_kan, Pro_kan, tip, prefiks, "0", "MelremexObjekt", "MelremexObjekt"})
+    End Sub
+
+    ''' <summary>
+    ''' Writes the 15 MELREMEXObjekt strings of an object (podaci(0) is string 1), registering the
+    ''' application in the drawing if it lacks it.
+    ''' </summary>
+    Public Sub zapisi_podatke(ByVal tr As Transaction, ByVal ent As DBObject, ByVal podaci As String())
+        Dim regapps As RegAppTable = tr.GetObject(ent.Database.RegAppTableId, OpenMode.ForRead)
+        If Not regapps.Has("MELREMEXObjekt") Then
+            Dim app As New RegAppTableRecord()
+            app.Name = "MELREMEXObjekt"
+            regapps.UpgradeOpen()
+            regapps.Add(app)
+            tr.AddNewlyCreatedDBObject(app, True)
+        End If
+        ent.XData = New ResultBuffer({New TypedValue(DxfCode.ExtendedDataRegAppName, "MELREMEXObjekt")}.Concat(podaci.Select(Function(p) New TypedValue(DxfCode.ExtendedDataAsciiString, p & ""))).ToArray())
     End Sub
 
     ''' <summary>

@@ -13,9 +13,10 @@ Public Module Module1
 
     ''' <summary>The one fittings palette: Form1 hides itself, Form2/Form3/Form4 hide and enable it.</summary>
     Public frm As New Form1
-    ' The pipe and object-settings forms of ISScijevO and ISSpropertiesO (issue 11 writes them).
-    Public frm_c As Object
-    Public frm_P As Object
+    ''' <summary>The pipe form of ISScijevO and the object-settings form of ISSpropertiesO, one
+    ''' each: the commands set their premium controls before showing them.</summary>
+    Public frm_c As New Form_c
+    Public frm_P As New Form_P
 
     ''' <summary>The fitting picked on Form1 ("elbow45", "sifon2", ...), the insertion point of its
     ''' symbol (R, M, G, B or O) and the layer it goes on.</summary>

@@ -225,7 +225,7 @@ Partial Module Module1
     ''' ISSpropertiesO: frm_P with the data of the MELREMEX object the user picks.
     ''' </summary>
     Public Sub text()
-        Dim id As ObjectId
+        Dim id As ObjectId = ObjectId.Null
         Dim podaci As String() = odabrani_objekt(id)
         If podaci Is Nothing Then Exit Sub
         frm_P.prikazi(id, podaci)

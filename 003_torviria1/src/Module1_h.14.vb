@@ -42,24 +42,11 @@ Partial Public Module Module1_h
     End Sub
 
     ''' <summary>
-    ''' Creates the layer (default colour) if the drawing does not have it; an existing layer is
-    ''' left as it is.
+    ''' Creates the layer in the default colour (index 7) if the drawing does not have it; an
+    ''' existing layer is left as it is.
     ''' </summary>
     Function kreiraj_lejer(ByVal ime_l As String)
-        Dim doc As Document = Bricscad.ApplicationServices.Application.DocumentManager.MdiActiveDocument
-        Dim db As Database = doc.Database
-        Using trans As Transaction = db.TransactionManager.StartTransaction()
-            Dim lt As LayerTable = trans.GetObject(db.LayerTableId, OpenMode.ForRead)
-            If lt.Has(ime_l) = False Then
-                lt.UpgradeOpen()
-                Dim ltr As New LayerTableRecord
-                ltr.Name = ime_l
-                lt.Add(ltr)
-                trans.AddNewlyCreatedDBObject(ltr, True)
-                trans.Commit()
-            End If
-        End Using
-        Return True
+        Return kreiraj_lejer1(ime_l, 7)
     End Function
 
     ''' <summary>

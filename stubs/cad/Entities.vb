@@ -84,8 +84,7 @@ Namespace Teigha.DatabaseServices
 
         Public Property LayerId As ObjectId
             Get
-                Dim lt = CType(db.LayerTableId.Obj, SymbolTable)
-                Return If(lt.Has(Layer), lt(Layer), ObjectId.Null)
+                Return CType(db.LayerTableId.Obj, SymbolTable).Find(Layer)
             End Get
             Set(ByVal value As ObjectId)
                 LayerName = CType(value.Obj, SymbolTableRecord).Name
@@ -470,8 +469,7 @@ Namespace Teigha.DatabaseServices
 
         Public Property TextStyleId As ObjectId
             Get
-                Dim st = CType(db.TextStyleTableId.Obj, SymbolTable)
-                Return If(st.Has(TextStyleName), st(TextStyleName), ObjectId.Null)
+                Return CType(db.TextStyleTableId.Obj, SymbolTable).Find(TextStyleName)
             End Get
             Set(ByVal value As ObjectId)
                 TextStyleName = CType(value.Obj, SymbolTableRecord).Name

@@ -293,7 +293,8 @@ Namespace Teigha.DatabaseServices
         Implements IEnumerable
         Friend ReadOnly Records As New List(Of ObjectId)
 
-        Private Function Find(ByVal name As String) As ObjectId
+        ''' <summary>The live record of that name, or ObjectId.Null.</summary>
+        Friend Function Find(ByVal name As String) As ObjectId
             For Each id In Records
                 If Not id.IsErased AndAlso String.Equals(CType(id.Obj, SymbolTableRecord).Name, name, StringComparison.OrdinalIgnoreCase) Then Return id
             Next

@@ -39,8 +39,12 @@ Public Class ExportSWMMTests
                    Manhole(block, 0, 0, 1, "RO1", "104", "101.2", "1", "101.5", "101")
                    Manhole(block, 40, 30, 1, "RO2", "103.5", "100.7", "2;1", "100.9;100.6", "100.5")
                    Manhole(block, 40, 60, 2, "RO3", "104.2", "101.4", "2", "101.3", "101.1")
+                   ' RO4 lies on a layer shorter than the channel prefix "TELVILIO_KANAL_".
+                   Manhole(block, 80, 30, 1, "RO4", "103", "100.4", "1", "100.3", "100.2")
+                   Entities().Last().Layer = "OBORINSKI_12"
                    Pipe(0, 0, 40, 30, 1, "300")
                    Pipe(40, 60, 40, 30, 2, "250")
+                   Pipe(40, 30, 80, 30, 1, "200")
                    OnForm(Sub(f)
                               AnswerFiles(file)
                               Bricscad.ApplicationServices.CadHost.Type("ALL")
@@ -51,9 +55,9 @@ Public Class ExportSWMMTests
         Dim sections = IO.File.ReadAllText(file).Replace(vbCr, "").Split({vbLf & vbLf}, StringSplitOptions.None)
         Assert.Equal("[TITLE]" & vbLf & "ESSCAD UPIS SWMM", sections(0))
         Assert.Equal("[OPTIONS]" & vbLf & "FLOW_UNITS           LPS" & vbLf & "FLOW_ROUTING         DYNWAVE" & vbLf & "FORCE_MAIN_EQUATION  H-W", sections(1))
-        Assert.Equal("[JUNCTIONS]" & vbLf & "RO1   101   3   0   0   0" & vbLf & "RO2   100.5   3   0   0   0" & vbLf & "RO3   101.1   3.1   0   0   0", sections(2))
-        Assert.Equal("[CONDUITS]" & vbLf & "RO1-RO2   RO1   RO2   50   0.01  0.2    0.1   0   0" & vbLf & "RO3-RO2   RO3   RO2   30   0.01  0.3    0.1   0   0", sections(3))
-        Assert.Equal("[XSECTIONS]" & vbLf & "RO1-RO2   CIRCULAR   0.3   0   0   0   1" & vbLf & "RO3-RO2   CIRCULAR   0.25   0   0   0   1", sections(4))
-        Assert.Equal("[COORDINATES]" & vbLf & "RO1   0   0" & vbLf & "RO2   40   30" & vbLf & "RO3   40   60" & vbLf, sections(5))
+        Assert.Equal("[JUNCTIONS]" & vbLf & "RO1   101   3   0   0   0" & vbLf & "RO2   100.5   3   0   0   0" & vbLf & "RO3   101.1   3.1   0   0   0" & vbLf & "RO4   100.2   2.8   0   0   0", sections(2))
+        Assert.Equal("[CONDUITS]" & vbLf & "RO1-RO2   RO1   RO2   50   0.01  0.2    0.1   0   0" & vbLf & "RO3-RO2   RO3   RO2   30   0.01  0.3    0.1   0   0" & vbLf & "RO2-RO4   RO2   RO4   40   0.01  0.2    0.1   0   0", sections(3))
+        Assert.Equal("[XSECTIONS]" & vbLf & "RO1-RO2   CIRCULAR   0.3   0   0   0   1" & vbLf & "RO3-RO2   CIRCULAR   0.25   0   0   0   1" & vbLf & "RO2-RO4   CIRCULAR   0.2   0   0   0   1", sections(4))
+        Assert.Equal("[COORDINATES]" & vbLf & "RO1   0   0" & vbLf & "RO2   40   30" & vbLf & "RO3   40   60" & vbLf & "RO4   80   30" & vbLf, sections(5))
     End Sub
 End Class

@@ -56,6 +56,20 @@ Public Class GeomodulTockeTests
     End Sub
 
     <Fact>
+    Public Sub ESSgtWithoutAFilePlacesNumberedPointsUntilEnter()
+        Ui.Run(Sub()
+                   NewDrawing(GetType(geomodul_tocke.PointCommands))
+                   OnForm(Sub(f)
+                              AnswerFiles(New String() {Nothing})
+                              CadHost.Type("3,3,3", "0,0,0", "4,4,4", "")
+                              Click(f, "Button2")
+                          End Sub)
+                   Command("ESSgt")
+               End Sub)
+        Assert.Equal({"1 (3,3,0)", "2 (0,0,0)", "3 (4,4,0)"}, Tocke())
+    End Sub
+
+    <Fact>
     Public Sub ESSupisterenaDrawsTheFilesPointsAtTheirZ()
         Dim file = Datoteka("1 10 20 5", "", "2   .5 -1.25 -7")
         Ui.Run(Sub()

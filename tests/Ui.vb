@@ -41,7 +41,7 @@ Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
-    ''' <summary>The file names that the next file dialogs take, in order.</summary>
+    ''' <summary>The file names that the next file dialogs take, in order (Nothing: Cancel).</summary>
     Sub AnswerFiles(ByVal ParamArray paths As String())
         For Each p In paths
             files.Enqueue(p)
@@ -88,8 +88,9 @@ Module Ui
             If f.GetType().Name = "DialogForm" AndAlso files.Count > 0 Then
                 Answering(f)
                 Dim dialog = Field(Of Object)(f, "owner")
-                Field(Of ComboBox)(dialog, "fileNameComboBox").Text = files.Dequeue()
-                f.BeginInvoke(New Action(AddressOf Field(Of Button)(dialog, "openSaveButton").PerformClick))
+                Dim file = files.Dequeue()
+                If file IsNot Nothing Then Field(Of ComboBox)(dialog, "fileNameComboBox").Text = file
+                f.BeginInvoke(New Action(AddressOf Field(Of Button)(dialog, If(file Is Nothing, "cancelButton", "openSaveButton")).PerformClick))
             ElseIf f.GetType().Name = "MessageBoxForm" Then
                 Answering(f)
                 Messages.Add(Field(Of String)(f, "msgbox_text"))

@@ -354,10 +354,10 @@ Public Class Form_EX_SWMM
                                 tdd.Add(Math.Round(TDD1, 2))
                                 oms1.Add(1) 'broj okana
                                 iCount = iCount + 1
-                                ' Keeps the channel number after the layer prefix "TELVILIO_KANAL_"
-                                ' (15 characters): "TELVILIO_KANAL_2" yields "2". This value is
-                                ' what the ";" lists in ispust are matched against.
-                                Dim _Name As String = Microsoft.VisualBasic.Right(insertt.Layer, insertt.Layer.Length - 15)
+                                ' Keeps the channel number after the layer prefix "TELVILIO_KANAL_":
+                                ' "TELVILIO_KANAL_2" yields "2", a layer no longer than the prefix yields "". This
+                                ' value is what the ";" lists in ispust are matched against.
+                                Dim _Name As String = Mid(insertt.Layer, Len("TELVILIO_KANAL_") + 1)
                                 pnid.Add(_Name) 'postojeniPN
                                 ispust.Add(s22)
                                 slo.Add(s23)

@@ -30,10 +30,8 @@ Public Class Form_gt
                 Dim n As Integer = 1
                 Do
                     Dim bref As New BlockReference(Point3d.Origin, blok_tocke(tr))
-                    ' Only a 1 after the drag places the point; a cancelled jig ends the placing.
-                    identifikator = 0
-                    doc.Editor.Drag(New insertBlock(bref))
-                    If identifikator <> 1 Then Exit Do
+                    ' An accepted point places the block; a cancelled jig ends the placing.
+                    If doc.Editor.Drag(New insertBlock(bref)).Status <> Bricscad.EditorInput.PromptStatus.OK Then Exit Do
                     Dim p As Point3d = bref.Position
                     If ucrtaj_3d_tocke = 0 Then p = New Point3d(p.X, p.Y, NumericUpDown1.Value)
                     ucrtaj_tocku(tr, n, p)

@@ -32,7 +32,6 @@ Namespace Bricscad.ApplicationServices
         Private Shared ReadOnly pending As New Queue(Of String)
         Private Shared ReadOnly commands As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
         Private Shared ReadOnly instances As New Dictionary(Of Type, Object)
-        Private Shared ReadOnly watched As New HashSet(Of Form)
         Private Shared console As BlockingCollection(Of String)
         Private Shared inputEnded As Boolean
 
@@ -40,7 +39,7 @@ Namespace Bricscad.ApplicationServices
         Public Shared ReadOnly Output As New StringBuilder()
         ''' <summary>Whether printed text also goes to the console.</summary>
         Public Shared Property Echo As Boolean = True
-        ''' <summary>Called when a dialog or palette that the stand-in shows is first shown (tests drive forms from here).</summary>
+        ''' <summary>Called each time the stand-in shows a dialog or palette (tests drive forms from here).</summary>
         Public Shared Property FormShown As Action(Of Form)
         ''' <summary>The exception that ended the last command, if any.</summary>
         Public Shared Property LastError As Exception
@@ -106,8 +105,7 @@ Namespace Bricscad.ApplicationServices
         End Sub
 
         Friend Shared Sub Watch(ByVal form As Form)
-            ' Once per form, as Windows raises Shown (Mono raises it again when a hidden form is shown).
-            If Not watched.Add(form) Then Return
+            ' Once per show (Mono raises Shown again when a hidden form is shown again).
             Dim handler As EventHandler = Nothing
             handler = Sub()
                           RemoveHandler form.Shown, handler

@@ -293,6 +293,7 @@ Namespace Bricscad.Windows
             window.FormBorderStyle = FormBorderStyle.SizableToolWindow
             window.ShowInTaskbar = False
             window.Controls.Add(tabs)
+            AddHandler window.Load, Sub(s, e) Fit()
             AddHandler window.FormClosing, Sub(s, e)
                                                ' Closing a palette only hides it, as in the CAD program.
                                                e.Cancel = True
@@ -314,12 +315,42 @@ Namespace Bricscad.Windows
             End Get
         End Property
 
+        ' The CAD program's palette shows its whole control. Under Mono AutoScaleMode.Font scales a
+        ' control's children (by about 1.16) but not a control held at its designer's size (MinimumSize =
+        ' MaximumSize, as 003's), so its right and bottom parts would lie outside the palette: the control
+        ' may grow to hold its children, and the window grows to show it (Fit, when the window is shown
+        ' and the tabs have their size).
         Public Function Add(ByVal name As String, ByVal control As Control) As Palette
             Dim page As New TabPage(name)
+            Dim needed = control.Size
+            For Each child As Control In control.Controls
+                needed = Larger(needed, New Drawing.Size(child.Right + child.Margin.Right, child.Bottom + child.Margin.Bottom))
+            Next
+            If control.MaximumSize <> Drawing.Size.Empty Then control.MaximumSize = Larger(control.MaximumSize, needed)
+            control.MinimumSize = Larger(control.MinimumSize, needed)
             control.Dock = DockStyle.Fill
             page.Controls.Add(control)
             tabs.TabPages.Add(page)
+            If window.IsHandleCreated Then Fit()
             Return New Palette(name)
+        End Function
+
+        ' Grows the window until its pages show their controls whole; a minimum size the plug-in gave grows with it.
+        Private Sub Fit()
+            Dim lack = Drawing.Size.Empty
+            For Each page As TabPage In tabs.TabPages
+                For Each control As Control In page.Controls
+                    lack = Larger(lack, control.MinimumSize - page.ClientSize)
+                Next
+            Next
+            If lack = Drawing.Size.Empty Then Return
+            Dim grown = window.Size + lack
+            If window.MinimumSize <> Drawing.Size.Empty Then window.MinimumSize = Larger(window.MinimumSize, grown)
+            window.Size = grown
+        End Sub
+
+        Private Shared Function Larger(ByVal a As Drawing.Size, ByVal b As Drawing.Size) As Drawing.Size
+            Return New Drawing.Size(Math.Max(a.Width, b.Width), Math.Max(a.Height, b.Height))
         End Function
 
         Public ReadOnly Property Count As Integer
@@ -352,6 +383,7 @@ Namespace Bricscad.Windows
             End Get
             Set(ByVal value As Drawing.Size)
                 window.Size = value
+                If window.IsHandleCreated Then Fit()
             End Set
         End Property
 

@@ -39,17 +39,33 @@ Public Class StatikaTests
     <Fact>
     Public Sub J1DrawsTheSheetOfOnePipe()
         Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
-        ' Ht 1 m; wall 5.9 mm from the PVC table; E 16 for mQ, mP, mV and 40 for mVO. The long-term
-        ' safety factors fall below the required 2.
+        ' Ht 1 m; wall 6.03 mm from SN 8 (SN = E·s³/(12·Dm³), Dm = DN − s, E 3200: s = D·k/(1 + k) with
+        ' k = (12 · 0.008 / 3200)^(1/3)); E 16 for mQ, mP, mV and 40 for mVO. The long-term safety
+        ' factors fall below the required 2.
         Dim texts = Crtaj("Button2", {"10,20"}, "NumericUpDown3", 1)
         PoRedu({"Stranica 1 / 1", "Materijal cijevi : PVC", "Promjer cijevi : DN 200",
-                "qv = " & 11.8, "Pvc = " & 36.96, "qv = " & 11.19, "Pvc = " & 36.96,
-                "∆Dv = " & 1.4, "δv = " & 0.72, "< 5%", "U redu", "∆Dv = " & 1.68, "δv = " & 0.87, "< 5%", "U redu",
-                "σ = " & 16.63, "σ = " & 15.37, "σ = " & 17.9, "σ = " & 50, "U redu",
-                "σ = " & 16.52, "σ = " & 15.3, "σ = " & 17.78, "σ = " & 25, "U redu",
-                "η = " & 3.01, "η = " & 3.25, "η = " & 2.79, "η = " & 2, "U redu",
-                "η = " & 1.51, "η = " & 1.63, "η = " & 1.41, "η = " & 2, "Nije u redu"}, texts)
+                "qv = " & 11.87, "Pvc = " & 36.96, "qv = " & 11.27, "Pvc = " & 36.96,
+                "∆Dv = " & 1.37, "δv = " & 0.71, "< 5%", "U redu", "∆Dv = " & 1.64, "δv = " & 0.85, "< 5%", "U redu",
+                "σ = " & 15.93, "σ = " & 14.7, "σ = " & 17.15, "σ = " & 50, "U redu",
+                "σ = " & 15.82, "σ = " & 14.62, "σ = " & 17.03, "σ = " & 25, "U redu",
+                "η = " & 3.14, "η = " & 3.4, "η = " & 2.91, "η = " & 2, "U redu",
+                "η = " & 1.58, "η = " & 1.71, "η = " & 1.47, "η = " & 2, "Nije u redu"}, texts)
         Assert.Equal(New Point3d(10, 20, 0), Entities().OfType(Of Line)().First().StartPoint)
+        ' PVC DN 400, Ht 2 m: the SN class sets the wall, 9.63 mm at SN 4 and 12.05 mm at SN 8, so the
+        ' ring stiffness is 8·SN/1000 (0.032 and 0.064 short-term, 0.0185 and 0.037 long-term with
+        ' E 1850) and the stiffer ring deflects and bends less.
+        Dim listovi As New Dictionary(Of Integer, String())
+        listovi(4) = {"qv = " & 19.06, "Pvc = " & 13.03, "qv = " & 18.52, "∆Dv = " & 1.9, "δv = " & 0.49, "∆Dv = " & 2.38, "δv = " & 0.61,
+                      "σ = " & 10.17, "σ = " & 9.13, "σ = " & 11.71, "σ = " & 10.02, "σ = " & 9.03, "σ = " & 11.54,
+                      "η = " & 4.92, "η = " & 5.47, "η = " & 4.27, "η = " & 2.5, "η = " & 2.77, "η = " & 2.17}
+        listovi(8) = {"qv = " & 19.64, "Pvc = " & 13.03, "qv = " & 19.19, "∆Dv = " & 1.52, "δv = " & 0.39, "∆Dv = " & 1.79, "δv = " & 0.46,
+                      "σ = " & 6.6, "σ = " & 5.81, "σ = " & 7.6, "σ = " & 6.42, "σ = " & 5.66, "σ = " & 7.41,
+                      "η = " & 7.58, "η = " & 8.6, "η = " & 6.58, "η = " & 3.89, "η = " & 4.42, "η = " & 3.37}
+        For Each sn In listovi.Keys
+            Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
+            texts = Crtaj("Button2", {"0,0"}, "ComboBox2", "400", "NumericUpDown1", sn)
+            PoRedu({"Promjer cijevi : DN 400", "Obodna krutost cijevi [Sn] : " & sn & " kN/m2"}.Concat(listovi(sn)).ToArray(), texts)
+        Next
     End Sub
 
     <Fact>
@@ -61,8 +77,8 @@ Public Class StatikaTests
 
     ' Each compaction reads its own column of the modulus table: 90 % gives E 6, 100 % gives 40.
     <Theory>
-    <InlineData("90 %", 1.46)>
-    <InlineData("100 %", 0.41)>
+    <InlineData("90 %", 1.44)>
+    <InlineData("100 %", 0.4)>
     Public Sub CompactionPicksItsModulus(ByVal zbijenost As String, ByVal deformacija As Double)
         Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
         Dim texts = Crtaj("Button2", {"0,0"}, "NumericUpDown3", 1, "ComboBox5", zbijenost, "ComboBox7", zbijenost)
@@ -105,11 +121,11 @@ Public Class StatikaTests
                    Cijev("C2_d", "PE-HD KOR", "400", "4", "0", "0")
                    Okno("R3_d", "RO3", "103.00", "99.60")
                End Sub)
-        ' Section 1: PVC 300 (wall 9.2), trench 0.9 m (3.1 m deep), cover 3.0 - 0.3 m. Section 2:
-        ' profiled 400 of SN 4, trench 0.4 + 0.7 m, cover 3.4 - 0.4 m.
+        ' Section 1: PVC 300 of SN 8 (wall 9.04 from SN 8, not the recorded 9.2), trench 0.9 m (3.1 m
+        ' deep), cover 3.0 - 0.3 m. Section 2: profiled 400 of SN 4, trench 0.4 + 0.7 m, cover 3.4 - 0.4 m.
         Dim texts = Crtaj("Button1", {"0,0"}, "NumericUpDown13", 1, "NumericUpDown14", 0.1)
         PoRedu({"Stranica 1 / 2", "ULAZNI PODACI ZA STATIČKI PRORAČUN CIJEVI: DIONICA RO1 do RO2", "Materijal cijevi : PVC",
-                "Promjer cijevi : DN 300", "qv = " & 19.81, "Pvc = " & 9.04, "∆Dv = " & 0.91, "δv = " & 0.31, "η = " & 9.21,
+                "Promjer cijevi : DN 300", "qv = " & 19.75, "Pvc = " & 9.04, "∆Dv = " & 0.93, "δv = " & 0.32, "η = " & 8.92,
                 "Stranica 2 / 2", "ULAZNI PODACI ZA STATIČKI PRORAČUN CIJEVI: DIONICA RO2 do RO3",
                 "Materijal cijevi : PE-HD KOR - KORUGIRANA CIJEV", "Promjer cijevi : DN 400", "Obodna krutost cijevi [Sn] : 4 kN/m2",
                 "qv = " & 23.05, "qv = " & 20.91, "∆Dv = " & 1.66, "δv = " & 0.42, "∆Dv = " & 3.23, "δv = " & 0.81}, texts)

@@ -61,16 +61,40 @@ Module Module1_stat
     End Function
 
     ''' <summary>
-    ''' Wall thickness [mm] of a solid-wall pipe from the size tables of torviria_1 (outside-diameter
-    ''' sizes for PE, PEHD and PP, inside-diameter sizes for PVC, BC and GRP); debljina_stjenke
-    ''' (the wall that the caller knows) when the table has no such size. 0 for a profiled pipe, whose
-    ''' ring stiffness then comes from its SN class: a "KOR" material, and HDPE, the dialog's name for
-    ''' the profiled PE-HD ("PE-HD KOR" in the tables; PEHD is the solid one). The tables hold one
-    ''' wall per size, so the SN class does not change a solid wall.
+    ''' Short-term modulus E [N/mm²] that both sheets give a material (mmvr in Form1_stat, E_modul
+    ''' in izracun_statike2): PVC 3200, PEHD 1250, and HDPE's 1000 for any other name.
+    ''' </summary>
+    Function kratkotrajni_modul(ByVal materijal As String) As Double
+        If materijal = "PVC" Then Return 3200.0
+        If materijal = "PEHD" Then Return 1250.0
+        Return 1000.0
+    End Function
+
+    ''' <summary>
+    ''' Wall thickness s [mm] of a pipe of SN class sn [kN/m²] and size dimenzija [mm]. For a
+    ''' solid wall it is worked out from the ring stiffness SN = E·s³ / (12·Dm³), E the sheets'
+    ''' short-term modulus (kratkotrajni_modul, in N/mm², so SN enters as sn / 1000 N/mm²). The
+    ''' sheets take the size as the outside diameter (mean radius (D − s) / 2), so Dm = D − s, and
+    ''' with k = (12·SN / E)^(1/3) the ratio s / (D − s) = k gives s = D·k / (1 + k) exactly, with
+    ''' no iteration. The sheets' ring stiffness E/12·(s/rm)³ = 8·E·s³ / (12·Dm³) is then 8·SN
+    ''' short-term, as for a profiled pipe of the same class. Example: PVC 400 of SN 8 gives
+    ''' k = (12 · 0.008 / 3200)^(1/3) = 0.03107 and s = 400 · 0.03107 / 1.03107 = 12.05 mm; SN 4
+    ''' gives 9.63 mm.
+    ''' 0 for a profiled pipe, whose ring stiffness then comes from its SN class: a "KOR" material,
+    ''' and HDPE, the dialog's name for the profiled PE-HD ("PE-HD KOR" in the tables; PEHD is the
+    ''' solid one). A concrete (BC) pipe is rigid and has no SN class, and a pipe without an SN
+    ''' (sn ≤ 0) has none to work from: these keep the wall of the torviria_1 size tables
+    ''' (inside-diameter sizes for PVC, BC and GRP, outside-diameter ones for the others), or
+    ''' debljina_stjenke (the wall that the caller knows) when the table has no such size.
     ''' </summary>
     Function snTOdeblinaStjenke(ByVal sn As Double, ByVal materijal As String, ByVal dimenzija As String, ByVal debljina_stjenke As Double) As Double
         If materijal = "HDPE" Or InStr(materijal, "KOR") > 0 Then Return 0
-        Dim stjenka As Double = CDbl(torviria_1.Module1_h.vrati_debljinu_stjenke_cijevi(CDbl(dimenzija), materijal, If(materijal = "PVC" Or materijal = "BC" Or materijal = "GRP", "ID", "OD")))
+        Dim promjer As Double = CDbl(dimenzija)
+        If materijal <> "BC" And sn > 0 And promjer > 0 Then
+            Dim k As Double = (12.0 * (sn / 1000.0) / kratkotrajni_modul(materijal)) ^ (1.0 / 3.0)
+            Return promjer * k / (1.0 + k)
+        End If
+        Dim stjenka As Double = CDbl(torviria_1.Module1_h.vrati_debljinu_stjenke_cijevi(promjer, materijal, If(materijal = "PVC" Or materijal = "BC" Or materijal = "GRP", "ID", "OD")))
         If stjenka = 0 Then stjenka = debljina_stjenke
         Return stjenka
     End Function

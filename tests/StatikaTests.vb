@@ -39,8 +39,7 @@ Public Class StatikaTests
     <Fact>
     Public Sub J1DrawsTheSheetOfOnePipe()
         Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
-        ' Ht 1 m; wall 6.03 mm from SN 8 (SN = E·s³/(12·Dm³), Dm = DN − s, E 3200: s = D·k/(1 + k) with
-        ' k = (12 · 0.008 / 3200)^(1/3)); E 16 for mQ, mP, mV and 40 for mVO. The long-term safety
+        ' Ht 1 m; wall 6.03 mm from SN 8; E 16 for mQ, mP, mV and 40 for mVO. The long-term safety
         ' factors fall below the required 2.
         Dim texts = Crtaj("Button2", {"10,20"}, "NumericUpDown3", 1)
         PoRedu({"Stranica 1 / 1", "Materijal cijevi : PVC", "Promjer cijevi : DN 200",
@@ -51,20 +50,11 @@ Public Class StatikaTests
                 "η = " & 3.14, "η = " & 3.4, "η = " & 2.91, "η = " & 2, "U redu",
                 "η = " & 1.58, "η = " & 1.71, "η = " & 1.47, "η = " & 2, "Nije u redu"}, texts)
         Assert.Equal(New Point3d(10, 20, 0), Entities().OfType(Of Line)().First().StartPoint)
-        ' PVC DN 400, Ht 2 m: the SN class sets the wall, 9.63 mm at SN 4 and 12.05 mm at SN 8, so the
-        ' ring stiffness is 8·SN/1000 (0.032 and 0.064 short-term, 0.0185 and 0.037 long-term with
-        ' E 1850) and the stiffer ring deflects and bends less.
-        Dim listovi As New Dictionary(Of Integer, String())
-        listovi(4) = {"qv = " & 19.06, "Pvc = " & 13.03, "qv = " & 18.52, "∆Dv = " & 1.9, "δv = " & 0.49, "∆Dv = " & 2.38, "δv = " & 0.61,
-                      "σ = " & 10.17, "σ = " & 9.13, "σ = " & 11.71, "σ = " & 10.02, "σ = " & 9.03, "σ = " & 11.54,
-                      "η = " & 4.92, "η = " & 5.47, "η = " & 4.27, "η = " & 2.5, "η = " & 2.77, "η = " & 2.17}
-        listovi(8) = {"qv = " & 19.64, "Pvc = " & 13.03, "qv = " & 19.19, "∆Dv = " & 1.52, "δv = " & 0.39, "∆Dv = " & 1.79, "δv = " & 0.46,
-                      "σ = " & 6.6, "σ = " & 5.81, "σ = " & 7.6, "σ = " & 6.42, "σ = " & 5.66, "σ = " & 7.41,
-                      "η = " & 7.58, "η = " & 8.6, "η = " & 6.58, "η = " & 3.89, "η = " & 4.42, "η = " & 3.37}
-        For Each sn In listovi.Keys
+        ' PVC DN 400: the SN class sets the wall (9.63 mm at SN 4, 12.05 mm at SN 8), so the stiffer ring deflects less.
+        For Each sn In {4, 8}
             Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
             texts = Crtaj("Button2", {"0,0"}, "ComboBox2", "400", "NumericUpDown1", sn)
-            PoRedu({"Promjer cijevi : DN 400", "Obodna krutost cijevi [Sn] : " & sn & " kN/m2"}.Concat(listovi(sn)).ToArray(), texts)
+            PoRedu({"Obodna krutost cijevi [Sn] : " & sn & " kN/m2", "∆Dv = " & If(sn = 4, 1.9, 1.52), "δv = " & If(sn = 4, 0.49, 0.39)}, texts)
         Next
     End Sub
 

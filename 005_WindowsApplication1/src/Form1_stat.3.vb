@@ -134,8 +134,6 @@ Partial Public Class Form1_stat
 
                 ' A result of 0 marks a corrugated pipe. The wall thickness then stays at 5.0 mm,
                 ' and ring stiffness comes from the SN table instead of from E and wall thickness.
-                ' A solid wall (but concrete) is the wall of the section's SN class, so its
-                ' short-term krutost_SR below is 8 × SN / 1000 as well.
                 debljina_ovojnice = snTOdeblinaStjenke(CDbl(sn_string_cijevi), materijal_cijevi, dimenzija_cijevi, DEB_ST)
 
                 If debljina_ovojnice <> 0 Then

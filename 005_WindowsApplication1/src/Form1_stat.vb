@@ -102,12 +102,9 @@ Partial Public Class Form1_stat
                     ' throws, and On Error Resume Next skips the assignment.
                     Dim prov As Double = ComboBox2.Text
                     Dim O_de1 As Double = 5
-                    ' For a solid wall the result is the wall of the dialog's SN class, so the
-                    ' short-term krutost below is 8 × SN / 1000 as for a corrugated pipe; the
-                    ' long-term pass keeps that wall with the long-term modulus. A result of 0
-                    ' keeps O_de1 at 5 mm. Through provjerar, it also treats the pipe as
-                    ' corrugated for the rest of the calculation and the table. The call repeats
-                    ' on both passes with the same inputs.
+                    ' A result of 0 keeps O_de1 at 5 mm. Through provjerar, it also treats the
+                    ' pipe as corrugated for the rest of the calculation and the table. The
+                    ' call repeats on both passes with the same inputs.
                     mladebl = snTOdeblinaStjenke(NumericUpDown1.Value, ComboBox1.Text, ComboBox2.Text, 5)
                     If Not mladebl = 0 Then O_de1 = mladebl
                     Dim De1 As Double = NumericUpDown2.Value

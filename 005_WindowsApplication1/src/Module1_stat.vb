@@ -71,21 +71,15 @@ Module Module1_stat
     End Function
 
     ''' <summary>
-    ''' Wall thickness s [mm] of a pipe of SN class sn [kN/m²] and size dimenzija [mm]. For a
-    ''' solid wall it is worked out from the ring stiffness SN = E·s³ / (12·Dm³), E the sheets'
-    ''' short-term modulus (kratkotrajni_modul, in N/mm², so SN enters as sn / 1000 N/mm²). The
-    ''' sheets take the size as the outside diameter (mean radius (D − s) / 2), so Dm = D − s, and
-    ''' with k = (12·SN / E)^(1/3) the ratio s / (D − s) = k gives s = D·k / (1 + k) exactly, with
-    ''' no iteration. The sheets' ring stiffness E/12·(s/rm)³ = 8·E·s³ / (12·Dm³) is then 8·SN
-    ''' short-term, as for a profiled pipe of the same class. Example: PVC 400 of SN 8 gives
-    ''' k = (12 · 0.008 / 3200)^(1/3) = 0.03107 and s = 400 · 0.03107 / 1.03107 = 12.05 mm; SN 4
-    ''' gives 9.63 mm.
+    ''' Wall thickness s [mm] of a pipe of SN class sn [kN/m²]. A solid wall follows from the ring
+    ''' stiffness SN = E·s³ / (12·Dm³), E the sheets' short-term modulus (N/mm², so SN = sn / 1000) and
+    ''' Dm = D − s, the size D being the outside diameter as the sheets take it: with
+    ''' k = (12·SN / E)^(1/3), s = D·k / (1 + k). PVC 400 gives 12.05 mm at SN 8, 9.63 mm at SN 4.
     ''' 0 for a profiled pipe, whose ring stiffness then comes from its SN class: a "KOR" material,
     ''' and HDPE, the dialog's name for the profiled PE-HD ("PE-HD KOR" in the tables; PEHD is the
-    ''' solid one). A concrete (BC) pipe is rigid and has no SN class, and a pipe without an SN
-    ''' (sn ≤ 0) has none to work from: these keep the wall of the torviria_1 size tables
-    ''' (inside-diameter sizes for PVC, BC and GRP, outside-diameter ones for the others), or
-    ''' debljina_stjenke (the wall that the caller knows) when the table has no such size.
+    ''' solid one). A concrete (BC) pipe, rigid, and a pipe without an SN class keep the wall of the
+    ''' torviria_1 size tables (inside-diameter sizes for PVC, BC and GRP, outside-diameter ones for
+    ''' the others), or debljina_stjenke (the wall that the caller knows) when the table has no such size.
     ''' </summary>
     Function snTOdeblinaStjenke(ByVal sn As Double, ByVal materijal As String, ByVal dimenzija As String, ByVal debljina_stjenke As Double) As Double
         If materijal = "HDPE" Or InStr(materijal, "KOR") > 0 Then Return 0

@@ -91,43 +91,116 @@ Public Class WelnoNoTests
                End Sub)
         Dim luk = Entities().OfType(Of BlockReference)().Single()
         Assert.Equal("Luk_451_0 (112.73,50,0) 2", luk.Name & " " & luk.Position.ToString() & " " & CType(luk.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Count())
+        ' Its legs run back from there: end 1 on the picked point, end 2 beyond the bend.
+        Assert.Equal("(100,50,0) (117.26,45.47,0)", String.Join(" ", Krajevi(luk).Select(Function(p) New Point3d(Math.Round(p.X, 2), Math.Round(p.Y, 2), Math.Round(p.Z, 2)).ToString())))
         Assert.Equal("MELREMEXObjekt3D|0|0|0|0|0|0|DN 110|Netlacna|PVC|Vargon|L45|MELREMEXOe45_|0|MelremexObjekt|MelremexObjekt",
                      String.Join("|", luk.GetXDataForApplication("MELREMEXObjekt3D").Cast(Of TypedValue)().Select(Function(v) v.Value)))
     End Sub
 
+    ' The points of the block's lines but its origin, in the drawing.
+    Private Shared Function Krajevi(ByVal blok As BlockReference) As IEnumerable(Of Point3d)
+        Return CType(blok.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Select(Function(i) i.GetObject(OpenMode.ForRead)).OfType(Of Line)().
+            SelectMany(Function(l) {l.StartPoint, l.EndPoint}).Where(Function(p) p <> Point3d.Origin).Select(Function(p) p.TransformBy(blok.BlockTransform))
+    End Function
+
+    ' Every fitting in plan and in vertical, each variant ("Zamijeni") and each end it offers: the
+    ' end lies on the picked point (the library is drawn for DN 110, DN 110/110 and DN 110/50).
+    <Fact>
+    Public Sub EveryFittingPutsTheChosenEndOnThePickedPoint()
+        Dim promaseni As New List(Of String)
+        Dim ubaceno = 0
+        Ui.Run(Sub()
+                   Otvori(True)
+                   Dim klik = Sub(c As Control) GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+                   For Each vertikala In {False, True}
+                       Click(Paleta(), "Button34")
+                       klik(Nadji(Of CheckBox)(If(vertikala, "CheckBox2", "CheckBox1")))
+                       ' Button, size, variants in plan and in vertical; the siphon (last, as it turns the plan on)
+                       ' has no vertical.
+                       For Each g In {("Button34", "DN 110", 2, 2), ("Button35", "DN 110/110", 2, 1), ("Button36", "DN 110", 1, 1), ("Button39", "DN 110", 2, 2),
+                                      ("Button40", "DN 110/110", 2, 2), ("Button41", "DN 110/50", 1, 1), ("Button42", "DN 110", 2, 2), ("Button43", "DN 110/110", 2, 2),
+                                      ("Button44", "DN 110/110", 1, 1), ("Button45", "DN 110/110", 1, 1), ("Button48", "DN 50", 5, 0)}
+                           For varijanta = 1 To If(vertikala, g.Item4, g.Item3)
+                               For Each kraj In {"RadioButton11", "RadioButton12", "RadioButton13", "RadioButton14"}
+                                   Click(Paleta(), g.Item1)
+                                   For i = 2 To varijanta
+                                       Click(Paleta(), "Button47")
+                                   Next
+                                   If Not Nadji(Of RadioButton)(kraj).Visible Then Continue For
+                                   Nadji(Of ListView)("ListView2").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = g.Item2).Selected = True
+                                   Nadji(Of RadioButton)(kraj).Checked = True
+                                   ' A new point each time (the jig takes no point that leaves the block where the last
+                                   ' one went, here or in another test).
+                                   ubaceno += 1
+                                   Dim tocka As New Point3d(1000 + 100 * ubaceno, 50, 0)
+                                   Dim bilo = Entities().Count
+                                   Gumb("Button46", tocka.X & ",50")
+                                   Dim blok = Entities().Skip(bilo).OfType(Of BlockReference)().SingleOrDefault()
+                                   If blok Is Nothing OrElse Not Krajevi(blok).Any(Function(p) p.DistanceTo(tocka) < 0.001) Then
+                                       promaseni.Add(g.Item1 & " " & varijanta & " " & kraj & If(vertikala, " vertical ", " plan ") & If(blok Is Nothing, "not inserted", blok.Name))
+                                   End If
+                               Next
+                           Next
+                       Next
+                   Next
+               End Sub)
+        Assert.Empty(promaseni)
+        Assert.Equal(50 + 37, ubaceno)
+    End Sub
+
     <Fact>
     Public Sub CoefficientDialogKeepsItsValuesForTheCalculation()
-        Dim datoteka = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ISSdllv17", "din.txt")
-        Dim prije = If(File.Exists(datoteka), File.ReadAllText(datoteka), Nothing)
+        ' Nothing stored to begin with; what was stored is put back at the end.
+        Dim mapa = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ISSdllv17")
+        Dim prije = {"din", "saming_K", "saming_Q"}.Select(Function(n) Path.Combine(mapa, n & ".txt")).ToDictionary(Function(d) d, Function(d) If(File.Exists(d), File.ReadAllText(d), Nothing))
         Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ComStandIns.dll"))
-        Dim vrijednosti = Enumerable.Range(1, 15).Select(Function(i) (i / 2).ToString(Globalization.CultureInfo.InvariantCulture)).ToArray()
-        Dim ponovo As String() = Nothing
+        ' The defaults that PROVJERI_koeficijente calculates with: DIN 1986, then Saming's K and Q.
+        Dim din = {2.5, 1.0, 0.5, 1.0, 1.0, 1.0, 0.5, 1.0, 1.0, 1.0, 2.0, 2.0, 1.0, 1.0, 1.0}.Select(Function(v) CStr(v)).ToArray()
+        Dim saming = {3.6, 0.5, 0.5, 0.7, 2.0, 2.0, 0.5, 0.5, 2.71, 2.62, 2.0, 2.0, 0.5, 0.5, 1.0}.Zip({1.2, 0.17, 0.17, 0.22, 0.67, 0.67, 0.17, 0.17, 0.89, 0.86, 0.67, 0.67, 0.17, 0.17, 1.0}, Function(k, q) CStr(k) & "/" & CStr(q)).ToArray()
+        Dim spremljeno = din.Select(Function(v, i) If(i = 3, "3", v)).ToArray()
+        Dim prikazano As String() = Nothing, ponovo As String() = Nothing, prikazano_saming As String() = Nothing
         Dim otvaranja = 0
         Try
+            For Each d In prije.Keys.Where(AddressOf File.Exists)
+                File.Delete(d)
+            Next
             Ui.Run(Sub()
                        Otvori(False)
-                       ' The first showing takes the values and saves them, the second only shows them.
+                       ' The first showing shows the defaults and saves one edit, the second only shows them.
                        OnForm(Sub(f)
+                                  Dim grid = CType(f.Controls("DataGridView1"), DataGridView)
+                                  If TypeOf f Is WelnoNo.Form1_KOEFICJENTI Then
+                                      prikazano_saming = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value) & "/" & CStr(r.Cells(2).Value)).ToArray()
+                                      Click(f, "Button2")
+                                  End If
                                   If Not TypeOf f Is WelnoNo.Form_din Then Return
                                   otvaranja += 1
-                                  Dim grid = CType(f.Controls("DataGridView1"), DataGridView)
+                                  Dim stupac = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
                                   If otvaranja = 1 Then
-                                      For i = 0 To 14
-                                          grid.Rows(i).Cells(1).Value = vrijednosti(i)
-                                      Next
+                                      prikazano = stupac
+                                      grid.Rows(3).Cells(1).Value = "3"
                                       Click(f, "Button1")
                                   Else
-                                      ponovo = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                                      ponovo = stupac
                                       Click(f, "Button2")
                                   End If
                               End Sub)
                        Click(Paleta(), "Button30")
                        Click(Paleta(), "Button30")
+                       Click(Paleta(), "Button31")
                    End Sub)
-            Assert.Equal(String.Join(";", vrijednosti), CallByName(CreateObject("ISSdllv17.klasa_racunanje1"), "ocitaj_din", CallType.Method))
-            Assert.Equal(vrijednosti, ponovo)
+            Assert.Equal(din, prikazano)
+            Assert.Equal(String.Join(";", spremljeno), CallByName(CreateObject("ISSdllv17.klasa_racunanje1"), "ocitaj_din", CallType.Method))
+            Assert.Equal(spremljeno, ponovo)
+            Assert.Equal(saming, prikazano_saming)
         Finally
-            If prije Is Nothing Then File.Delete(datoteka) Else File.WriteAllText(datoteka, prije)
+            For Each d In prije
+                If d.Value IsNot Nothing Then
+                    File.WriteAllText(d.Key, d.Value)
+                ElseIf File.Exists(d.Key) Then
+                    File.Delete(d.Key)
+                End If
+            Next
         End Try
     End Sub
 End Class

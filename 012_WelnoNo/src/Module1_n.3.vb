@@ -20,15 +20,17 @@ Partial Module Module1_n
     ''' Fills the coefficient list for the standard chosen in mypalleteWD: SAMING_K with SAMING_Q,
     ''' DIN_1986, or HRN, each at indices 0 to 14. The lists must already exist, because under On
     ''' Error Resume Next a Nothing list makes every Add and assignment fail without notice. No
-    ''' return type is declared, so the result is an Object.
+    ''' return type is declared, so the result is an Object. Given naziv (din, saming_K, saming_Q, or
+    ''' HRN and NumericUpDown2's value, as Form_din names them), it fills that set's list in place of
+    ''' the one the palette's radio buttons choose.
     ''' </summary>
-    Public Function PROVJERI_koeficijente()
+    Public Function PROVJERI_koeficijente(Optional ByVal naziv As String = Nothing)
         'ucitaj pocetne vrijednosti koeficijenata proracuna u 1D
         'u slucaju da je koristeni program za rach 1D nesto pobacao
         On Error Resume Next
 
         Dim i_br As Integer
-        If mypalleteWD.RadioButton2.Checked Then 'saming
+        If If(naziv Is Nothing, mypalleteWD.RadioButton2.Checked, naziv.StartsWith("saming")) Then 'saming
             ' The lists are not cleared here, so each call appends 15 more zeros; only indices 0
             ' to 14 are read and written.
             For i_br = 0 To 14
@@ -156,7 +158,7 @@ Partial Module Module1_n
         End If
 
 
-        If mypalleteWD.RadioButton1.Checked Then 'DIN 1986
+        If If(naziv Is Nothing, mypalleteWD.RadioButton1.Checked, naziv = "din") Then 'DIN 1986
             Err.Number = 0
             Dim _aComApp = CreateObject("ISSdllv17.klasa_racunanje1")
             Dim returnedVal As String = _aComApp.ocitaj_din
@@ -227,7 +229,7 @@ Partial Module Module1_n
             End If
         End If
 
-        If mypalleteWD.RadioButton3.Checked Then 'HRN
+        If If(naziv Is Nothing, mypalleteWD.RadioButton3.Checked, naziv.StartsWith("HRN")) Then 'HRN
             ' The three HRN blocks compare the control's value against exactly 100, 70 and 50. Any
             ' other value leaves HRN untouched and the function still returns True.
             If mypalleteWD.NumericUpDown2.Value = 100 Then

@@ -104,8 +104,8 @@ Partial Module Module1_n
 
     ''' <summary>
     ''' The 15 coefficients that the ISScad component keeps under this name (ocitaj_din,
-    ''' ocitaj_HRN100, ocitaj_saming_K, ...) and PROVJERI_koeficijente reads; empty where it keeps
-    ''' none.
+    ''' ocitaj_HRN100, ocitaj_saming_K, ...) and PROVJERI_koeficijente reads; where it keeps none,
+    ''' the defaults that PROVJERI_koeficijente then calculates with, so that a save keeps them.
     ''' </summary>
     Function ocitaj_koeficijente(ByVal naziv As String) As String()
         Dim vrijednosti(14) As String
@@ -113,7 +113,9 @@ Partial Module Module1_n
             Dim procitano() As String = CStr(CallByName(CreateObject("ISSdllv17.klasa_racunanje1"), "ocitaj_" & naziv, CallType.Method)).Split(";"c)
             Array.Copy(procitano, vrijednosti, Math.Min(15, procitano.Length))
         Catch ex As System.Exception
-            ' Nothing stored: the calculation takes its own defaults.
+            PROVJERI_koeficijente(naziv)
+            Dim zadano As List(Of Double) = If(naziv = "din", DIN_1986, If(naziv = "saming_K", SAMING_K, If(naziv = "saming_Q", SAMING_Q, HRN)))
+            Array.Copy(zadano.Select(Function(v) CStr(v)).ToArray(), vrijednosti, Math.Min(15, zadano.Count))
         End Try
         Return vrijednosti
     End Function

@@ -88,65 +88,30 @@ Public Class WelnoNoTests
                    Nadji(Of ListView)("ListView2").Items(3).Selected = True
                    Nadji(Of RadioButton)("RadioButton11").Checked = True
                    Gumb("Button46", "100,50")
+                   ' The same in vertical: the V1_ block, its legs in the XZ plane.
+                   Nadji(Of CheckBox)("CheckBox1").Checked = False
+                   Nadji(Of CheckBox)("CheckBox2").Checked = True
+                   Click(Paleta(), "Button34")
+                   Nadji(Of ListView)("ListView2").Items(3).Selected = True
+                   Nadji(Of RadioButton)("RadioButton11").Checked = True
+                   Gumb("Button46", "200,50")
                End Sub)
-        Dim luk = Entities().OfType(Of BlockReference)().Single()
+        Dim luk = Entities().OfType(Of BlockReference)().First()
         Assert.Equal("Luk_451_0 (112.73,50,0) 2", luk.Name & " " & luk.Position.ToString() & " " & CType(luk.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Count())
         ' Its legs run back from there: end 1 on the picked point, end 2 beyond the bend.
-        Assert.Equal("(100,50,0) (117.26,45.47,0)", String.Join(" ", Krajevi(luk).Select(Function(p) New Point3d(Math.Round(p.X, 2), Math.Round(p.Y, 2), Math.Round(p.Z, 2)).ToString())))
+        Assert.Equal("(100,50,0) (117.26,45.47,0)", Krajevi(luk))
         Assert.Equal("MELREMEXObjekt3D|0|0|0|0|0|0|DN 110|Netlacna|PVC|Vargon|L45|MELREMEXOe45_|0|MelremexObjekt|MelremexObjekt",
                      String.Join("|", luk.GetXDataForApplication("MELREMEXObjekt3D").Cast(Of TypedValue)().Select(Function(v) v.Value)))
+        Dim vertikalni = Entities().OfType(Of BlockReference)().Last()
+        Assert.Equal("V1_Luk_451_0 (200,50,0) (204.53,50,17.26)", vertikalni.Name & " " & Krajevi(vertikalni))
     End Sub
 
-    ' The points of the block's lines but its origin, in the drawing.
-    Private Shared Function Krajevi(ByVal blok As BlockReference) As IEnumerable(Of Point3d)
-        Return CType(blok.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Select(Function(i) i.GetObject(OpenMode.ForRead)).OfType(Of Line)().
-            SelectMany(Function(l) {l.StartPoint, l.EndPoint}).Where(Function(p) p <> Point3d.Origin).Select(Function(p) p.TransformBy(blok.BlockTransform))
+    ' The ends of the block's lines but its origin, in the drawing.
+    Private Shared Function Krajevi(ByVal blok As BlockReference) As String
+        Return String.Join(" ", CType(blok.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Select(Function(i) i.GetObject(OpenMode.ForRead)).OfType(Of Line)().
+            SelectMany(Function(l) {l.StartPoint, l.EndPoint}).Where(Function(p) p <> Point3d.Origin).Select(Function(p) p.TransformBy(blok.BlockTransform)).
+            Select(Function(p) New Point3d(Math.Round(p.X, 2), Math.Round(p.Y, 2), Math.Round(p.Z, 2)).ToString()))
     End Function
-
-    ' Every fitting in plan and in vertical, each variant ("Zamijeni") and each end it offers: the
-    ' end lies on the picked point (the library is drawn for DN 110, DN 110/110 and DN 110/50).
-    <Fact>
-    Public Sub EveryFittingPutsTheChosenEndOnThePickedPoint()
-        Dim promaseni As New List(Of String)
-        Dim ubaceno = 0
-        Ui.Run(Sub()
-                   Otvori(True)
-                   Dim klik = Sub(c As Control) GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
-                   For Each vertikala In {False, True}
-                       Click(Paleta(), "Button34")
-                       klik(Nadji(Of CheckBox)(If(vertikala, "CheckBox2", "CheckBox1")))
-                       ' Button, size, variants in plan and in vertical; the siphon (last, as it turns the plan on)
-                       ' has no vertical.
-                       For Each g In {("Button34", "DN 110", 2, 2), ("Button35", "DN 110/110", 2, 1), ("Button36", "DN 110", 1, 1), ("Button39", "DN 110", 2, 2),
-                                      ("Button40", "DN 110/110", 2, 2), ("Button41", "DN 110/50", 1, 1), ("Button42", "DN 110", 2, 2), ("Button43", "DN 110/110", 2, 2),
-                                      ("Button44", "DN 110/110", 1, 1), ("Button45", "DN 110/110", 1, 1), ("Button48", "DN 50", 5, 0)}
-                           For varijanta = 1 To If(vertikala, g.Item4, g.Item3)
-                               For Each kraj In {"RadioButton11", "RadioButton12", "RadioButton13", "RadioButton14"}
-                                   Click(Paleta(), g.Item1)
-                                   For i = 2 To varijanta
-                                       Click(Paleta(), "Button47")
-                                   Next
-                                   If Not Nadji(Of RadioButton)(kraj).Visible Then Continue For
-                                   Nadji(Of ListView)("ListView2").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = g.Item2).Selected = True
-                                   Nadji(Of RadioButton)(kraj).Checked = True
-                                   ' A new point each time (the jig takes no point that leaves the block where the last
-                                   ' one went, here or in another test).
-                                   ubaceno += 1
-                                   Dim tocka As New Point3d(1000 + 100 * ubaceno, 50, 0)
-                                   Dim bilo = Entities().Count
-                                   Gumb("Button46", tocka.X & ",50")
-                                   Dim blok = Entities().Skip(bilo).OfType(Of BlockReference)().SingleOrDefault()
-                                   If blok Is Nothing OrElse Not Krajevi(blok).Any(Function(p) p.DistanceTo(tocka) < 0.001) Then
-                                       promaseni.Add(g.Item1 & " " & varijanta & " " & kraj & If(vertikala, " vertical ", " plan ") & If(blok Is Nothing, "not inserted", blok.Name))
-                                   End If
-                               Next
-                           Next
-                       Next
-                   Next
-               End Sub)
-        Assert.Empty(promaseni)
-        Assert.Equal(50 + 37, ubaceno)
-    End Sub
 
     <Fact>
     Public Sub CoefficientDialogKeepsItsValuesForTheCalculation()

@@ -88,46 +88,84 @@ Public Class WelnoNoTests
                    Nadji(Of ListView)("ListView2").Items(3).Selected = True
                    Nadji(Of RadioButton)("RadioButton11").Checked = True
                    Gumb("Button46", "100,50")
+                   ' The same in vertical: the V1_ block, its legs in the XZ plane.
+                   Nadji(Of CheckBox)("CheckBox1").Checked = False
+                   Nadji(Of CheckBox)("CheckBox2").Checked = True
+                   Click(Paleta(), "Button34")
+                   Nadji(Of ListView)("ListView2").Items(3).Selected = True
+                   Nadji(Of RadioButton)("RadioButton11").Checked = True
+                   Gumb("Button46", "200,50")
                End Sub)
-        Dim luk = Entities().OfType(Of BlockReference)().Single()
+        Dim luk = Entities().OfType(Of BlockReference)().First()
         Assert.Equal("Luk_451_0 (112.73,50,0) 2", luk.Name & " " & luk.Position.ToString() & " " & CType(luk.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Count())
+        ' Its legs run back from there: end 1 on the picked point, end 2 beyond the bend.
+        Assert.Equal("(100,50,0) (117.26,45.47,0)", Krajevi(luk))
         Assert.Equal("MELREMEXObjekt3D|0|0|0|0|0|0|DN 110|Netlacna|PVC|Vargon|L45|MELREMEXOe45_|0|MelremexObjekt|MelremexObjekt",
                      String.Join("|", luk.GetXDataForApplication("MELREMEXObjekt3D").Cast(Of TypedValue)().Select(Function(v) v.Value)))
+        Dim vertikalni = Entities().OfType(Of BlockReference)().Last()
+        Assert.Equal("V1_Luk_451_0 (200,50,0) (204.53,50,17.26)", vertikalni.Name & " " & Krajevi(vertikalni))
     End Sub
+
+    ' The ends of the block's lines but its origin, in the drawing.
+    Private Shared Function Krajevi(ByVal blok As BlockReference) As String
+        Return String.Join(" ", CType(blok.BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Select(Function(i) i.GetObject(OpenMode.ForRead)).OfType(Of Line)().
+            SelectMany(Function(l) {l.StartPoint, l.EndPoint}).Where(Function(p) p <> Point3d.Origin).Select(Function(p) p.TransformBy(blok.BlockTransform)).
+            Select(Function(p) New Point3d(Math.Round(p.X, 2), Math.Round(p.Y, 2), Math.Round(p.Z, 2)).ToString()))
+    End Function
 
     <Fact>
     Public Sub CoefficientDialogKeepsItsValuesForTheCalculation()
-        Dim datoteka = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ISSdllv17", "din.txt")
-        Dim prije = If(File.Exists(datoteka), File.ReadAllText(datoteka), Nothing)
+        ' Nothing stored to begin with; what was stored is put back at the end.
+        Dim mapa = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ISSdllv17")
+        Dim prije = {"din", "saming_K", "saming_Q"}.Select(Function(n) Path.Combine(mapa, n & ".txt")).ToDictionary(Function(d) d, Function(d) If(File.Exists(d), File.ReadAllText(d), Nothing))
         Reflection.Assembly.LoadFrom(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ComStandIns.dll"))
-        Dim vrijednosti = Enumerable.Range(1, 15).Select(Function(i) (i / 2).ToString(Globalization.CultureInfo.InvariantCulture)).ToArray()
-        Dim ponovo As String() = Nothing
+        ' The defaults that PROVJERI_koeficijente calculates with: DIN 1986, then Saming's K and Q.
+        Dim din = {2.5, 1.0, 0.5, 1.0, 1.0, 1.0, 0.5, 1.0, 1.0, 1.0, 2.0, 2.0, 1.0, 1.0, 1.0}.Select(Function(v) CStr(v)).ToArray()
+        Dim saming = {3.6, 0.5, 0.5, 0.7, 2.0, 2.0, 0.5, 0.5, 2.71, 2.62, 2.0, 2.0, 0.5, 0.5, 1.0}.Zip({1.2, 0.17, 0.17, 0.22, 0.67, 0.67, 0.17, 0.17, 0.89, 0.86, 0.67, 0.67, 0.17, 0.17, 1.0}, Function(k, q) CStr(k) & "/" & CStr(q)).ToArray()
+        Dim spremljeno = din.Select(Function(v, i) If(i = 3, "3", v)).ToArray()
+        Dim prikazano As String() = Nothing, ponovo As String() = Nothing, prikazano_saming As String() = Nothing
         Dim otvaranja = 0
         Try
+            For Each d In prije.Keys.Where(AddressOf File.Exists)
+                File.Delete(d)
+            Next
             Ui.Run(Sub()
                        Otvori(False)
-                       ' The first showing takes the values and saves them, the second only shows them.
+                       ' The first showing shows the defaults and saves one edit, the second only shows them.
                        OnForm(Sub(f)
+                                  Dim grid = CType(f.Controls("DataGridView1"), DataGridView)
+                                  If TypeOf f Is WelnoNo.Form1_KOEFICJENTI Then
+                                      prikazano_saming = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value) & "/" & CStr(r.Cells(2).Value)).ToArray()
+                                      Click(f, "Button2")
+                                  End If
                                   If Not TypeOf f Is WelnoNo.Form_din Then Return
                                   otvaranja += 1
-                                  Dim grid = CType(f.Controls("DataGridView1"), DataGridView)
+                                  Dim stupac = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
                                   If otvaranja = 1 Then
-                                      For i = 0 To 14
-                                          grid.Rows(i).Cells(1).Value = vrijednosti(i)
-                                      Next
+                                      prikazano = stupac
+                                      grid.Rows(3).Cells(1).Value = "3"
                                       Click(f, "Button1")
                                   Else
-                                      ponovo = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                                      ponovo = stupac
                                       Click(f, "Button2")
                                   End If
                               End Sub)
                        Click(Paleta(), "Button30")
                        Click(Paleta(), "Button30")
+                       Click(Paleta(), "Button31")
                    End Sub)
-            Assert.Equal(String.Join(";", vrijednosti), CallByName(CreateObject("ISSdllv17.klasa_racunanje1"), "ocitaj_din", CallType.Method))
-            Assert.Equal(vrijednosti, ponovo)
+            Assert.Equal(din, prikazano)
+            Assert.Equal(String.Join(";", spremljeno), CallByName(CreateObject("ISSdllv17.klasa_racunanje1"), "ocitaj_din", CallType.Method))
+            Assert.Equal(spremljeno, ponovo)
+            Assert.Equal(saming, prikazano_saming)
         Finally
-            If prije Is Nothing Then File.Delete(datoteka) Else File.WriteAllText(datoteka, prije)
+            For Each d In prije
+                If d.Value IsNot Nothing Then
+                    File.WriteAllText(d.Key, d.Value)
+                ElseIf File.Exists(d.Key) Then
+                    File.Delete(d.Key)
+                End If
+            Next
         End Try
     End Sub
 End Class

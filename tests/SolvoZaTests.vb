@@ -196,7 +196,8 @@ Public Class SolvoZaTests
         Ui.Run(Sub()
                    Dim l = TwoRunPipes()
                    GstarCad.Command("tekstcijevi", l(0).Handle.ToString() & " " & l(1).Handle.ToString())
-                   Assert.Equal({"L=1.96m 97.75,1 TextCenter", "d20 79.75,-22 TextRight", "d20 115.75,-22 TextLeft"}, Of_(Of DBText)().Select(Function(t) String.Format("{0} {1:0.##},{2:0.##} {3}", t.TextString, t.AlignmentPoint.X, t.AlignmentPoint.Y, t.HorizontalMode)))
+                   ' L= is the HL line's own length (200), as while drawing, not the trimmed middle's (195.5).
+                   Assert.Equal({"L=2m 97.75,1 TextCenter", "d20 79.75,-22 TextRight", "d20 115.75,-22 TextLeft"}, Texts())
 
                    GstarCad.Command("specijevi", l(1).Handle.ToString())
                    Dim f = Application.OpenForms.OfType(Of Form_cijev)().Last()
@@ -207,6 +208,22 @@ Public Class SolvoZaTests
                    Ctl(Of NumericUpDown)(f, "NumericUpDown4").Value = 28
                    Click(f, "Button1")
                    Assert.Equal({"32", "28", "20"}, {XD(l(0), "SolvoZa")(3), XD(l(1), "SolvoZa")(3), XD(l(2), "SolvoZa")(3)})
+               End Sub)
+    End Sub
+
+    ' The drawing's texts: string, alignment point and horizontal mode.
+    Private Shared Function Texts() As IEnumerable(Of String)
+        Return Of_(Of DBText)().Select(Function(t) String.Format("{0} {1:0.##},{2:0.##} {3}", t.TextString, t.AlignmentPoint.X, t.AlignmentPoint.Y, t.HorizontalMode))
+    End Function
+
+    <Fact>
+    Public Sub LabelsOfAThreeRunPipePutTheHTSizeUnderTheOthers()
+        Ui.Run(Sub()
+                   GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   GstarCad.Command("jig_din_crtanje_cijevovoda_3", "0,0", "200,0", "200,300", "")
+                   Dim l = Of_(Of Line)()
+                   GstarCad.Command("tekstcijevi", l(0).Handle.ToString() & " " & l(1).Handle.ToString() & " " & l(2).Handle.ToString())
+                   Assert.Equal({"L=2m 97.75,1 TextCenter", "d20 79.75,-22 TextRight", "d20 115.75,-22 TextLeft", "d20 97.75,-49 TextCenter"}, Texts())
                End Sub)
     End Sub
 

@@ -89,7 +89,7 @@ Module Ui
                 Answering(f)
                 Dim dialog = Field(Of Object)(f, "owner")
                 Dim file = files.Dequeue()
-                If file IsNot Nothing Then Field(Of ComboBox)(dialog, "fileNameComboBox").Text = file
+                Field(Of ComboBox)(dialog, "fileNameComboBox").Text = file
                 f.BeginInvoke(New Action(AddressOf Field(Of Button)(dialog, If(file Is Nothing, "cancelButton", "openSaveButton")).PerformClick))
             ElseIf f.GetType().Name = "MessageBoxForm" Then
                 Answering(f)

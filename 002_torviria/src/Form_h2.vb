@@ -603,6 +603,10 @@ Public Class Form_h2
             Exit Sub
         Else
             My.Computer.FileSystem.WriteAllText(SaveFileDialog1.FileName, STR_UPIS, False)
+            If Err.Number <> 0 Then
+                MsgBox("Datoteka se ne može zapisati!", , "ESScad - Upozorenje")
+                Exit Sub
+            End If
         End If
         ' The header has nine fields and only cells 0 to 8 are exported, so the object code column
         ' is left out of the CSV.
@@ -610,7 +614,12 @@ Public Class Form_h2
         STR_UPIS = brisi_visak_razmaka(STR_UPIS)
 
 
+        Err.Clear()
         dodaj_upis_u_datoteku(STR_UPIS)
+        If Err.Number <> 0 Then
+            MsgBox("Datoteka se ne može zapisati!", , "ESScad - Upozorenje")
+            Exit Sub
+        End If
         ' With no rows BROJ_OKNA_IDENT is −1 and only the header is written.
         For i = 0 To BROJ_OKNA_IDENT
             STR_PRIVREMENI = ""
@@ -628,7 +637,12 @@ Public Class Form_h2
             STR_UPIS = STR_PRIVREMENI
             STR_UPIS = brisi_visak_razmaka(STR_UPIS)
 
+            Err.Clear()
             dodaj_upis_u_datoteku(STR_UPIS)
+            If Err.Number <> 0 Then
+                MsgBox("Datoteka se ne može zapisati!", , "ESScad - Upozorenje")
+                Exit Sub
+            End If
         Next
 
         ' The form closes after every completed export.
@@ -668,7 +682,7 @@ Public Class Form_h2
                     ' Lowercase 'x' is tried first as the separator. A value without it that does
                     ' not convert to Integer is retried with uppercase 'X' before being rejected.
                     If InStr(1, TextBox4.Text, "x") = 0 Then
-                        b = TextBox4.Text
+                        b = Integer.Parse(TextBox4.Text)
                         If Err.Number <> Nothing Then
                             Err.Number = 0
                             GoTo dva_slova_x
@@ -693,7 +707,7 @@ Public Class Form_h2
 dva_slova_x:
 
                     If InStr(1, TextBox4.Text, "X") = 0 Then
-                        b = TextBox4.Text
+                        b = Integer.Parse(TextBox4.Text)
                         If Err.Number <> Nothing Then
                             MsgBox("Neispravno upisan podatak!", , "ESScad - Upozorenje")
                             Err.Number = 0

@@ -239,7 +239,7 @@ Partial Module Module1_h
                                 ' only when a new record is added.
                                 If acRegAppTbl.Has("ESScad_KANAL_POSTAVKE_" & naziv_kanal12) = False Then
                                     Dim acRegAppTblRec As RegAppTableRecord
-                                    acRegAppTbl.UpgradeOpen()
+                                    If Not acRegAppTbl.IsWriteEnabled Then acRegAppTbl.UpgradeOpen()
                                     acRegAppTblRec = New RegAppTableRecord
                                     acRegAppTblRec.Name = "ESScad_KANAL_POSTAVKE_" & naziv_kanal12
                                     acRegAppTbl.Add(acRegAppTblRec)
@@ -359,6 +359,7 @@ Partial Module Module1_h
                         pom_i = 0
 
                         For pom_i = 0 To UBound(a1)
+                            If a1(pom_i) = "" Then Continue For
 
                             Dim ime_kanala, tip_kanala, kota_dna As String
 
@@ -450,7 +451,7 @@ Partial Module Module1_h
                                 ' can be assigned.
                                 If acRegAppTbl.Has("ESScad_KANAL_POSTAVKE_" & a1(pom_i)) = False Then
                                     Dim acRegAppTblRec As RegAppTableRecord
-                                    acRegAppTbl.UpgradeOpen()
+                                    If Not acRegAppTbl.IsWriteEnabled Then acRegAppTbl.UpgradeOpen()
                                     acRegAppTblRec = New RegAppTableRecord
                                     acRegAppTblRec.Name = "ESScad_KANAL_POSTAVKE_" & a1(pom_i)
                                     acRegAppTbl.Add(acRegAppTblRec)

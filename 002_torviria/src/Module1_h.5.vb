@@ -262,7 +262,6 @@ Partial Module Module1_h
                 novi_blok.XData = nova_definicija_skupa
 
                 slogovi_blokova = Tx.GetObject(Tablica_simbola(BlockTableRecord.ModelSpace), OpenMode.ForWrite) '-----  ZA BLOK 
-                slogovi_blokova.Origin = tocka '------------------------------------------------------------------------  Definiramo početnu točku insert
                 slogovi_blokova.AppendEntity(novi_blok) '------------------------------------------------------------- ZAPIS BLOKA Z A P I S    2. dio    ZAPIS BLOKA
 
                 novi_blok.Rotation = rotacija
@@ -350,7 +349,6 @@ Partial Module Module1_h
                 SP_blok.XData = nova_definicija_skupa
 
                 slogovi_blokova = Tx.GetObject(Tablica_simbola(BlockTableRecord.ModelSpace), OpenMode.ForWrite) '-----  ZA BLOK 
-                slogovi_blokova.Origin = tocka '------------------------------------------------------------------------  Definiramo početnu točku insert
                 slogovi_blokova.AppendEntity(SP_blok) '------------------------------------------------------------- ZAPIS BLOKA Z A P I S    2. dio    ZAPIS BLOKA
 
                 SP_blok.Rotation = rotacija

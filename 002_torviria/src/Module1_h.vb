@@ -92,12 +92,11 @@ Partial Module Module1_h
                         Next
 
                         ' A value of 0.6 formats as "0.6" or "0,6", so its second character is the
-                        ' current decimal separator. All six fields are rewritten to use it so
-                        ' CDbl parses them. For example, "12.5" becomes "12,5" under a comma
-                        ' culture.
+                        ' current decimal separator. The five fields after the pipe name are
+                        ' rewritten to use it so CDbl parses them. For example, "12.5" becomes
+                        ' "12,5" under a comma culture.
                         Dim debeo As Double = 0.6
                         If Mid(debeo.ToString, 2, 1) = "." Then
-                            NAME_P = NAME_P.Replace(",", ".")
                             X0_P = X0_P.Replace(",", ".")
                             Y0_P = Y0_P.Replace(",", ".")
                             O1_P = O1_P.Replace(",", ".")
@@ -105,7 +104,6 @@ Partial Module Module1_h
                             O3_P = O3_P.Replace(",", ".")
                         End If
                         If Mid(debeo.ToString, 2, 1) = "," Then
-                            NAME_P = NAME_P.Replace(".", ",")
                             X0_P = X0_P.Replace(".", ",")
                             Y0_P = Y0_P.Replace(".", ",")
                             O1_P = O1_P.Replace(".", ",")

@@ -432,7 +432,7 @@ Partial Module Module1_h
                             Else
                                 Tekst_1.HorizontalMode = TextHorizontalMode.TextRight
                                 Tekst_1.VerticalMode = TextVerticalMode.TextVerticalMid
-                                Tekst_1.AlignmentPoint = New Point3d(-0.3, 2.3, 0)
+                                Tekst_1.AlignmentPoint = New Point3d(-0.3 * skala_faktor, 2.3 * skala_faktor, 0)
                             End If
                             Tekst_1.Rotation = 1.57079633
                             Tekst_1.Height = 0.25 * skala_faktor
@@ -469,12 +469,12 @@ Partial Module Module1_h
                             ' 1234.5 gives DDV "1" and MMV "234.50", so the label reads
                             ' "1+234.50". For 12.3 the result is "0+012.30", because "000.00" pads
                             ' to three digits. The separator follows the current culture.
-                            If st1 \ 1000 = 0 Then
+                            If Fix(st1 / 1000) = 0 Then
                                 DDV = "0"
                                 MMV = Math.Round(st1 Mod 1000, 2)
                                 MMV = Format(st1 Mod 1000, "000.00")
                             Else
-                                DDV = st1 \ 1000
+                                DDV = Fix(st1 / 1000)
                                 MMV = Math.Round(st1 Mod 1000, 2)
                                 MMV = Format(st1 Mod 1000, "000.00")
                             End If
@@ -685,12 +685,12 @@ Partial Module Module1_h
                             ' text of its own. It passes the result to promjena_TEKST_RO for the
                             ' existing definition, using the same formula as the creating branch.
                             Dim st1 As Double = CDbl(stacionaza)
-                            If st1 \ 1000 = 0 Then
+                            If Fix(st1 / 1000) = 0 Then
                                 DDV = "0"
                                 MMV = Math.Round(st1 Mod 1000, 2)
                                 MMV = Format(st1 Mod 1000, "000.00")
                             Else
-                                DDV = st1 \ 1000
+                                DDV = Fix(st1 / 1000)
                                 MMV = Math.Round(st1 Mod 1000, 2)
                                 MMV = Format(st1 Mod 1000, "000.00")
                             End If
@@ -740,17 +740,17 @@ Partial Module Module1_h
                                                 If TypeOf attRef Is DBText Then
                                                     Dim acAttRef As DBText = attRef
 
-                                                    If Bref_nova.Rotation > 0 And Bref_nova.Rotation < kut180 Then
+                                                    If LBseg.Rotation > 0 And LBseg.Rotation < kut180 Then
                                                         acAttRef.Rotation = (kut90 + kut180)
                                                         acAttRef.HorizontalMode = TextHorizontalMode.TextLeft
                                                         acAttRef.VerticalMode = TextVerticalMode.TextVerticalMid
-                                                        acAttRef.AlignmentPoint = New Point3d(-0.3, 2.3, 0)
+                                                        acAttRef.AlignmentPoint = New Point3d(-0.3 * skala_faktor, 2.3 * skala_faktor, 0)
 
                                                     Else
                                                         acAttRef.Rotation = kut90
                                                         acAttRef.HorizontalMode = TextHorizontalMode.TextRight
                                                         acAttRef.VerticalMode = TextVerticalMode.TextVerticalMid
-                                                        acAttRef.AlignmentPoint = New Point3d(0.3, 2.3, 0)
+                                                        acAttRef.AlignmentPoint = New Point3d(0.3 * skala_faktor, 2.3 * skala_faktor, 0)
                                                     End If
                                                 End If
                                             End If
@@ -758,7 +758,7 @@ Partial Module Module1_h
 
                                             If TypeOf attRef Is DBText Then
                                                 Dim acAttRef As DBText = attRef
-                                                If Bref_nova.Rotation > 0 And Bref_nova.Rotation < kut180 Then
+                                                If LBseg.Rotation > 0 And LBseg.Rotation < kut180 Then
                                                     If TELVILIO_I_OKNA = 0 Then
                                                         acAttRef.Rotation = (kut90 + kut180)
                                                         acAttRef.HorizontalMode = TextHorizontalMode.TextCenter
@@ -767,7 +767,7 @@ Partial Module Module1_h
                                                         acAttRef.Rotation = (kut90 + kut180)
                                                         acAttRef.HorizontalMode = TextHorizontalMode.TextLeft
                                                         acAttRef.VerticalMode = TextVerticalMode.TextVerticalMid
-                                                        acAttRef.AlignmentPoint = New Point3d(0.3, 2.3, 0)
+                                                        acAttRef.AlignmentPoint = New Point3d(0.3 * skala_faktor, 2.3 * skala_faktor, 0)
                                                     End If
                                                 Else
                                                     If TELVILIO_I_OKNA = 0 Then
@@ -778,7 +778,7 @@ Partial Module Module1_h
                                                         acAttRef.Rotation = kut90
                                                         acAttRef.HorizontalMode = TextHorizontalMode.TextRight
                                                         acAttRef.VerticalMode = TextVerticalMode.TextVerticalMid
-                                                        acAttRef.AlignmentPoint = New Point3d(-0.3, 2.3, 0)
+                                                        acAttRef.AlignmentPoint = New Point3d(-0.3 * skala_faktor, 2.3 * skala_faktor, 0)
                                                     End If
                                                 End If
                                             End If

@@ -55,11 +55,12 @@ Partial Module Module1_h
 
 
             ' Create the line
-            Dim point1 As New Point3d(tocka_x2, tocka_y2, 0)
+            Dim point1 As New Point3d(Double.Parse(tocka_x2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
             ' The line is built here, before the separator adjustment below, so the coordinate
-            ' strings are converted to Double as passed in, using the current culture. Changing
+            ' strings are converted to Double with "," read as the decimal separator, the same as
+            ' ".", whatever the current culture is. Changing
             ' the tocka_ strings afterwards does not move the line.
-            Dim point2 As New Point3d(tocka_x1, tocka_y1, 0)
+            Dim point2 As New Point3d(Double.Parse(tocka_x1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
             ' The line starts at the first point (x1, y1) and ends at the second (x2, y2).
             Dim acLine1 As Line = New Line(point2, point1)
 

@@ -583,8 +583,8 @@ Partial Module Module1_h
                             ' This drops the last five characters of the block's layer name, and
                             ' the result prefixes the label layer. A 12-character layer name
                             ' yields its first 7 characters. A name shorter than five characters
-                            ' gives Left a negative length, which throws.
-                            tekstSkala = Left(acBlkRef.Layer, (acBlkRef.Layer.Length) - 5)
+                            ' yields an empty prefix.
+                            tekstSkala = Left(acBlkRef.Layer, Math.Max(0, (acBlkRef.Layer.Length) - 5))
                             ' This runs before the new labels are appended, so it cannot affect
                             ' them.
                             BRISI_TEKST_RO1(Tekst1, tekstSkala)

@@ -47,9 +47,8 @@ Partial Module Module1_h
                     Dim obj As Entity = DirectCast(tr2.GetObject(CType(id, ObjectId), OpenMode.ForWrite), Entity)
                     Dim blr As BlockReference = DirectCast(obj, BlockReference)
                     Dim brojac_i As Integer = 0
-                    ' This lookup uses the insert's own layer, not lejer_r. An insert on another
-                    ' layer finds no data here and ends the whole run.
-                    Dim existingData As ResultBuffer = obj.GetXDataForApplication(blr.Layer & "_P")
+                    ' This lookup uses lejer_r, the same name the selection filter required.
+                    Dim existingData As ResultBuffer = obj.GetXDataForApplication(lejer_r & "_P")
                     If existingData Is Nothing Then
                         ' Disposing without Commit discards every label already changed in this
                         ' call, not just this insert's.
@@ -199,7 +198,7 @@ Partial Module Module1_h
                     Dim obj As Entity = DirectCast(tr2.GetObject(CType(id, ObjectId), OpenMode.ForWrite), Entity)
                     Dim blr As BlockReference = DirectCast(obj, BlockReference)
                     Dim brojac_i As Integer = 0
-                    Dim existingData As ResultBuffer = obj.GetXDataForApplication(blr.Layer & "_P")
+                    Dim existingData As ResultBuffer = obj.GetXDataForApplication(lejer_r & "_P")
                     If existingData Is Nothing Then
                         tr2.Dispose()
                         Return 0

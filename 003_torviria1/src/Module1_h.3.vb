@@ -79,6 +79,8 @@ Partial Module Module1_h
                         Return "160"
                     ElseIf minimalni_profil <= 180 Then
                         Return "180"
+                    ElseIf minimalni_profil <= 200 Then
+                        Return "200"
                     ElseIf minimalni_profil <= 225 Then
                         Return "225"
                     ElseIf minimalni_profil <= 250 Then

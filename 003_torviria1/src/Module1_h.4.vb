@@ -243,9 +243,9 @@ Partial Module Module1_h
                     Else
 
                         Dim predlozak() As String
-                        ' Empty pieces are not skipped here. For example, "3;" also yields a
-                        ' channel "" named "Kanal_".
-                        predlozak = _broj.Split(";")
+                        ' Empty pieces are skipped here. For example, "3;" yields only the
+                        ' channel "3".
+                        predlozak = _broj.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
 
                         For i_WC = 0 To UBound(predlozak)
 

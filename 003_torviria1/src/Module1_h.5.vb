@@ -17,6 +17,13 @@ Partial Module Module1_h
         ' on, so one bad record or lookup leaves a gap in the tree rather than stopping the
         ' command.
         On Error Resume Next
+        ' The selected channel is kept for the grid below only when the palette shows this drawing.
+        Dim ime_kanala_TextBox1 As String = "", ime_kanala_TextBox2 As String = "", ime_kanala_TextBox3 As String = ""
+        If TRENUTNI_DWG = Bricscad.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Name Then
+            ime_kanala_TextBox1 = mypalleteWD.TextBox1.Text
+            ime_kanala_TextBox2 = mypalleteWD.TextBox2.Text
+            ime_kanala_TextBox3 = mypalleteWD.TextBox3.Text
+        End If
         mypalleteWD.TextBox1.Text = ""
         mypalleteWD.TextBox2.Text = ""
         mypalleteWD.TextBox3.Text = ""
@@ -607,7 +614,7 @@ Partial Module Module1_h
                             brojevi_kanala_povezani_sa_OGRANCIMA_OKNA.Add(BROJEVI_KANALA_OKNA_KANAL(ijk))
                             ' The pending index is queued for removal after the scan, because
                             ' removing now would shift the positions still being walked.
-                            nadjeni_lejeri_OGRANCI.Add(ijk)
+                            If Not nadjeni_lejeri_OGRANCI.Contains(ijk) Then nadjeni_lejeri_OGRANCI.Add(ijk)
 
                         End If
                         redni_broj_cvora += 1
@@ -722,7 +729,7 @@ Partial Module Module1_h
                         ID_povezanih_OKNA.Add(PROSLEDJENA_IMENA_KANALA_OKNA_KANAL(ijk2))
                         IMENA_KANALA_OKNA_KANAL.Add(IMENA_KANALA_OKNA_OGRANCK_KANAL(ijk2))
                         brojevi_kanala_povezani_sa_OGRANCIMA_OKNA.Add(BROJEVI_KANALA_OKNA_KANAL(ijk2))
-                        nadjeni_lejeri_OGRANCI.Add(ijk2)
+                        If Not nadjeni_lejeri_OGRANCI.Contains(ijk2) Then nadjeni_lejeri_OGRANCI.Add(ijk2)
 
                     End If
                 Next
@@ -767,6 +774,9 @@ Partial Module Module1_h
             mypalleteWD.CheckBox7.Visible = True
 
             ' With no channel name in TextBox1 the grid is shown but left empty.
+            mypalleteWD.TextBox1.Text = ime_kanala_TextBox1
+            mypalleteWD.TextBox2.Text = ime_kanala_TextBox2
+            mypalleteWD.TextBox3.Text = ime_kanala_TextBox3
             If mypalleteWD.TextBox1.Text <> "" Then
 
                 mypalleteWD.DataGridView1.Rows.Clear()

@@ -20,10 +20,9 @@ Partial Module Module1_h
     ''' TextBox1 holds broj_s.
     ''' </summary>
     Public Sub v20_izmjeni_paletu_brisi_kanal(ByVal broj_s As String, ByVal naziv_kanala As String)
-        ' A failing statement is skipped and execution continues with the next one. After an
-        ' error, the tree or the parallel lists below can be left partly filled instead of the
-        ' method stopping.
-        On Error Resume Next
+        ' A failing statement ends the rebuild and the error is shown to the user. After an
+        ' error, the tree or the parallel lists below can be left partly filled.
+        On Error GoTo greska_obnove
 
         ' The detail view is hidden while the tree is rebuilt. It is shown again at the end only
         ' when CheckBox8 is checked.
@@ -158,7 +157,7 @@ Partial Module Module1_h
 
                                     Dim element_t
                                     For Each element_t In objid
-                                        Dim blok As Entity = CType(tr.GetObject(element_t, OpenMode.ForWrite), Entity)
+                                        Dim blok As Entity = CType(tr.GetObject(element_t, OpenMode.ForRead), Entity)
                                         Dim j As Double = 0
                                         Dim rb_kanal As ResultBuffer
 
@@ -249,6 +248,7 @@ Partial Module Module1_h
                                         ' channel; otherwise the value is treated as the parent's
                                         ' number.
                                         blok_naziv_kanal = vrati_broj_lejera_ro(KAN_PODACI(0))
+                                        If lista_kanal_BROJ_U1.Contains(br_kable) Or lista_kanal_BROJ_I.Contains(br_kable) Then Continue For
 
                                         If br_kable = blok_naziv_kanal Then
 
@@ -373,7 +373,7 @@ Partial Module Module1_h
 
                                 For Each element_t3 In objid3
 
-                                    Dim blok3 As Entity = CType(tr.GetObject(element_t3, OpenMode.ForWrite), Entity)
+                                    Dim blok3 As Entity = CType(tr.GetObject(element_t3, OpenMode.ForRead), Entity)
 
                                     Dim j As Double = 0
                                     Dim rb_kanal3 As ResultBuffer
@@ -447,6 +447,7 @@ Partial Module Module1_h
                                     Next kn
 
                                     blok_naziv_kanal = vrati_broj_lejera_ro(KAN_PODACI(0))
+                                    If lista_kanal_BROJ_U1.Contains(s_kanal(k)) Or lista_kanal_BROJ_I.Contains(s_kanal(k)) Then Continue For
                                     If s_kanal(k) = blok_naziv_kanal Then
 
                                         lista_kanal_BROJ_U1.Add(blok_naziv_kanal)
@@ -545,7 +546,7 @@ Partial Module Module1_h
         For broj_reda = 0 To lista_kanal_BROJ_I.Count - 1
             For br_kanal = 0 To lista_kanal_BROJ_U1.Count - 1
 
-                If lista_kanal_BROJ_U1(br_kanal) = lista_kanal_BROJ_U(broj_reda) Then
+                If lista_kanal_BROJ_U1(br_kanal) = lista_kanal_BROJ_U(broj_reda) AndAlso Not lista_reda.Contains(broj_reda) Then
 
                     Dim m_stablo As Integer
                     Dim tn As TreeNode
@@ -557,8 +558,8 @@ Partial Module Module1_h
                     m_stablo = 0
 
                     ' m_stablo counts the loop position, so Nodes(m_stablo) is the same node as
-                    ' tn. Matching is by text, so a child is added under every top-level node with
-                    ' that name.
+                    ' tn. Matching is by text, so a child is added under the first top-level node
+                    ' with that name.
                     For Each tn In mypalleteWD.TreeView1.Nodes
 
                         If tn.Text = lista_kanal_IME_U(br_kanal) Then
@@ -625,6 +626,7 @@ Partial Module Module1_h
                             ' Indexes are added in ascending order, which the removal below
                             ' depends on.
                             lista_reda.Add(broj_reda)
+                            Exit For
 
                         End If
 
@@ -826,6 +828,10 @@ Partial Module Module1_h
 
         End If
 
+        Exit Sub
+
+greska_obnove:
+        MsgBox("Ups došlo je do greške pri osvježavanju stabla KANALA: " & Err.Description, MsgBoxStyle.OkOnly, "ESScad - Upozorenje")
 
     End Sub
 

@@ -167,6 +167,7 @@ Module Module1_h
                     Okrugli.Radius = CDec(Podatak11) / 100 * mjerilo / 2
                     Okrugli.Layer = "TELVILIO_RO"
                     acBlkTblRec.AppendEntity(Okrugli)
+                    acTrans.AddNewlyCreatedDBObject(Okrugli, True)
 
                     ' A second ring 0.06 units outside is added only for diameters above 10.
                     ' For "40" the outer radius is 0.2 + 0.06 = 0.26.
@@ -177,6 +178,7 @@ Module Module1_h
                         okrugli2.Radius = CDec(Podatak11) / 100 * mjerilo / 2 + 0.06 * mjerilo
                         okrugli2.Layer = "TELVILIO_RO"
                         acBlkTblRec.AppendEntity(okrugli2)
+                        acTrans.AddNewlyCreatedDBObject(okrugli2, True)
                     End If
                 Else
 
@@ -198,18 +200,22 @@ Module Module1_h
                     Pravo_1.SetDatabaseDefaults(acCurDb)
                     Pravo_1.Layer = "TELVILIO_RO"
                     acBlkTblRec.AppendEntity(Pravo_1)
+                    acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
                     Pravo_1 = New Line(t3, t4)
                     Pravo_1.SetDatabaseDefaults(acCurDb)
                     Pravo_1.Layer = "TELVILIO_RO"
                     acBlkTblRec.AppendEntity(Pravo_1)
+                    acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
                     Pravo_1 = New Line(t4, kraj)
                     Pravo_1.SetDatabaseDefaults(acCurDb)
                     Pravo_1.Layer = "TELVILIO_RO"
                     acBlkTblRec.AppendEntity(Pravo_1)
+                    acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
                     Pravo_1 = New Line(kraj, t2)
                     Pravo_1.SetDatabaseDefaults(acCurDb)
                     Pravo_1.Layer = "TELVILIO_RO"
                     acBlkTblRec.AppendEntity(Pravo_1)
+                    acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
 
                     Dim t5 As Point3d
                     Dim t6 As Point3d
@@ -231,18 +237,22 @@ Module Module1_h
                     If CDec(Podatak11) > 10 Then
                         Pravo_1.Layer = "TELVILIO_RO"
                         acBlkTblRec.AppendEntity(Pravo_1)
+                        acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
                         Pravo_1 = New Line(t7, t8)
                         Pravo_1.SetDatabaseDefaults(acCurDb)
                         Pravo_1.Layer = "TELVILIO_RO"
                         acBlkTblRec.AppendEntity(Pravo_1)
+                        acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
                         Pravo_1 = New Line(t8, t9)
                         Pravo_1.SetDatabaseDefaults(acCurDb)
                         Pravo_1.Layer = "TELVILIO_RO"
                         acBlkTblRec.AppendEntity(Pravo_1)
+                        acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
                         Pravo_1 = New Line(t9, t6)
                         Pravo_1.SetDatabaseDefaults(acCurDb)
                         Pravo_1.Layer = "TELVILIO_RO"
                         acBlkTblRec.AppendEntity(Pravo_1)
+                        acTrans.AddNewlyCreatedDBObject(Pravo_1, True)
                     End If
 
 

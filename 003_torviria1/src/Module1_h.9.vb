@@ -78,14 +78,15 @@ Partial Module Module1_h
                     Dim ltr As LayerTableRecord = New LayerTableRecord
 
                     ltr.Name = ime_l
-                    ' Values up to 260 are used directly as the colour index.
-                    If broj_s <= 260 Then
+                    ' Values up to 256 are used directly as the colour index.
+                    If broj_s <= 256 Then
 
                         ltr.Color = Teigha.Colors.Color.FromColorIndex(ColorMethod.ByAci, CShort(broj_s))
                     Else
                         ' Larger values wrap around modulo 260; for example 300 gives index 40 and
-                        ' 261 gives index 1.
+                        ' 261 gives index 1. A remainder above 256 wraps again modulo 256.
                         pomocni = broj_s Mod 260
+                        If pomocni > 256 Then pomocni = pomocni Mod 256
                         ltr.Color = Teigha.Colors.Color.FromColorIndex(ColorMethod.ByAci, CShort(pomocni))
 
                     End If

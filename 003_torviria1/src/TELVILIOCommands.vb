@@ -127,13 +127,13 @@ Public Class TELVILIOCommands
         mypalleteWD.OpenFileDialog1.FileName = ""
         mypalleteWD.OpenFileDialog1.DefaultExt = ".esscad"
         mypalleteWD.OpenFileDialog1.Filter = "TXT Files (*.esscad*)|*.esscad"
-        mypalleteWD.OpenFileDialog1.Multiselect = True
+        mypalleteWD.OpenFileDialog1.Multiselect = False
         mypalleteWD.OpenFileDialog1.RestoreDirectory = True
         PickStatus = mypalleteWD.OpenFileDialog1.ShowDialog()
 
         If PickStatus = DialogResult.OK Then
 
-            Dim oReader As StreamReader = File.OpenText(mypalleteWD.OpenFileDialog1.FileName)
+            Using oReader As StreamReader = File.OpenText(mypalleteWD.OpenFileDialog1.FileName)
             Dim sr As String
             Dim mString() As String
 
@@ -590,6 +590,7 @@ Public Class TELVILIOCommands
                 End If
             Loop
             oReader.Close()
+            End Using
 
         End If
 
@@ -861,6 +862,9 @@ Public Class TELVILIOCommands
                                     dodaj_upis_u_datoteku("/O" & " " & vrijednost_broj & " " & "@" & vrijednost_td & "@" & boja)
 
                                     If InStr(1, vrijednost_td, ";") = 0 Then
+                                        For j As Integer = 0 To (listatekst.Count - 1)
+                                            If vrijednost_td = listatekst(j) Then upisi_podatke_ro_ili_cijev(vrijednost_td, vrijednost_broj, listaobjid(j))
+                                        Next
 
 
 
@@ -1016,6 +1020,9 @@ Public Class TELVILIOCommands
                                     dodaj_upis_u_datoteku("/O" & " " & naz & " " & "@" & vrijednost_td & "@" & boja)
 
                                     If InStr(1, vrijednost_td, ";") = 0 Then
+                                        For j As Integer = 0 To (listatekst.Count - 1)
+                                            If vrijednost_td = listatekst(j) Then upisi_podatke_ro_ili_cijev(vrijednost_td, naz, listaobjid(j))
+                                        Next
 
 
 

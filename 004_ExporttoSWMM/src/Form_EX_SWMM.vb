@@ -113,8 +113,9 @@ Public Class Form_EX_SWMM
 
                         ' Xdata items are read by position. Item 0 is the application name entry,
                         ' items 1 to 30 go to s1..s30, and anything past item 30 is ignored.
-                        ' s1..s30 are not reset between entities, so a record with fewer items
-                        ' keeps the later fields from the entity read before it.
+                        ' s1..s30 are reset to "0" before each entity, so a record with fewer items
+                        ' leaves the later fields at "0".
+                        s1 = "0" : s2 = "0" : s3 = "0" : s4 = "0" : s5 = "0" : s6 = "0" : s7 = "0" : s8 = "0" : s9 = "0" : s10 = "0" : s11 = "0" : s12 = "0" : s13 = "0" : s14 = "0" : s15 = "0" : s16 = "0" : s17 = "0" : s18 = "0" : s19 = "0" : s20 = "0" : s21 = "0" : s22 = "0" : s23 = "0" : s24 = "0" : s25 = "0" : s26 = "0" : s27 = "0" : s28 = "0" : s29 = "0" : s30 = "0"
                         For Each xDataValue As Teigha.DatabaseServices.TypedValue In xData
                             If n = 1 Then
                                 ' rg
@@ -339,7 +340,7 @@ Public Class Form_EX_SWMM
                             ' Every list below must get exactly one entry per junction so the
                             ' indexes stay aligned. The conduit pass reads tx, ty, tz, okid,
                             ' ispust, slo and pnid by the same i.
-                            If PCDD = 0 Then
+                            If PCDD = 0 And IsNumeric(s24) Then
                                 sObjectIDs.Add(s5) ' id ob
                                 tzk.Add(0) ' broj vodova
                                 ' Positions are stored rounded to 2 decimals, while pipe endpoints
@@ -390,6 +391,7 @@ Public Class Form_EX_SWMM
                             Return
                         End If
 
+                        s1 = "0" : s2 = "0" : s3 = "0" : s4 = "0" : s5 = "0" : s6 = "0" : s7 = "0" : s8 = "0" : s9 = "0" : s10 = "0" : s11 = "0" : s12 = "0" : s13 = "0" : s14 = "0" : s15 = "0" : s16 = "0" : s17 = "0" : s18 = "0" : s19 = "0" : s20 = "0" : s21 = "0" : s22 = "0" : s23 = "0" : s24 = "0" : s25 = "0" : s26 = "0" : s27 = "0" : s28 = "0" : s29 = "0" : s30 = "0"
                         For Each xDataValue As Teigha.DatabaseServices.TypedValue In xData
                             If n = 1 Then
                                 ' rg

@@ -496,7 +496,7 @@ next_i:
     Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
         '   11.02.2016
 
-        On Error Resume Next
+        On Error GoTo greska
 
         Dim txt As String
         txt = ""
@@ -641,6 +641,8 @@ next_i:
                             y = y.Replace(" ", "")
                             z = z.Replace(" ", "")
 
+                            br2 = -1
+
                             'for listview 1 to listview 2
                             For i As Integer = 0 To ListView1.Items.Count - 1
                                 ' Matching compares strings, not numbers. The object's coordinate
@@ -690,7 +692,7 @@ next_i:
                                 End If
                             Next i
 
-                            If br2 <> 0 Then
+                            If br2 >= 0 Then
                                 ' Removing the same index from both lists keeps the pairing by
                                 ' index aligned for the objects that follow.
                                 ListView1.Items.Item(br2).Remove()
@@ -1262,6 +1264,10 @@ next_i:
         ' matched.
         acDoc.Editor.WriteMessage("KONVERTIRANJE ZAVRSENO!!!")
         acDoc.Editor.UpdateScreen()
+        Me.Close()
+        Exit Sub
+greska:
+        MsgBox(Err.Description, MsgBoxStyle.OkOnly, "ESScad")
         Me.Close()
     End Sub
 

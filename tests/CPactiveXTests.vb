@@ -34,7 +34,7 @@ Public Class CPactiveXTests
             Click("Button1")
             Assert.Equal("C:\old\ISSdllv17.exe", Value("CLSID\" & Clsid & "\LocalServer32"))
             Click("Button2")
-            Dim expected = Path.GetDirectoryName(GetType(CP_activeX.Form1).Assembly.Location) & "\ISSdllv17.exe"
+            Dim expected = """" & Path.GetDirectoryName(GetType(CP_activeX.Form1).Assembly.Location) & "\ISSdllv17.exe"""
             Assert.Equal(expected, Value("CLSID\" & Clsid & "\LocalServer32"))
             Assert.Equal(expected, Value("WOW6432Node\CLSID\" & Clsid & "\LocalServer32"))
         Finally

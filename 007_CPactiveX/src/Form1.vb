@@ -22,7 +22,7 @@ Public Class Form1
         ' StartupPath may lack the trailing backslash, e.g. "C:\App" becomes
         ' "C:\App\ISSdllv17.exe".
         If Strings.Right(Putanja, 1) <> "\" Then Putanja = Putanja + "\"
-        Putanja = Putanja + "ISSdllv17.exe"
+        Putanja = """" + Putanja + "ISSdllv17.exe" + """"
 
         Dim Vrijednost As String
         Dim REG_EX1, REG_EX2 As Object
@@ -68,7 +68,7 @@ Public Class Form1
         ' Rebuilt from StartupPath because Putanja still ends with the previous executable name.
         Putanja = Application.StartupPath
         If Strings.Right(Putanja, 1) <> "\" Then Putanja = Putanja + "\"
-        Putanja = Putanja + "WDcaddllv04.exe"
+        Putanja = """" + Putanja + "WDcaddllv04.exe" + """"
 
         'KREIRANJE KLJUCA U REGISTRY-JU ZA SOLVOZA
         REG_EX1 = My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\WDdllv04.klasa_postavke\CLSID", "", Nothing)
@@ -106,7 +106,7 @@ Public Class Form1
         ' Rebuilt from StartupPath because Putanja still ends with the previous executable name.
         Putanja = Application.StartupPath
         If Strings.Right(Putanja, 1) <> "\" Then Putanja = Putanja + "\"
-        Putanja = Putanja + "ESSdllv20.exe"
+        Putanja = """" + Putanja + "ESSdllv20.exe" + """"
 
         'KREIRANJE KLUC U REGISTRY-JU ZA EUSKOLA
         REG_EX1 = My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\ESSdllv20.klasa_racunanje1\CLSID", "", Nothing)

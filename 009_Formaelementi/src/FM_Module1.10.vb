@@ -165,6 +165,8 @@ Partial Module FM_Module1
                     ' rješavam disposable objekte
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             Else
 
@@ -245,6 +247,8 @@ Partial Module FM_Module1
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
 
+                Else
+                    acBlkRef.Dispose()
                 End If
             End If
 
@@ -385,6 +389,8 @@ Partial Module FM_Module1
                     ' rješavam disposable objekte
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             Else
 
@@ -456,6 +462,8 @@ Partial Module FM_Module1
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
 
+                Else
+                    acBlkRef.Dispose()
                 End If
             End If
 

@@ -177,6 +177,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             Else
@@ -271,6 +273,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             End If
         End Using

@@ -45,6 +45,7 @@ Partial Module FM_Module1
                 Dim Oluk As New Arc(O1, 0.1, KUT270, KUT0)
                 Oluk.Center = O1
                 Oluk.SetDatabaseDefaults(db)
+                Oluk.Layer = IME_LEJERA
                 btr.AppendEntity(Oluk)
 
                 Dim gk1 As Point3d = PolarPoint(oPoint1, KUT90, 0.3)
@@ -168,6 +169,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     regTable.Dispose()
                     tr.Dispose()
+                Else
+                    Ref.Dispose()
                 End If
 
             Else
@@ -232,6 +235,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     regTable.Dispose()
                     tr.Dispose()
+                Else
+                    Ref.Dispose()
                 End If
             End If
         End Using

@@ -57,6 +57,7 @@ Partial Module FM_Module1
                 l1k.SetDatabaseDefaults(acCurDb)
                 l1k.Layer = IME_LEJERA
                 bloktbl.AppendEntity(l1k)
+                acTrans1.AddNewlyCreatedDBObject(l1k, True)
 
                 Dim tocka2 As Point3d = PolarPoint(Zaptok, KUT180, 0.3)
                 Dim tocka2a As Point3d = PolarPoint(tocka2, KUT180 + KUT90, 0.24)
@@ -67,6 +68,7 @@ Partial Module FM_Module1
                 l2k.SetDatabaseDefaults(acCurDb)
                 l2k.Layer = IME_LEJERA
                 bloktbl.AppendEntity(l2k)
+                acTrans1.AddNewlyCreatedDBObject(l2k, True)
 
                 Dim tocka3 As Point3d = PolarPoint(Zaptok, KUT90, 0.3)
                 Dim tocka3a As Point3d = PolarPoint(tocka3, KUT90 + KUT90, 0.24)
@@ -77,16 +79,19 @@ Partial Module FM_Module1
                 l3k.SetDatabaseDefaults(acCurDb)
                 l3k.Layer = IME_LEJERA
                 bloktbl.AppendEntity(l3k)
+                acTrans1.AddNewlyCreatedDBObject(l3k, True)
 
                 Dim l4k As New Line(tocka2, tocka1)
                 l4k.SetDatabaseDefaults(acCurDb)
                 l4k.Layer = IME_LEJERA
                 bloktbl.AppendEntity(l4k)
+                acTrans1.AddNewlyCreatedDBObject(l4k, True)
 
                 Dim l5k As New Line(Zaptok, tocka3)
                 l5k.SetDatabaseDefaults(acCurDb)
                 l5k.Layer = IME_LEJERA
                 bloktbl.AppendEntity(l5k)
+                acTrans1.AddNewlyCreatedDBObject(l5k, True)
 
                 Dim tockaxy As Point3d = PolarPoint(Zaptok, KUT270, 0.3)
                 Dim tockaxya As Point3d = PolarPoint(tockaxy, KUT270 + KUT90, 0.24)
@@ -97,11 +102,13 @@ Partial Module FM_Module1
                 l6k.SetDatabaseDefaults(acCurDb)
                 l6k.Layer = IME_LEJERA
                 bloktbl.AppendEntity(l6k)
+                acTrans1.AddNewlyCreatedDBObject(l6k, True)
 
                 Dim l7k As New Line(Zaptok, tockaxy)
                 l7k.SetDatabaseDefaults(acCurDb)
                 l7k.Layer = IME_LEJERA
                 bloktbl.AppendEntity(l7k)
+                acTrans1.AddNewlyCreatedDBObject(l7k, True)
 
 
                 Dim blockID As ObjectId

@@ -164,6 +164,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             Else

@@ -86,6 +86,7 @@ Partial Module FM_Module1
                 ' block ends without Commit and the transaction is rolled back. The block
                 ' definition created above is discarded with it, so a cancelled first placement
                 ' leaves no block behind.
+                If identifikator <> 1 Then VAR_REFERENCA_1.Dispose()
                 If identifikator = 1 Then
                     Dim Tabela_registriranih_aplikacija As RegAppTable
                     Tabela_registriranih_aplikacija = Akcija.GetObject(Tekuca_baza.RegAppTableId, OpenMode.ForRead)
@@ -140,6 +141,7 @@ Partial Module FM_Module1
                 VAR_REFERENCA_1.Rotation = ROTACIJA_OBJEKTA
                 Dim Dinamicki_referentni_objekt As New Class_jig(VAR_REFERENCA_1)
                 Tekuci_dokument.Editor.Drag(Dinamicki_referentni_objekt)
+                If identifikator <> 1 Then VAR_REFERENCA_1.Dispose()
                 If identifikator = 1 Then
                     Dim Tabela_registriranih_aplikacija As RegAppTable
                     Tabela_registriranih_aplikacija = Akcija.GetObject(Tekuca_baza.RegAppTableId, OpenMode.ForRead)
@@ -242,6 +244,7 @@ Partial Module FM_Module1
                 Tekuci_dokument.Editor.Drag(Dinamicki_referentni_objekt)
                 ' Same rule: without identifikator = 1 there is no Commit, and the new definition
                 ' is rolled back.
+                If identifikator <> 1 Then VAR_REFERENCA_1.Dispose()
                 If identifikator = 1 Then
                     Dim Tabela_registriranih_aplikacija As RegAppTable
                     Tabela_registriranih_aplikacija = Akcija.GetObject(Tekuca_baza.RegAppTableId, OpenMode.ForRead)
@@ -286,6 +289,7 @@ Partial Module FM_Module1
                 VAR_REFERENCA_1.Rotation = ROTACIJA_OBJEKTA
                 Dim Dinamicki_referentni_objekt As New Class_jig(VAR_REFERENCA_1)
                 Tekuci_dokument.Editor.Drag(Dinamicki_referentni_objekt)
+                If identifikator <> 1 Then VAR_REFERENCA_1.Dispose()
                 If identifikator = 1 Then
                     Dim Tabela_registriranih_aplikacija As RegAppTable
                     Tabela_registriranih_aplikacija = Akcija.GetObject(Tekuca_baza.RegAppTableId, OpenMode.ForRead)

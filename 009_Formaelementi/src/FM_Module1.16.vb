@@ -81,18 +81,6 @@ Partial Module FM_Module1
                 btr.AppendEntity(l4)
 
 
-                Dim l2 As New Line(p3, p1)
-                l2.SetDatabaseDefaults(acdbase)
-                l2.Layer = IME_LEJERA
-                btr.AppendEntity(l2)
-
-
-                Dim l3 As New Line(p4, p2)
-                l3.SetDatabaseDefaults(acdbase)
-                l3.Layer = IME_LEJERA
-                btr.AppendEntity(l3)
-
-
 
                 '' Block references
                 '' Obtain the ObjectId for our block definition

@@ -36,6 +36,7 @@ Partial Module FM_Module1
                 objC0.Center = pt_Centra0
                 objC0.SetDatabaseDefaults(acCurDb)
                 acBlkTblRec.AppendEntity(objC0)
+                Trans.AddNewlyCreatedDBObject(objC0, True)
 
                 Dim pt2Kr, pt3Kr As New Point3d
 
@@ -50,6 +51,7 @@ Partial Module FM_Module1
                 ' SetDatabaseDefaults.
                 obj2.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(obj2)
+                Trans.AddNewlyCreatedDBObject(obj2, True)
 
                 Dim objId1 As ObjectId = acBlkTbl.Item(acBlkTblRec.Name)
                 Dim acBlkRef As New BlockReference(pt_Korisnika, objId1)

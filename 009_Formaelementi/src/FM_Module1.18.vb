@@ -271,7 +271,7 @@ Partial Module FM_Module1
         Dim s4 As String = TimeOfDay.Hour.ToString
         Dim s5 As String = TimeOfDay.Minute.ToString
         Dim s6 As String = TimeOfDay.Second.ToString
-        Dim s7 As String = TimeOfDay.Millisecond.ToString
+        Dim s7 As String = DateTime.Now.Millisecond.ToString
         Dim sr As String = s1 + s2 + s3 + s4 + s5 + s6 + s7
         Return sr
     End Function

@@ -213,6 +213,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     regTable.Dispose()
                     tr.Dispose()
+                Else
+                    br.Dispose()
                 End If
             Else
                 ' Same placement and tagging as the branch above, without rebuilding the geometry.
@@ -276,6 +278,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     regTable.Dispose()
                     tr.Dispose()
+                Else
+                    br.Dispose()
                 End If
             End If
         End Using

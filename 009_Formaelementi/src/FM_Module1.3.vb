@@ -44,19 +44,13 @@ Partial Module FM_Module1
                 acBlkTbl.Add(acBlkTblRec)
                 acTrans.AddNewlyCreatedDBObject(acBlkTblRec, True)
 
-                ' The normal is UCS X cross UCS Y, so the ellipse lies in the current UCS plane.
-                Dim dX As Vector3d = acDB.Ucsxdir
-                Dim dY As Vector3d = acDB.Ucsydir
-                Dim dNrml = dX.CrossProduct(dY)
-
-                Dim dNrmlzd As Vector3d = dNrml.GetNormal
-
-
-                ' This is a closed ellipse (0 to 2*PI) with a major half axis of 0.15 along Y and
-                ' a ratio of 0.5, which gives a minor half axis of 0.075.
-                Dim acSol3D As New Ellipse(basePt, dNrmlzd, New Vector3d(0, 0.15, 0), 0.5, 0, 2 * PI)
+                ' This is a closed ellipse (0 to 2*PI) in the block's XY plane, as the lines below,
+                ' with a major half axis of 0.15 along Y and a ratio of 0.5, which gives a minor
+                ' half axis of 0.075.
+                Dim acSol3D As New Ellipse(basePt, Vector3d.ZAxis, New Vector3d(0, 0.15, 0), 0.5, 0, 2 * PI)
 
                 acBlkTblRec.AppendEntity(acSol3D)
+                acTrans.AddNewlyCreatedDBObject(acSol3D, True)
 
 
                 ' With KUT0 along X, L1 is at (0.3, 0). Its _1/_2 points are 0.2 below and above,
@@ -79,21 +73,25 @@ Partial Module FM_Module1
                 linija.SetDatabaseDefaults(acDB)
                 linija.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(linija)
+                acTrans.AddNewlyCreatedDBObject(linija, True)
 
                 linija = New Line(L1_2, L2_1)
                 linija.SetDatabaseDefaults(acDB)
                 linija.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(linija)
+                acTrans.AddNewlyCreatedDBObject(linija, True)
 
                 linija = New Line(L1_1_1, L1_2_1)
                 linija.SetDatabaseDefaults(acDB)
                 linija.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(linija)
+                acTrans.AddNewlyCreatedDBObject(linija, True)
 
                 linija = New Line(L2_1_1, L2_2_1)
                 linija.SetDatabaseDefaults(acDB)
                 linija.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(linija)
+                acTrans.AddNewlyCreatedDBObject(linija, True)
 
 
                 Dim btrID As ObjectId = acBlkTbl(acBlkTblRec.Name)
@@ -240,6 +238,8 @@ Partial Module FM_Module1
 
                     acTrans.Dispose()
 
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             End If

@@ -33,7 +33,7 @@ Partial Public Module FM_Module1
                 Dim kruzic As Arc
 
                 kruzic = New Arc(tocka0, 0.15, KUT90, KUT270)
-                kruzic.SetDatabaseDefaults(db)
+                kruzic.SetDatabaseDefaults(db) : kruzic.Layer = IME_LEJERA
                 tr.AppendEntity(kruzic)
 
                 ' The end points sit 0.3 on either side of the centre. Each end cap runs 0.24 to

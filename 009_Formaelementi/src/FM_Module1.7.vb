@@ -41,6 +41,7 @@ Partial Module FM_Module1
                 entCir.Center = basePt
                 entCir.Radius = 0.3
                 tr.AppendEntity(entCir)
+                lock.AddNewlyCreatedDBObject(entCir, True)
 
                 Dim entCir1 As Teigha.DatabaseServices.Circle
                 entCir1 = New Teigha.DatabaseServices.Circle
@@ -48,6 +49,7 @@ Partial Module FM_Module1
                 entCir1.Center = basePt
                 entCir1.Radius = 0.1
                 tr.AppendEntity(entCir1)
+                lock.AddNewlyCreatedDBObject(entCir1, True)
 
                 ' The lookup by name returns the id of the record added just above, so the
                 ' reference points at the new definition.
@@ -284,12 +286,14 @@ Partial Module FM_Module1
                 ' layer.
                 entLin1.Layer = IME_LEJERA
                 tr.AppendEntity(entLin1)
+                lock.AddNewlyCreatedDBObject(entLin1, True)
                 ' entLin1 is reused for the second line. The first line has already been appended
                 ' to the block record, so reassigning the variable does not remove it.
                 entLin1 = New Teigha.DatabaseServices.Line(pt7, pt8)
                 entLin1.SetDatabaseDefaults(db)
                 entLin1.Layer = IME_LEJERA
                 tr.AppendEntity(entLin1)
+                lock.AddNewlyCreatedDBObject(entLin1, True)
 
                 Dim btr As Teigha.DatabaseServices.ObjectId = acBlkTbl(tr.Name)
                 Dim objBlref As Teigha.DatabaseServices.BlockReference = _

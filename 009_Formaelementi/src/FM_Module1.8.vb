@@ -53,8 +53,10 @@ Partial Module FM_Module1
                 Luk4.Center = ptCen5
 
                 Luk4.SetDatabaseDefaults(db)
+                Luk4.Layer = IME_LEJERA
 
                 blkDef.AppendEntity(Luk4)
+                tr.AddNewlyCreatedDBObject(Luk4, True)
 
                 Dim ptKraj1 As Point3d = PolarPoint(ptOrigin, KUT45, 0.3)
                 Dim ptKraj2 As Point3d = PolarPoint(ptOrigin, KUT180, 0.3)
@@ -71,6 +73,7 @@ Partial Module FM_Module1
                 linija.SetDatabaseDefaults(db)
                 linija.Layer = IME_LEJERA
                 blkDef.AppendEntity(linija)
+                tr.AddNewlyCreatedDBObject(linija, True)
 
                 'Linija2
                 linija = New Line(ptKraj2, ptPocetak2)
@@ -78,6 +81,7 @@ Partial Module FM_Module1
                 linija.SetDatabaseDefaults(db)
                 linija.Layer = IME_LEJERA
                 blkDef.AppendEntity(linija)
+                tr.AddNewlyCreatedDBObject(linija, True)
 
                 blkRecId = btl(blkDef.Name)
 
@@ -264,8 +268,10 @@ Partial Module FM_Module1
                 Luk4.Center = ptCen5
 
                 Luk4.SetDatabaseDefaults(db)
+                Luk4.Layer = IME_LEJERA
 
                 blkDef.AppendEntity(Luk4)
+                tr.AddNewlyCreatedDBObject(Luk4, True)
 
                 Dim ptKraj1 As Point3d = PolarPoint(ptOrigin, KUT90, 0.3)
                 Dim ptKraj2 As Point3d = PolarPoint(ptOrigin, KUT180, 0.3)
@@ -280,6 +286,7 @@ Partial Module FM_Module1
                 linija.SetDatabaseDefaults(db)
                 linija.Layer = IME_LEJERA
                 blkDef.AppendEntity(linija)
+                tr.AddNewlyCreatedDBObject(linija, True)
 
                 'Linija2
                 linija = New Line(ptKraj2, ptPocetak2)
@@ -287,6 +294,7 @@ Partial Module FM_Module1
                 linija.SetDatabaseDefaults(db)
                 linija.Layer = IME_LEJERA
                 blkDef.AppendEntity(linija)
+                tr.AddNewlyCreatedDBObject(linija, True)
 
                 blkRecId = btl(blkDef.Name)
 

@@ -134,6 +134,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     regTable.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             Else
                 Dim xx As String
@@ -360,6 +362,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     regTable.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             Else
                 Dim xx As String

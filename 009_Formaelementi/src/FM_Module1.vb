@@ -67,6 +67,7 @@ Partial Module FM_Module1
         g.TranslateTransform(-bmp.Width / 2, -bmp.Height / 2)
         ' nacrtaj Sliku
         g.DrawImage(bmp, New Point(0, 0))
+        g.Dispose()
         Return rotatedImage
     End Function
 
@@ -110,6 +111,7 @@ Partial Module FM_Module1
                     layerTableRecord.IsHidden = False
                     layerTableRecord.IsLocked = False
                     layerTableRecord.IsOff = False
+                    trans.Commit()
                     Return True
                 End If
 
@@ -171,21 +173,25 @@ Partial Module FM_Module1
                 line1.SetDatabaseDefaults(db)
                 line1.Layer = IME_LEJERA
                 btr.AppendEntity(line1)
+                trans.AddNewlyCreatedDBObject(line1, True)
 
                 Dim line2 As New Line(p7, p9)
                 line2.SetDatabaseDefaults(db)
                 line2.Layer = IME_LEJERA
                 btr.AppendEntity(line2)
+                trans.AddNewlyCreatedDBObject(line2, True)
 
                 Dim line3 As New Line(p6, p8)
                 line3.SetDatabaseDefaults(db)
                 line3.Layer = IME_LEJERA
                 btr.AppendEntity(line3)
+                trans.AddNewlyCreatedDBObject(line3, True)
 
                 Dim line4 As New Line(p10, p12)
                 line4.SetDatabaseDefaults(db)
                 line4.Layer = IME_LEJERA
                 btr.AppendEntity(line4)
+                trans.AddNewlyCreatedDBObject(line4, True)
 
                 Dim objID As ObjectId = bt(btr.Name)
                 Dim blkRef As New BlockReference(ins_pt, objID)

@@ -50,7 +50,7 @@ Public Class Form_OBJEKT
                 Dim pt As New Teigha.Geometry.Point3d(0.0, 0.0, 0.0)
 
                 ' get BlockTable from the Database
-                Dim bt As BlockTable = CType(CType(dwg.BlockTableId, ObjectId).GetObject(OpenMode.ForWrite), BlockTable)
+                Dim bt As BlockTable = CType(CType(dwg.BlockTableId, ObjectId).GetObject(OpenMode.ForRead), BlockTable)
 
                 ' Check the block name, and create it if it doesn't exist
                 Dim newBlockName As String = "VS" & Timedate() & "block"
@@ -90,7 +90,7 @@ Public Class Form_OBJEKT
 
                 Dim col As New ObjectIdCollection()
                 For Each pair As IdPair In map
-                    Dim blkItem As Entity = Tr.GetObject(pair.Value, OpenMode.ForWrite)
+                    Dim blkItem As Entity = TryCast(Tr.GetObject(pair.Value, OpenMode.ForWrite), Entity)
                     If blkItem IsNot Nothing Then
 
                         ' Layer 0 with colour ByBlock makes each cloned item take its layer and

@@ -68,6 +68,7 @@ Public Shared Sub ESSupisterena()
 
 
         Application.ShowModalDialog(csvf)
+        csvf.Dispose()
         SetFocus(Application.MainWindow.Handle)
     End Sub
 

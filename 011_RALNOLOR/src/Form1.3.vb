@@ -417,15 +417,15 @@ Partial Public Class Form1
                             ' This keeps the part of the angle above the last 45° step (π/4 ≈
                             ' 0.785398163). Example: a line at 100° (1.7453 rad) gives 1.7453 −
                             ' 1.5708 = 0.1745 rad, which is 10°.
-                            If kutt > 0 And kutt < 0.785398163 Then kut_zaokreta = kutt
-                            If kutt > 0.785398163 And kutt < 1.570796327 Then kut_zaokreta = kutt - 0.785398163
-                            If kutt > 1.570796327 And kutt < 2.35619449 Then kut_zaokreta = kutt - 1.570796327
-                            If kutt > 2.35619449 And kutt < 3.141592654 Then kut_zaokreta = kutt - 2.35619449
-                            If kutt > 3.141592654 And kutt < 3.926990817 Then kut_zaokreta = kutt - 3.141592654
-                            If kutt > 3.926990817 And kutt < 4.71238898 Then kut_zaokreta = kutt - 3.926990817
-                            If kutt > 4.71238898 And kutt < 5.497787144 Then kut_zaokreta = kutt - 4.71238898
+                            If kutt > 0 And kutt < Math.PI / 4 Then kut_zaokreta = kutt
+                            If kutt > Math.PI / 4 And kutt < Math.PI / 2 Then kut_zaokreta = kutt - Math.PI / 4
+                            If kutt > Math.PI / 2 And kutt < 3 * Math.PI / 4 Then kut_zaokreta = kutt - Math.PI / 2
+                            If kutt > 3 * Math.PI / 4 And kutt < Math.PI Then kut_zaokreta = kutt - 3 * Math.PI / 4
+                            If kutt > Math.PI And kutt < 5 * Math.PI / 4 Then kut_zaokreta = kutt - Math.PI
+                            If kutt > 5 * Math.PI / 4 And kutt < 3 * Math.PI / 2 Then kut_zaokreta = kutt - 5 * Math.PI / 4
+                            If kutt > 3 * Math.PI / 2 And kutt < 7 * Math.PI / 4 Then kut_zaokreta = kutt - 3 * Math.PI / 2
                             ' There is no upper bound here because the angle is always below 2π.
-                            If kutt > 5.497787144 Then kut_zaokreta = kutt - 5.497787144
+                            If kutt > 7 * Math.PI / 4 Then kut_zaokreta = kutt - 7 * Math.PI / 4
 
                             ' 57.2957795 is degrees per radian. The result is rounded to whole
                             ' degrees for display only; the rotation itself uses the unrounded

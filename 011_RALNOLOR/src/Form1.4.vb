@@ -42,9 +42,9 @@ Partial Public Class Form1
                 ' form height 401 give 540 - 200.5 = 339.5, stored as 340.
                 Dim hgt As Integer = scr.WorkingArea.Height / 2 - Me.Height / 2
                 Dim wdt As Integer = scr.WorkingArea.Width / 2 - Me.Width / 2
-                ' The offset is added to the screen's top-left corner, so monitors at negative
+                ' The offset is added to the working area's top-left corner, so monitors at negative
                 ' coordinates work too.
-                Me.Location = scr.Bounds.Location + New Point(wdt, hgt)
+                Me.Location = scr.WorkingArea.Location + New Point(wdt, hgt)
                 Exit For
             End If
         Next

@@ -32,7 +32,7 @@ Public Class Form10_b
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         'ispis tablice na crtež
-        On Error Resume Next
+        On Error GoTo greska
         Dim doc As Document = Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
         Dim AcBlkTab As BlockTable
@@ -440,10 +440,9 @@ Public Class Form10_b
                 dd.Height = 0.2 * visina_slova
                 dd.WidthFactor = 0.8
                 ' Cell indexes follow the order the columns were added in the designer, so
-                ' Cells(2) is Column6 (material) and Cells(3) is Column3 (sewer type). Under On
-                ' Error Resume Next, a cell whose Value is Nothing makes this assignment fail and
-                ' be skipped, and the text is still appended without that string.
-                dd.TextString = DataGridView1.Rows(i).Cells(0).Value.ToString
+                ' Cells(2) is Column6 (material) and Cells(3) is Column3 (sewer type). A cell
+                ' whose Value is Nothing gives an empty string, and the text is still appended.
+                dd.TextString = Convert.ToString(DataGridView1.Rows(i).Cells(0).Value)
                 AcBlkTblRcd.AppendEntity(dd)
                 tr.AddNewlyCreatedDBObject(dd, True)
 
@@ -457,7 +456,7 @@ Public Class Form10_b
                 dd.Rotation = 0
                 dd.Height = 0.2 * visina_slova
                 dd.WidthFactor = 0.8
-                dd.TextString = DataGridView1.Rows(i).Cells(1).Value.ToString
+                dd.TextString = Convert.ToString(DataGridView1.Rows(i).Cells(1).Value)
                 AcBlkTblRcd.AppendEntity(dd)
                 tr.AddNewlyCreatedDBObject(dd, True)
 
@@ -471,7 +470,7 @@ Public Class Form10_b
                 dd.Rotation = 0
                 dd.Height = 0.2 * visina_slova
                 dd.WidthFactor = 0.8
-                dd.TextString = DataGridView1.Rows(i).Cells(2).Value.ToString
+                dd.TextString = Convert.ToString(DataGridView1.Rows(i).Cells(2).Value)
                 AcBlkTblRcd.AppendEntity(dd)
                 tr.AddNewlyCreatedDBObject(dd, True)
 
@@ -485,7 +484,7 @@ Public Class Form10_b
                 dd.Rotation = 0
                 dd.Height = 0.2 * visina_slova
                 dd.WidthFactor = 0.8
-                dd.TextString = DataGridView1.Rows(i).Cells(3).Value.ToString
+                dd.TextString = Convert.ToString(DataGridView1.Rows(i).Cells(3).Value)
                 AcBlkTblRcd.AppendEntity(dd)
                 tr.AddNewlyCreatedDBObject(dd, True)
 
@@ -499,7 +498,7 @@ Public Class Form10_b
                 dd.Rotation = 0
                 dd.Height = 0.2 * visina_slova
                 dd.WidthFactor = 0.8
-                dd.TextString = DataGridView1.Rows(i).Cells(4).Value.ToString
+                dd.TextString = Convert.ToString(DataGridView1.Rows(i).Cells(4).Value)
                 AcBlkTblRcd.AppendEntity(dd)
                 tr.AddNewlyCreatedDBObject(dd, True)
 
@@ -513,7 +512,7 @@ Public Class Form10_b
                 dd.Rotation = 0
                 dd.Height = 0.2 * visina_slova
                 dd.WidthFactor = 0.8
-                dd.TextString = DataGridView1.Rows(i).Cells(5).Value.ToString
+                dd.TextString = Convert.ToString(DataGridView1.Rows(i).Cells(5).Value)
                 AcBlkTblRcd.AppendEntity(dd)
                 tr.AddNewlyCreatedDBObject(dd, True)
 
@@ -546,6 +545,9 @@ Public Class Form10_b
         doc2.SendStringToExecute(Chr(27) + Chr(27), True, False, False)
 
         Exit Sub
+
+greska:
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation)
 
 
     End Sub

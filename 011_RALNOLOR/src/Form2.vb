@@ -19,6 +19,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
         End If
         If strObjekat = "relbow45" Then
@@ -122,6 +124,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
         End If
         If strObjekat = "relbow45" Then
@@ -225,6 +229,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
         End If
         If strObjekat = "relbow45" Then
@@ -328,6 +334,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
         End If
         If strObjekat = "relbow45" Then
@@ -432,6 +440,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
 
         End If
@@ -536,6 +546,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
         End If
         If strObjekat = "relbow45" Then
@@ -639,6 +651,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
         End If
         If strObjekat = "relbow45" Then
@@ -742,6 +756,8 @@ Public Class Form2
                 SetFocus(Application.MainWindow.Handle)
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             Catch ex As Gssoft.Gscad.Runtime.Exception
+                MsgBox(ex.Message)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Chr(27) & Chr(27), True, False, False)
             End Try
         End If
         If strObjekat = "relbow45" Then

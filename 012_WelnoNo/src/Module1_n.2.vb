@@ -183,50 +183,42 @@ Partial Module Module1_n
 								' Each string is a ";"-separated list with one entry per floor
 								' row, so swapping entries c11 and c11+1 matches the row swap.
 								' Example: A = "1;2;3" with c11 = 0 becomes "2;1;3".
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then A = a2(m) Else A = A & ";" & a2(m)
 								Next
 								a2 = C.Split(";")
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then C = a2(m) Else C = C & ";" & a2(m)
 								Next
 								a2 = D1.Split(";")
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then D1 = a2(m) Else D1 = D1 & ";" & a2(m)
 								Next
 								a2 = E.Split(";")
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then E = a2(m) Else E = E & ";" & a2(m)
 								Next
 								a2 = F.Split(";")
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then F = a2(m) Else F = F & ";" & a2(m)
 								Next
 								a2 = G.Split(";")
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then G = a2(m) Else G = G & ";" & a2(m)
 								Next
 								a2 = Kota.Split(";")
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then Kota = a2(m) Else Kota = Kota & ";" & a2(m)
 								Next
 								a2 = kota1.Split(";")
-								TTT1 = a2(c11) : TTT2 = a2(c11 + 1)
-								a2(c11 + 1) = TTT1 : a2(c11) = TTT2
+								If UBound(a2) > c11 Then TTT1 = a2(c11) : TTT2 = a2(c11 + 1) : a2(c11 + 1) = TTT1 : a2(c11) = TTT2
 								For m = 0 To UBound(a2) Step 1
 									If m = 0 Then kota1 = a2(m) Else kota1 = kota1 & ";" & a2(m)
 								Next

@@ -81,9 +81,9 @@ Partial Module Module1_n
             End If
 
             ' InStr gives 0 for an empty or Nothing string as well as for one without a semicolon,
-            ' so all of these fall back to the defaults. Only the K string is tested before both
+            ' so all of these fall back to the defaults. Both strings are tested before they
             ' are split.
-            If InStr(1, returnedVal, ";") = 0 Then
+            If InStr(1, returnedVal, ";") = 0 OrElse InStr(1, returnedVal1, ";") = 0 Then
                 'ako nema ocitalo podatak
                 SAMING_K(0) = 3.6
                 SAMING_K(1) = 0.5

@@ -161,9 +161,8 @@ Partial Module Module1_n
                     Dim ucs_new As Teigha.Geometry.Matrix3d
 
 
-                    ' Reuse path: an existing definition for this file and layer. This path
-                    ' appends to model space, while the new-definition path below appends to the
-                    ' current space.
+                    ' Reuse path: an existing definition for this file and layer. Like the
+                    ' new-definition path below, this path appends to the current space.
                     If acBlkTbl.Has(myBlock) = True Then
 
                         pBlock = acBlkTbl.Item(myBlock)
@@ -194,6 +193,7 @@ Partial Module Module1_n
                         ' Drag was not accepted. The transaction ends without Commit, so the
                         ' reference is never added to the drawing.
                         If identifikator = 0 Then
+                            pBlockRef.Dispose()
                             acTrans.Dispose()
                             Bricscad.ApplicationServices.Application.SetSystemVariable("INSUNITS", vObjInsUnits)
                             Exit Sub
@@ -204,7 +204,7 @@ Partial Module Module1_n
 
                         pBlockRef.SetDatabaseDefaults(db)
 
-                        acCurSpaceBlkTblRec = acTrans.GetObject(acBlkTbl(Teigha.DatabaseServices.BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                        acCurSpaceBlkTblRec = acTrans.GetObject(db.CurrentSpaceId, OpenMode.ForWrite)
                         acCurSpaceBlkTblRec.AppendEntity(pBlockRef)
                         acTrans.AddNewlyCreatedDBObject(pBlockRef, True)
                         ' This must follow AppendEntity and AddNewlyCreatedDBObject, because the

@@ -33,8 +33,8 @@ Partial Module Module1_n
                 MsgBox("Označite etazu u izborniku prije pritiska na alat!", MsgBoxStyle.OkOnly, Naziv_aplikacije)
                 Exit Sub
             End If
-            ' The command is refused when the name in the first palette row is "Nivo0".
-            If (mypalleteWD.ListView1.Items(0).SubItems(1).Text = "Nivo0") Then
+            ' The command is refused when the name in the selected palette row is "Nivo0".
+            If (mypalleteWD.ListView1.Items(selIndex).SubItems(1).Text = "Nivo0") Then
                 MsgBox("Nije moguće mijenjati Nivo0, potrebno je dodati vlastitu etažu!", MsgBoxStyle.OkOnly, Naziv_aplikacije)
                 Exit Sub
             End If
@@ -358,10 +358,12 @@ Partial Module Module1_n
                                     ' the list is rejoined with ";". For example, "a;b;c" with
                                     ' selIndex 2 becomes "a;c;b". The entry count is unchanged.
                                     Niz = grani1.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani1 = Niz(i)
@@ -372,10 +374,12 @@ Partial Module Module1_n
                                     ' The same exchange is applied to all eight lists so that
                                     ' every per-storey value moves together with its row.
                                     Niz = grani2.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani2 = Niz(i)
@@ -384,10 +388,12 @@ Partial Module Module1_n
                                         End If
                                     Next
                                     Niz = grani3.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani3 = Niz(i)
@@ -396,10 +402,12 @@ Partial Module Module1_n
                                         End If
                                     Next
                                     Niz = grani4.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani4 = Niz(i)
@@ -408,10 +416,12 @@ Partial Module Module1_n
                                         End If
                                     Next
                                     Niz = grani5.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani5 = Niz(i)
@@ -420,10 +430,12 @@ Partial Module Module1_n
                                         End If
                                     Next
                                     Niz = grani6.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani6 = Niz(i)
@@ -432,10 +444,12 @@ Partial Module Module1_n
                                         End If
                                     Next
                                     Niz = grani7.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani7 = Niz(i)
@@ -444,10 +458,12 @@ Partial Module Module1_n
                                         End If
                                     Next
                                     Niz = grani8.Split(";")
-                                    s1 = Niz(selIndex)
-                                    s2 = Niz(selIndex - 1)
-                                    Niz(selIndex - 1) = s1
-                                    Niz(selIndex) = s2
+                                    If UBound(Niz) >= selIndex Then
+                                        s1 = Niz(selIndex)
+                                        s2 = Niz(selIndex - 1)
+                                        Niz(selIndex - 1) = s1
+                                        Niz(selIndex) = s2
+                                    End If
                                     For i = 0 To UBound(Niz)
                                         If i = 0 Then
                                             grani8 = Niz(i)

@@ -94,6 +94,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images.Item(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            image2.Dispose()
 
         End If
 

@@ -104,6 +104,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image2.Dispose()
 
         End If
         ' This key picks the profile list for the fitting; it is loaded before the side-view
@@ -142,6 +143,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image3.Dispose()
 
         End If
 
@@ -231,6 +233,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image2.Dispose()
 
         End If
         ISPUNI_LISTVIEW_SA_PROFILIMA("LUK")
@@ -259,6 +262,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image3.Dispose()
 
         End If
 
@@ -346,6 +350,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image2.Dispose()
 
         End If
         ISPUNI_LISTVIEW_SA_PROFILIMA("RACVA")
@@ -374,6 +379,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image3.Dispose()
 
         End If
         SetFocus(Bricscad.ApplicationServices.Application.MainWindow.Handle)
@@ -457,6 +463,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image2.Dispose()
 
         End If
         ' The 45° bend uses the same "LUK" profile list as the 90° elbow.
@@ -486,6 +493,7 @@ Partial Public Class Paleta1
 
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            Image3.Dispose()
 
         End If
 

@@ -56,6 +56,7 @@ Partial Public Class Paleta1
         SetFocus(Bricscad.ApplicationServices.Application.MainWindow.Handle)
         Dim acDoc As Document
         acDoc = Application.DocumentManager.MdiActiveDocument
+        If acDoc Is Nothing Then Exit Sub
         acDoc.SendStringToExecute(Chr(27) + Chr(27), True, False, False)
         acDoc.SendStringToExecute("ISSLINIJAO ", True, False, False)
     End Sub

@@ -30,7 +30,13 @@ Public Class insertBlock
     ''' </summary>
     Public Function StartJig() As PromptPointResult
         Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        myPR = ed.Drag(Me)
+        Try
+            myPR = ed.Drag(Me)
+        Finally
+            For Each ent As Entity In New Entity() {myLine_p, CIR1, CIR_C1, CIR_C2, CIR_C3, CIR_C4, CIR_C5, CIR_C6, CIR_C7, CIR_C8, CIR_C9, MELREMEXText1, MELREMEXText2}
+                ent.Dispose()
+            Next
+        End Try
 
         Do
             Dim ps As PromptStatus = myPR.Status

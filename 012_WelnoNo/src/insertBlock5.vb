@@ -599,7 +599,7 @@ Public Class insertBlock5
             If (PROFIL_PUBLIC = "250/250") Then
                 iZLAz_DY_V = 26.86
                 iZLAz_DY_H = 39.55
-                iZLAz_GRANE_V = 50.06
+                iZLAz_GRANE_V = 35.69
                 iZLAz_GRANE_H = 25.23
             End If
             If (PROFIL_PUBLIC = "50/32") Then
@@ -759,7 +759,7 @@ Public Class insertBlock5
             If (PROFIL_PUBLIC = "250/250") Then
                 iZLAz_DY_V = 26.86
                 iZLAz_DY_H = 39.55
-                iZLAz_GRANE_V = 50.06
+                iZLAz_GRANE_V = 35.69
                 iZLAz_GRANE_H = 25.23
             End If
             If (PROFIL_PUBLIC = "50/32") Then

@@ -43,6 +43,7 @@ Class EditorSample_2
                                 ctx.DrawContext.Geometry.Circle(din_pt3_druga_t_crtanje, 3, Vector3d.ZAxis)
                                 objekt = linija
                                 ES_LIN_PM_ID = linija.ObjectId
+                                temp = linija.Layer
                             End If
 
                             ' The first Line found ends the search, whatever its layer.

@@ -177,8 +177,8 @@ Partial Module Module1_WD
                         ' as many entries.
                         For j As Integer = 0 To UBound(linija)
 
-                            myform2.DataGridView1.Rows.Add()
-                            myform2.DataGridView1.Rows(j).Cells(1).Value = linija(j)
+                            Dim red As Integer = myform2.DataGridView1.Rows.Add()
+                            myform2.DataGridView1.Rows(red).Cells(1).Value = linija(j)
                             LIST_Naziv_1.Add(linija(j))
 
                             LIST_Visina_2.Add(linija_1(j))

@@ -825,6 +825,78 @@ Partial Module Module1_WD
                                 sloj_za_potragu_2 = "TL" & sloj_za_potragu_2
                             End If
 
+                            ' The selected pipe is preset once before the searches, so its group
+                            ' keeps a checked radio button even when neither search finds anything.
+                            If "HL" = Left(DN1, 2) Then
+                                If hidro_duzina = "15" Or
+                                    hidro_duzina = "20" Or
+                                    hidro_duzina = "25" Or
+                                    hidro_duzina = "32" Or
+                                    hidro_duzina = "40" Or
+                                    hidro_duzina = "50" Or
+                                    hidro_duzina = "63" Then
+
+                                    If hidro_duzina = "15" Then b.RadioButton1.Checked = True
+                                    If hidro_duzina = "20" Then b.RadioButton2.Checked = True
+                                    If hidro_duzina = "25" Then b.RadioButton3.Checked = True
+                                    If hidro_duzina = "32" Then b.RadioButton4.Checked = True
+                                    If hidro_duzina = "40" Then b.RadioButton5.Checked = True
+                                    If hidro_duzina = "50" Then b.RadioButton6.Checked = True
+                                    If hidro_duzina = "63" Then b.RadioButton7.Checked = True
+
+                                Else
+                                    b.RadioButton8.Checked = True
+                                    b.NumericUpDown2.Value = CDec(hidro_duzina)
+
+                                End If
+                            End If
+                            If "TL" = Left(DN1, 2) Then
+                                If hidro_duzina = "15" Or
+                                    hidro_duzina = "20" Or
+                                    hidro_duzina = "25" Or
+                                    hidro_duzina = "32" Or
+                                    hidro_duzina = "40" Or
+                                    hidro_duzina = "50" Or
+                                    hidro_duzina = "63" Then
+
+                                    If hidro_duzina = "15" Then b.RadioButton17.Checked = True
+                                    If hidro_duzina = "20" Then b.RadioButton18.Checked = True
+                                    If hidro_duzina = "25" Then b.RadioButton19.Checked = True
+                                    If hidro_duzina = "32" Then b.RadioButton20.Checked = True
+                                    If hidro_duzina = "40" Then b.RadioButton21.Checked = True
+                                    If hidro_duzina = "50" Then b.RadioButton22.Checked = True
+                                    If hidro_duzina = "63" Then b.RadioButton23.Checked = True
+
+                                Else
+                                    b.RadioButton24.Checked = True
+                                    b.NumericUpDown4.Value = CDec(hidro_duzina)
+
+                                End If
+                            End If
+                            If "HT" = Left(DN1, 2) Then
+                                If hidro_duzina = "15" Or
+                                    hidro_duzina = "20" Or
+                                    hidro_duzina = "25" Or
+                                    hidro_duzina = "32" Or
+                                    hidro_duzina = "40" Or
+                                    hidro_duzina = "50" Or
+                                    hidro_duzina = "63" Then
+
+                                    If hidro_duzina = "15" Then b.RadioButton9.Checked = True
+                                    If hidro_duzina = "20" Then b.RadioButton10.Checked = True
+                                    If hidro_duzina = "25" Then b.RadioButton11.Checked = True
+                                    If hidro_duzina = "32" Then b.RadioButton12.Checked = True
+                                    If hidro_duzina = "40" Then b.RadioButton13.Checked = True
+                                    If hidro_duzina = "50" Then b.RadioButton14.Checked = True
+                                    If hidro_duzina = "63" Then b.RadioButton15.Checked = True
+
+                                Else
+                                    b.RadioButton16.Checked = True
+                                    b.NumericUpDown3.Value = CDec(hidro_duzina)
+
+                                End If
+                            End If
+
                             Dim myObjectIdCollection4 As New ObjectIdCollection
                             Dim oTypes2 As TypedValue() = New TypedValue(1) {}
                             ' First companion search in the three-line case; its matches go to
@@ -968,11 +1040,9 @@ Partial Module Module1_WD
                                     End If
                                     LINIJA_ID_f_cijev_2 = Dbx2_1.ObjectId
 
-                                    ' In the three-line case the selected pipe's own preset sits
-                                    ' inside the companion loops and is repeated for each match.
-                                    ' If neither search finds anything, the selected pipe's group
-                                    ' ends up with no radio button checked and is closed by the
-                                    ' final checks.
+                                    ' In the three-line case the selected pipe's own preset is
+                                    ' also repeated inside the companion loops for each match.
+                                    ' It was already set once before the searches.
                                     If "HL" = Left(DN1, 2) Then
                                         If hidro_duzina = "15" Or
                                             hidro_duzina = "20" Or

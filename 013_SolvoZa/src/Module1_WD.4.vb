@@ -88,10 +88,14 @@ Partial Module Module1_WD
 
                         ' Counting starts at 0 because the first XData entry is the application
                         ' name. Entries 1 to 15 fill the fields in fixed order. Fields a line
-                        ' lacks keep the value from the previous line, since the variables live
-                        ' for the whole selection.
+                        ' lacks are reset to "0", so no value carries over from the previous
+                        ' line.
                         Dim i As Integer = 0
+                        Oznaka = "0" : Naziv = "0" : tloc = "0" : vc = "0" : zavrz = "0"
+                        bocni_preklop = "0" : cijev_duzine = "0" : kolicina = "0" : dodatna_duzina = "0"
+                        KorEnerg = "0" : gmaterijal = "0" : kvaliteta = "0" : vo = "0" : profil = "0" : radionica = "0"
                         Dim rb = acLine.GetXDataForApplication("SolvoZa")
+                        If rb Is Nothing Then Continue For
                         For Each tv As TypedValue In rb
                             If (i = 1) Then Oznaka = tv.Value.ToString
                             If (i = 2) Then Naziv = tv.Value.ToString
@@ -240,7 +244,7 @@ Partial Module Module1_WD
 
                                 ' Sweep circle along path to create solid
                                 Dim solid As Solid3d = New Solid3d()
-                                ' If the sweep throws, the empty Catch drops that line's solid.
+                                ' If the sweep throws, the Catch reports it and drops that line's solid.
                                 ' The temporary circle and path are still erased, and the loop
                                 ' goes on.
                                 solid.CreateSweptSolid(circle, curve, builder.ToSweepOptions)
@@ -260,6 +264,7 @@ Partial Module Module1_WD
                                 trans.Commit()
 
                             Catch ex As Exception
+                                ed.WriteMessage(vbLf & ex.Message)
                             End Try
                         End Using
                         ' The circle and path are only sweep inputs, so they are erased once the

@@ -36,9 +36,8 @@ Partial Module Module1_WD
                 MsgBox("Označite etazu u izborniku prije pritiska na alat!", , Naziv_aplikacije)
                 Exit Sub
                 End If
-                ' This tests the first row's name, not the selected row. Any list whose first row
-                ' is Nivo0 is refused.
-                If mypalleteWD.ListView1.Items(0).SubItems(1).Text = "Nivo0" Then
+                ' This tests the selected row's name. Only Nivo0 itself is refused.
+                If mypalleteWD.ListView1.Items(trenutna_etaza).SubItems(1).Text = "Nivo0" Then
                 MsgBox("Nije moguće mijenjati Nivo0, potrebno je dodati vlastitu etažu!", , Naziv_aplikacije)
                 Exit Sub
                 End If
@@ -343,12 +342,14 @@ Partial Module Module1_WD
 
                                 ' Each of the eight strings swaps fields i and i-1 and is then
                                 ' joined again with ";". For example, "1;2;3" at index 2 becomes
-                                ' "1;3;2". Each string needs at least index+1 fields.
+                                ' "1;3;2". A string with fewer than index+1 fields is left as it is.
                                 ProbSTR = str1.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 ' The joined string keeps the same number of fields, so later
                                 ' commands still find each floor at its row index.
                                 br = UBound(ProbSTR)
@@ -361,10 +362,12 @@ Partial Module Module1_WD
                                 Next
 
                                 ProbSTR = str2.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 br = UBound(ProbSTR)
                                 For i = 0 To br
                                     If i = 0 Then
@@ -375,10 +378,12 @@ Partial Module Module1_WD
                                 Next
 
                                 ProbSTR = str3.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 br = UBound(ProbSTR)
                                 For i = 0 To br
                                     If i = 0 Then
@@ -389,10 +394,12 @@ Partial Module Module1_WD
                                 Next
 
                                 ProbSTR = str4.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 br = UBound(ProbSTR)
                                 For i = 0 To br
                                     If i = 0 Then
@@ -403,10 +410,12 @@ Partial Module Module1_WD
                                 Next
 
                                 ProbSTR = str5.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 br = UBound(ProbSTR)
                                 For i = 0 To br
                                     If i = 0 Then
@@ -417,10 +426,12 @@ Partial Module Module1_WD
                                 Next
 
                                 ProbSTR = str6.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 br = UBound(ProbSTR)
                                 For i = 0 To br
                                     If i = 0 Then
@@ -431,10 +442,12 @@ Partial Module Module1_WD
                                 Next
 
                                 ProbSTR = str7.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 br = UBound(ProbSTR)
                                 For i = 0 To br
                                     If i = 0 Then
@@ -445,10 +458,12 @@ Partial Module Module1_WD
                                 Next
 
                                 ProbSTR = str8.Split(";")
+                                If UBound(ProbSTR) >= trenutna_etaza Then
                                 vrijednost_trenutna = ProbSTR(trenutna_etaza)
                                 vrijednost_prethodna = ProbSTR(trenutna_etaza - 1)
                                 ProbSTR(trenutna_etaza - 1) = vrijednost_trenutna
                                 ProbSTR(trenutna_etaza) = vrijednost_prethodna
+                                End If
                                 br = UBound(ProbSTR)
                                 For i = 0 To br
                                     If i = 0 Then

@@ -321,6 +321,17 @@ Partial Module Module1_WD
                         acTrans.Dispose()
                     End Using
                 End Using
+                ' A statement that throws inside the Using blocks leaves them without a commit, so
+                ' nothing is written; the rows are then swapped back.
+                If Err.Number <> 0 Then
+                    MsgBox("Promjena nije upisana u crtež: " & Err.Description, vbOKOnly, Naziv_aplikacije)
+                    mypalleteWD.ListView1.Items(i + 1).SubItems(1).Text = staradaljina
+                    mypalleteWD.ListView1.Items(i + 1).SubItems(2).Text = nPrem
+                    mypalleteWD.ListView1.Items(i).SubItems(1).Text = staradaljina_
+                    mypalleteWD.ListView1.Items(i).SubItems(2).Text = nPrem_
+                    mypalleteWD.ListView1.Items(i + 1).Selected = False
+                    mypalleteWD.ListView1.Items(i).Selected = True
+                End If
 
             End If
 
@@ -360,6 +371,7 @@ Partial Module Module1_WD
             If mypalleteWD.ListView1.Items.Count > 1 Then
                 'obrisi stavku stavke
 
+                Dim uklonjenaStavka As System.Windows.Forms.ListViewItem = mypalleteWD.ListView1.Items(i)
                 mypalleteWD.ListView1.Items.RemoveAt(i)
 
                 ' Rows after the removed one have moved up by one, so column 0 is renumbered 0, 1,
@@ -623,6 +635,15 @@ Partial Module Module1_WD
                         acTrans.Dispose()
                     End Using
                 End Using
+                ' As in WDCADCOM4: a failed update writes nothing, and the row is put back.
+                If Err.Number <> 0 Then
+                    MsgBox("Promjena nije upisana u crtež: " & Err.Description, vbOKOnly, Naziv_aplikacije)
+                    mypalleteWD.ListView1.Items.Insert(i, uklonjenaStavka)
+                    For j As Integer = 0 To mypalleteWD.ListView1.Items.Count - 1
+                        mypalleteWD.ListView1.Items.Item(j).SubItems(0).Text = j.ToString
+                    Next
+                    uklonjenaStavka.Selected = True
+                End If
 
             End If
             ' This runs after the palette change whether or not any circle was updated.

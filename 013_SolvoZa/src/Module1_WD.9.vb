@@ -23,7 +23,7 @@ Partial Module Module1_WD
         Dim pozicija_stih As String = "lijeva"
         Dim vrij_1 As Double = 0
         Dim vrij_2 As Integer = 0
-        Dim vrij_3 As Double = 0
+        Dim vrij_3 As Double = crt_ident_rotacija
         Dim doc As Document = Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
         Dim acBlkTbl As BlockTable
@@ -33,6 +33,26 @@ Partial Module Module1_WD
         ' definition instead of building a new one.
         Dim ime_bloka As String = Timedate() & oznaka
         Dim p3d As New Point3d(0, 0, 0)
+        pozicija_stih = "lijeva"
+        vrij_1 = vrij_3
+        ' Angles in (kut90, kut270] switch the label to right alignment and turn it by
+        ' kut180 more, so its text reads upright. For example, an angle of 135 gives 315.
+        If vrij_3 >= kut0 And vrij_3 <= kut90 Then
+            pozicija_stih = "lijeva"
+            vrij_1 = vrij_3
+        End If
+        If vrij_3 > kut90 And vrij_3 <= kut180 Then
+            pozicija_stih = "desna"
+            vrij_1 = vrij_3 + kut180
+        End If
+        If vrij_3 > kut180 And vrij_3 <= kut270 Then
+            pozicija_stih = "desna"
+            vrij_1 = vrij_3 + kut180
+        End If
+        If vrij_3 > kut270 And vrij_3 < kut270 + kut90 Then
+            pozicija_stih = "lijeva"
+            vrij_1 = vrij_3
+        End If
         Using docLock As DocumentLock = doc1.LockDocument
             Using acTrans As Transaction = db1.TransactionManager.StartTransaction
                 acBlkTbl = acTrans.GetObject(db1.BlockTableId, OpenMode.ForRead)
@@ -48,27 +68,6 @@ Partial Module Module1_WD
                     End With
                     acBlkTbl.Add(acBlkTblRec)
                     acTrans.AddNewlyCreatedDBObject(acBlkTblRec, True)
-
-                    pozicija_stih = "lijeva"
-                    vrij_1 = vrij_3
-                    ' Angles in (kut90, kut270] switch the label to right alignment and add
-                    ' kut180. For example, with kut180 = 180, an angle of 135 gives 315.
-                    If vrij_3 >= kut0 And vrij_3 <= kut90 Then
-                        pozicija_stih = "lijeva"
-                        vrij_1 = vrij_3
-                    End If
-                    If vrij_3 > kut90 And vrij_3 <= kut180 Then
-                        pozicija_stih = "desna"
-                        vrij_1 = vrij_3 + kut180
-                    End If
-                    If vrij_3 > kut180 And vrij_3 <= kut270 Then
-                        pozicija_stih = "desna"
-                        vrij_1 = vrij_3 + kut180
-                    End If
-                    If vrij_3 > kut270 And vrij_3 < kut270 + kut90 Then
-                        pozicija_stih = "lijeva"
-                        vrij_1 = vrij_3
-                    End If
 
                     'NASLOV za  podatke -------------------------------------------------------------------------------------------------	
                     Dim txt_stith As New DBText
@@ -99,6 +98,7 @@ Partial Module Module1_WD
                     txt_stith.TextString = oznaka & " " & Profil_cijevi
                     txt_stith.Layer = "SolvoZa_PRORACUN"
                     acBlkTblRec.AppendEntity(txt_stith)
+                    acTrans.AddNewlyCreatedDBObject(txt_stith, True)
 
                     Dim txt_stithh As New DBText
                     txt_stithh.SetDatabaseDefaults(db)
@@ -126,6 +126,7 @@ Partial Module Module1_WD
                     txt_stithh.TextString = "J.O.= " & JO_ukupno & ", q=" & Protok.ToString & " l/s"
                     txt_stithh.Layer = "SolvoZa_PRORACUN"
                     acBlkTblRec.AppendEntity(txt_stithh)
+                    acTrans.AddNewlyCreatedDBObject(txt_stithh, True)
 
                     ' The frame spans 40 units above and below the base point, 80 in total, and
                     ' runs 240 units along kut0, or along kut180 when right-aligned.
@@ -151,6 +152,7 @@ Partial Module Module1_WD
                     hollineamk11.Layer = "SolvoZa_PRORACUN"
                     hollineamk11.ColorIndex = 6
                     acBlkTblRec.AppendEntity(hollineamk11)
+                    acTrans.AddNewlyCreatedDBObject(hollineamk11, True)
 
 
                     Dim hollineamk12 As New Line(p21, p23)
@@ -159,6 +161,7 @@ Partial Module Module1_WD
                     hollineamk12.Layer = "SolvoZa_PRORACUN"
                     hollineamk12.ColorIndex = 6
                     acBlkTblRec.AppendEntity(hollineamk12)
+                    acTrans.AddNewlyCreatedDBObject(hollineamk12, True)
 
 
                     Dim hollineamk13 As New Line(p22, p24)
@@ -167,6 +170,7 @@ Partial Module Module1_WD
                     hollineamk13.Layer = "SolvoZa_PRORACUN"
                     hollineamk13.ColorIndex = 6
                     acBlkTblRec.AppendEntity(hollineamk13)
+                    acTrans.AddNewlyCreatedDBObject(hollineamk13, True)
 
 
                     Dim hollineamk14 As New Line(p24, p23)
@@ -175,13 +179,14 @@ Partial Module Module1_WD
                     hollineamk14.Layer = "SolvoZa_PRORACUN"
                     hollineamk14.ColorIndex = 6
                     acBlkTblRec.AppendEntity(hollineamk14)
+                    acTrans.AddNewlyCreatedDBObject(hollineamk14, True)
 
                     Dim blkId As ObjectId = acBlkTbl(acBlkTblRec.Name)
                     ' The geometry is defined around the origin, so Position alone places the
                     ' label at pt_proracun. Z is forced to 0.
                     Dim acBlkRef As New BlockReference(p3d, blkId)
                     crt_ident = 0
-                    acBlkRef.Rotation = crt_ident_rotacija
+                    acBlkRef.Rotation = vrij_1
                     With pt_proracun
                         acBlkRef.Position = New Point3d(pt_proracun.X, pt_proracun.Y, 0)
                     End With
@@ -204,7 +209,7 @@ Partial Module Module1_WD
                     Dim blkId As ObjectId = acBlkTbl(blk_nast)
                     Dim acBlkRef As New BlockReference(p3d, blkId)
                     crt_ident = 0
-                    acBlkRef.Rotation = crt_ident_rotacija
+                    acBlkRef.Rotation = vrij_1
                     With pt_proracun
                         acBlkRef.Position = New Point3d(pt_proracun.X, pt_proracun.Y, 0)
                     End With

@@ -30,9 +30,9 @@ Partial Module Module1_WD
 
         Dim acDoc As Document = Gssoft.Gscad.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim acCurDb As Database = acDoc.Database
-        ' With Resume Next, a statement that throws is skipped and execution continues with the
-        ' next one. For example, a non-numeric RB_TACKA2_X makes CDbl fail, and then the whole
-        ' labelling call on that line is not made, with no message.
+        ' With Resume Next, a statement that throws inside the Using blocks leaves them: the
+        ' transaction ends without a commit, so no label of this run is kept. For example, a
+        ' non-numeric RB_TACKA2_X makes CDbl fail. The error is reported after the Using blocks.
         On Error Resume Next
         KREIRAJ_POTREBNE_LEJERE()
 
@@ -450,6 +450,9 @@ Partial Module Module1_WD
 
             End Using
         End Using
+        If Err.Number <> 0 Then
+            acDoc.Editor.WriteMessage(vbLf & Err.Description)
+        End If
         ' Only the value 1 triggers gasi_lejere. It runs after the lock and the transaction are
         ' closed.
         If INT_GASI_LEJERE = 1 Then

@@ -67,8 +67,8 @@ Partial Module Module1_WD_INSERT
         ' Only entities with extended data under these registered application names can be picked.
         ' Entities in the selection that are not lines are skipped in both passes.
         Dim sfilter(3) As TypedValue
-        sfilter.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa"), 0)
-        sfilter.SetValue(New TypedValue(DxfCode.Operator, "<OR"), 1)
+        sfilter.SetValue(New TypedValue(DxfCode.Operator, "<OR"), 0)
+        sfilter.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa"), 1)
         sfilter.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa_CIJEV"), 2)
         sfilter.SetValue(New TypedValue(DxfCode.Operator, "OR>"), 3)
         Dim oFilter As SelectionFilter = New SelectionFilter(sfilter)

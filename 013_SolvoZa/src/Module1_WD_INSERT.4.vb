@@ -99,7 +99,7 @@ Partial Module Module1_WD_INSERT
         Dim filList(3) As TypedValue
         filList(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa")
         filList(1) = New TypedValue(DxfCode.Operator, "<OR")
-        filList(2) = New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa_CIJEV")
+        filList(2) = New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa")
         filList(3) = New TypedValue(DxfCode.Operator, "OR>")
 
         Dim AR_cij As SelectionFilter = New SelectionFilter(filList)

@@ -57,9 +57,9 @@ Partial Module Module1_WD_INSERT
     ''' that fixture type and filled with the stored values.
     ''' </summary>
     Public Sub sanitarije()
-        ' Any runtime error skips only the failing statement and execution continues. A bad number
-        ' or a missing form therefore never stops the command; the affected control just keeps its
-        ' old value.
+        ' Any runtime error skips only the failing statement and execution continues. A missing
+        ' form therefore never stops the command; a stored value that a control rejects is caught
+        ' before the form opens, so the form is not shown (and is hidden if open) for that block.
         On Error Resume Next
         ' Every field defaults to "0", so a block with fewer XData items leaves the missing fields
         ' at "0". Field 10 relies on this to pick its per-type default.
@@ -269,6 +269,7 @@ Partial Module Module1_WD_INSERT
                         acTrans.Dispose()
                     End If
                 End Using
+                Err.Clear()
                 ' All thirteen type buttons are re-enabled first, because the form is reused and
                 ' the previous pick left some disabled. Each branch below then narrows them for
                 ' its type.
@@ -304,8 +305,8 @@ Partial Module Module1_WD_INSERT
                     frm_sanitarije.RadioButton13.Enabled = False
 
                     ' CInt rounds half to even: "2.5" gives 2 and "3.5" gives 4. A value outside
-                    ' the control's Minimum or Maximum throws, and the error handler skips the
-                    ' assignment, leaving the previous value shown.
+                    ' the control's Minimum or Maximum throws, and the check before the form opens
+                    ' keeps the form from being shown.
                     frm_sanitarije.NumericUpDown1.Value = CInt(podatak3_p)
                     ' This is a text comparison. Only the literal "0" (the default, or a stored
                     ' zero) selects the per-type default; "0.0" or "0,0" is converted and shown as
@@ -584,6 +585,11 @@ Partial Module Module1_WD_INSERT
                     frm_sanitarije.RadioButton13.Enabled = True
                     frm_sanitarije.RadioButton13.Checked = True
                     frm_sanitarije.NumericUpDown13.Value = CInt(podatak3_p)
+                End If
+                If Err.Number <> 0 Then
+                    ed.WriteMessage(vbLf & "Podaci objekta nisu ispravni.")
+                    frm_sanitarije.Hide()
+                    Exit Sub
                 End If
                 ' Modeless, so this returns at once and the form stays open while the user keeps
                 ' working in the drawing. The command does not wait for the user to finish with

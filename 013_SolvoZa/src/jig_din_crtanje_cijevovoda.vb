@@ -197,7 +197,7 @@ Public Class jig_din_crtanje_cijevovoda
                         kateta_b = kateta_a / Math.Cos(dAngle4)
                     End If
 
-                    If kut_rotacije >= kut0 Then
+                    If kut_rotacije >= kut0 And kut_rotacije <= kut45 Then
                         kateta_a = delta_xd1
                         kateta_b = kateta_a / Math.Cos(dAngle4)
                     End If
@@ -217,8 +217,6 @@ Public Class jig_din_crtanje_cijevovoda
 
                 ' Band around dAngle + kut90. The bounds are inclusive, so a cursor exactly on the
                 ' edge between two bands runs both blocks, and the later one sets the end point.
-                ' If the angle falls in no band, no line is drawn this pass and the end point
-                ' stays at the cursor.
                 If kut_rotacije >= dAngle + kut90 And kut_rotacije <= kut90 + dAngle + kut45 Or
                     kut_rotacije <= kut90 + dAngle And kut_rotacije >= kut90 + dAngle - kut45 Then
 
@@ -298,7 +296,8 @@ Public Class jig_din_crtanje_cijevovoda
                 End If
 
                 If kut_rotacije >= dAngle + kut270 And kut_rotacije <= kut270 + dAngle + kut45 Or _
-                   kut_rotacije <= kut270 + dAngle And kut_rotacije >= kut270 + dAngle - kut45 Then
+                   kut_rotacije <= kut270 + dAngle And kut_rotacije >= kut270 + dAngle - kut45 Or _
+                   kut_rotacije <= kut270 + dAngle + kut45 - kut360 Then
 
                     Dim cord_novo_x1, cord_novo_y1, delta_xd1, delta_yd1, kateta_a, kateta_b As Double
 
@@ -313,13 +312,13 @@ Public Class jig_din_crtanje_cijevovoda
 
                     kateta_a = delta_xd1
                     kateta_b = kateta_a / Math.Cos(dAngle4)
-                    If kut_rotacije >= kut315 Then
+                    If kut_rotacije >= kut315 Or kut_rotacije <= kut45 Then
                         kateta_a = delta_xd1
                         kateta_b = kateta_a / Math.Sin(dAngle4)
                     End If
 
 
-                    If kut_rotacije <= kut315 Then
+                    If kut_rotacije <= kut315 And kut_rotacije > kut45 Then
                         kateta_a = delta_yd1
                         kateta_b = kateta_a / Math.Cos(dAngle4)
                     End If

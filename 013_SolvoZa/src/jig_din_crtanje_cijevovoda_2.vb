@@ -608,7 +608,7 @@ Public Class jig_din_crtanje_cijevovoda_2
 
                 ''''''''''''''''''''''''''''''  kut 270'###########################################################################
 
-                If kut_rotacije >= kut01 + kut270 And kut_rotacije <= kut270 + kut01 + kut45 Or kut_rotacije <= kut270 + kut01 And kut_rotacije >= kut270 + kut01 - kut45 Then
+                If kut_rotacije >= kut01 + kut270 And kut_rotacije <= kut270 + kut01 + kut45 Or kut_rotacije <= kut270 + kut01 And kut_rotacije >= kut270 + kut01 - kut45 Or kut_rotacije + kut360 >= kut270 + kut01 - kut45 And kut_rotacije + kut360 <= kut270 + kut01 + kut45 Then
                     ' Ray at kut01 + kut270, mirroring the first sector's offset side.
                     Dim sX1 As Double = din_pt3_prva_t_crtanje.X - BasePt.X
                     Dim sy1 As Double = din_pt3_prva_t_crtanje.Y - BasePt.Y
@@ -619,12 +619,12 @@ Public Class jig_din_crtanje_cijevovoda_2
                     If sy1 < 0 Then sy1 = sy1 * -1
                     Dim steta_hipot_L As Double = sX1
                     Dim sDuzinaXY_koso As Double = steta_hipot_L / Math.Cos(kut03)
-                    If kut_rotacije >= kut315 Then
+                    If kut_rotacije >= kut315 Or kut_rotacije <= kut45 Then
                         steta_hipot_L = sX1
                         sDuzinaXY_koso = steta_hipot_L / Math.Sin(kut03)
 
                     End If
-                    If kut_rotacije <= kut315 Then
+                    If kut_rotacije <= kut315 And kut_rotacije > kut45 Then
                         steta_hipot_L = sy1
                         sDuzinaXY_koso = steta_hipot_L / Math.Cos(kut03)
 
@@ -1077,7 +1077,7 @@ Public Class jig_din_crtanje_cijevovoda_2
         If din_crt_cijevi = 1 Or din_crt_cijevi = 2 Or din_crt_cijevi = 3 Then
             ' This symbol block does not check broj_crtanje_tocke. With no first point yet,
             ' buttons 2 and 3 still draw at pt_V_TOCKA_1 and pt_V_TOCKA_2 as left by an earlier
-            ' frame. The same happens in a locked frame where no sector matched.
+            ' frame.
             If din_dinamicni_gumb = 1 Then
             End If
             If din_dinamicni_gumb = 2 Then

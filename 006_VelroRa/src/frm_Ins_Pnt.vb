@@ -626,7 +626,7 @@ next_i:
 
                         ' br2 and br3 are reset for each object, so removal below only reacts to a
                         ' match for this object.
-                        br2 = 0 : br3 = 0
+                        br2 = -1 : br3 = -1
 
                         If TypeOf cadEnt Is BlockReference Then
                             Dim xx As BlockReference = CType(cadEnt, BlockReference)
@@ -640,8 +640,6 @@ next_i:
                             x = x.Replace(" ", "")
                             y = y.Replace(" ", "")
                             z = z.Replace(" ", "")
-
-                            br2 = -1
 
                             'for listview 1 to listview 2
                             For i As Integer = 0 To ListView1.Items.Count - 1
@@ -744,7 +742,7 @@ next_i:
                                 End If
                             Next i
 
-                            If br2 <> 0 Then
+                            If br2 >= 0 Then
                                 ListView1.Items.Item(br2).Remove()
                                 ListView2.Items.Item(br2).Remove()
                             End If
@@ -794,7 +792,7 @@ next_i:
                                 End If
                             Next i
 
-                            If br2 <> 0 Then
+                            If br2 >= 0 Then
                                 ListView1.Items.Item(br2).Remove()
                                 ListView2.Items.Item(br2).Remove()
                             End If
@@ -845,7 +843,7 @@ next_i:
                                 End If
                             Next i
 
-                            If br2 <> 0 Then
+                            If br2 >= 0 Then
                                 ListView1.Items.Item(br2).Remove()
                                 ListView2.Items.Item(br2).Remove()
                             End If
@@ -896,7 +894,7 @@ next_i:
                                 End If
                             Next i
 
-                            If br2 <> 0 Then
+                            If br2 >= 0 Then
                                 ListView1.Items.Item(br2).Remove()
                                 ListView2.Items.Item(br2).Remove()
                             End If
@@ -946,7 +944,7 @@ next_i:
                                 End If
                             Next i
 
-                            If br2 <> 0 Then
+                            If br2 >= 0 Then
                                 ListView1.Items.Item(br2).Remove()
                                 ListView2.Items.Item(br2).Remove()
                             End If
@@ -1006,12 +1004,12 @@ next_i:
 
                             ' The start row is removed before the end point is searched, so the
                             ' end point is matched against the shortened lists.
-                            If br2 <> 0 Then
+                            If br2 >= 0 Then
                                 ListView1.Items.Item(br2).Remove()
                                 ListView2.Items.Item(br2).Remove()
                                 ' br2 is reset so a later entity in the same transaction does not
                                 ' reuse this index.
-                                br2 = 0
+                                br2 = -1
                             End If
 
                             Dim x2 As String = Str(Math.Round(xx.EndPoint.X, 3))
@@ -1060,10 +1058,10 @@ next_i:
                                     srch += 1
                                 Loop
 
-                                If br3 <> 0 Then
+                                If br3 >= 0 Then
                                     ListView1.Items.Item(br3).Remove()
                                     ListView2.Items.Item(br3).Remove()
-                                    br3 = 0
+                                    br3 = -1
                                 End If
 
                             End If
@@ -1130,10 +1128,10 @@ next_i:
                                     End If
                                 Next i2
 
-                                If br2 <> 0 Then
+                                If br2 >= 0 Then
                                     ListView1.Items.Item(br2).Remove()
                                     ListView2.Items.Item(br2).Remove()
-                                    br2 = 0
+                                    br2 = -1
                                 End If
                             Next i
                         End If
@@ -1190,10 +1188,10 @@ next_i:
                                     End If
                                 Next i
 
-                                If br2 <> 0 Then
+                                If br2 >= 0 Then
                                     ListView1.Items.Item(br2).Remove()
                                     ListView2.Items.Item(br2).Remove()
-                                    br2 = 0
+                                    br2 = -1
                                 End If
 
                             Next
@@ -1246,10 +1244,10 @@ next_i:
                                     End If
                                 Next i
 
-                                If br2 <> 0 Then
+                                If br2 >= 0 Then
                                     ListView1.Items.Item(br2).Remove()
                                     ListView2.Items.Item(br2).Remove()
-                                    br2 = 0
+                                    br2 = -1
                                 End If
 
                             Next

@@ -443,7 +443,6 @@ Partial Module Module1_h
                         If Mid(debeo.ToString, 2, 1) = "." Then
 
 
-                            NAME_P = NAME_P.Replace(",", ".")
                             X0_P = X0_P.Replace(",", ".")
                             Y0_P = Y0_P.Replace(",", ".")
                             O1_P = O1_P.Replace(",", ".")
@@ -453,7 +452,6 @@ Partial Module Module1_h
                         End If
                         If Mid(debeo.ToString, 2, 1) = "," Then
 
-                            NAME_P = NAME_P.Replace(".", ",")
                             X0_P = X0_P.Replace(".", ",")
                             Y0_P = Y0_P.Replace(".", ",")
                             O1_P = O1_P.Replace(".", ",")

@@ -123,7 +123,6 @@ Partial Module Module1_h
                             ' decimal separator. Stored values are switched to that separator so
                             ' they read the same way under either culture.
                             If Mid(CDbl(0.6).ToString, 2, 1) = "." Then
-                                oib_t_c = oib_t_c.Replace(",", ".")
                                 oib_t_s = oib_t_s.Replace(",", ".")
                                 oib_t_m = oib_t_m.Replace(",", ".")
                                 oib_t_R = oib_t_R.Replace(",", ".")
@@ -132,7 +131,6 @@ Partial Module Module1_h
                             End If
 
                             If Mid(CDbl(0.6).ToString, 2, 1) = "," Then
-                                oib_t_c = oib_t_c.Replace(".", ",")
                                 oib_t_s = oib_t_s.Replace(".", ",")
                                 oib_t_m = oib_t_m.Replace(".", ",")
                                 oib_t_R = oib_t_R.Replace(".", ",")
@@ -273,7 +271,6 @@ Partial Module Module1_h
                             Next
 
                             If Mid(CDbl(0.6).ToString, 2, 1) = "." Then
-                                oib_t_c = oib_t_c.Replace(",", ".")
                                 oib_t_s = oib_t_s.Replace(",", ".")
                                 oib_t_m = oib_t_m.Replace(",", ".")
                                 oib_t_R = oib_t_R.Replace(",", ".")
@@ -282,7 +279,6 @@ Partial Module Module1_h
                             End If
 
                             If Mid(CDbl(0.6).ToString, 2, 1) = "," Then
-                                oib_t_c = oib_t_c.Replace(".", ",")
                                 oib_t_s = oib_t_s.Replace(".", ",")
                                 oib_t_m = oib_t_m.Replace(".", ",")
                                 oib_t_R = oib_t_R.Replace(".", ",")

@@ -739,7 +739,7 @@ nastavi_dalje:
                     c_A = 0
                     d_A = 0
                     If InStr(1, TextBox4.Text, "x") = 0 Then
-                        b_A = TextBox4.Text
+                        b_A = Integer.Parse(TextBox4.Text)
                         If Err.Number <> Nothing Then
                             Err.Number = 0
                             GoTo dva_slova_x_A
@@ -761,7 +761,7 @@ nastavi_dalje:
 dva_slova_x_A:
 
                     If InStr(1, TextBox4.Text, "X") = 0 Then
-                        b_A = TextBox4.Text
+                        b_A = Integer.Parse(TextBox4.Text)
                         If Not Err.Number = Nothing Then
                             MsgBox("Neispravno upisan podatak!", , "ESScad - Upozorenje")
                             Err.Number = 0
@@ -818,7 +818,7 @@ nastavi_dalje_A:
                 c = 0
                 d = 0
                 If InStr(1, DataGridView1.Rows(broj).Cells(4).Value, "x") = 0 Then
-                    b = DataGridView1.Rows(broj).Cells(4).Value
+                    b = Integer.Parse(DataGridView1.Rows(broj).Cells(4).Value)
                     If Err.Number <> Nothing Then
                         Err.Number = 0
                         GoTo ss2_slova_x
@@ -841,7 +841,7 @@ nastavi_dalje_A:
                 GoTo sljedeci_dio
 ss2_slova_x:
                 If InStr(1, DataGridView1.Rows(broj).Cells(4).Value, "X") = 0 Then
-                    b = DataGridView1.Rows(broj).Cells(4).Value
+                    b = Integer.Parse(DataGridView1.Rows(broj).Cells(4).Value)
                     If Not Err.Number = Nothing Then
                         MsgBox("Neispravno upisan podatak dimenzije okna!", , "ESScad - Upozorenje")
                         Err.Number = 0
@@ -875,7 +875,7 @@ sljedeci_dio:
                 c_A = 0
                 d_A = 0
                 If InStr(1, DataGridView1.Rows(broj).Cells(6).Value, "x") = 0 Then
-                    b_A = DataGridView1.Rows(broj).Cells(6).Value
+                    b_A = Integer.Parse(DataGridView1.Rows(broj).Cells(6).Value)
                     If Err.Number <> Nothing Then
                         Err.Number = 0
                         GoTo ss2_slova_x_A
@@ -897,7 +897,7 @@ sljedeci_dio:
                 GoTo sljedeci_dio_A
 ss2_slova_x_A:
                 If InStr(1, DataGridView1.Rows(broj).Cells(6).Value, "X") = 0 Then
-                    b_A = DataGridView1.Rows(broj).Cells(6).Value
+                    b_A = Integer.Parse(DataGridView1.Rows(broj).Cells(6).Value)
                     If Not Err.Number = Nothing Then
                         MsgBox("Neispravno upisan podatak dimenzije poklopca!", , "ESScad - Upozorenje")
                         Err.Number = 0

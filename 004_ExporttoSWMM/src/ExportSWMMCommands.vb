@@ -7,7 +7,9 @@ Imports Teigha.Runtime
 Public Class ExportSWMMCommands
     <CommandMethod("Form_EX_SWMM")> _
     Public Sub PokreniIzvoz()
-        Application.ShowModalDialog(New Form_EX_SWMM)
+        Using f As New Form_EX_SWMM
+            Application.ShowModalDialog(f)
+        End Using
     End Sub
 End Class
 

@@ -7,7 +7,9 @@ Imports Teigha.Runtime
 Public Class VelroRaCommands
     <CommandMethod("frm_Ins_Pnt")> _
     Public Sub PokreniKonverziju()
-        Application.ShowModalDialog(New frm_Ins_Pnt)
+        Using f As New frm_Ins_Pnt
+            Application.ShowModalDialog(f)
+        End Using
     End Sub
 End Class
 

@@ -7,6 +7,8 @@ Imports Teigha.Runtime
 Public Class TorviriaCommands
     <CommandMethod("Form_h2")> _
     Public Sub PokreniPregled()
-        Application.ShowModalDialog(New Form_h2)
+        Using f As New Form_h2
+            Application.ShowModalDialog(f)
+        End Using
     End Sub
 End Class

@@ -60,6 +60,11 @@ Public Class TorviriaTests
         Return CType(f.Controls.Find(ime, True).Single(), T)
     End Function
 
+    ''' <summary>The base point of model space.</summary>
+    Private Shared Function Ishodiste() As Point3d
+        Return CType(HostApplicationServices.WorkingDatabase.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Origin
+    End Function
+
     Private Shared Function Vrste(ByVal vrsta As String) As List(Of Entity)
         Return Entities().Where(Function(e) Esscad(e)(2) = vrsta).ToList()
     End Function
@@ -183,12 +188,16 @@ Public Class TorviriaTests
 
     <Fact>
     Public Sub ManholeTableSavesMaterialAndSizeIntoTheManhole()
+        Dim prije As Point3d
         Ui.Run(Sub()
                    Uvoz()
+                   prije = Ishodiste()
                    OnForm(Sub(f)
                               Kontrola(Of TextBox)(f, "TextBox4").Text = "PVC"
                               Click(f, "Button3")
                               Kontrola(Of RadioButton)(f, "RadioButton2").Checked = True
+                              Kontrola(Of TextBox)(f, "TextBox4").Text = "100.5"
+                              Click(f, "Button3")
                               Kontrola(Of TextBox)(f, "TextBox4").Text = "80x60"
                               Click(f, "Button3")
                               Click(f, "Button4")
@@ -202,5 +211,7 @@ Public Class TorviriaTests
         Assert.Equal("TELVILIOOro_80x60m", ro1.Name)
         Assert.Equal(New Point3d(10, 20, 0), ro1.Position)
         Assert.NotNull(ro1.GetXDataForApplication(p(1)))
+        Assert.Equal({"Neispravno upisan podatak!"}, Messages)
+        Assert.Equal(prije, Ishodiste())
     End Sub
 End Class

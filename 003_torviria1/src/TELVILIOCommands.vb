@@ -112,7 +112,7 @@ Public Class TELVILIOCommands
                         If vrijednost_broj <> "" AndAlso CType(vrijednost_broj, Integer) > broj Then broj = CType(vrijednost_broj, Integer)
                     Else
 
-                        For Each aa As String In (vrijednost_broj.Split(New Char() {";"c}))
+                        For Each aa As String In (vrijednost_broj.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries))
                             If CType(aa, Double) > broj Then broj = CType(aa, Integer)
                         Next
                     End If
@@ -205,7 +205,7 @@ Public Class TELVILIOCommands
                                             acEnt.XData = rb1
                                         Else
                                             Dim proba() As String
-                                            proba = mString(1).Split(New Char() {";"c})
+                                            proba = mString(1).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                                             For i = 0 To UBound(proba)
                                                 If i = 0 Then rezultat_broj = CType(proba(i), Integer) + broj : Strr = rezultat_broj.ToString
                                                 If i <> 0 Then rezultat_broj = CType(proba(i), Integer) + broj : Strr = Strr & ";" & rezultat_broj.ToString
@@ -274,7 +274,7 @@ Public Class TELVILIOCommands
 
                                     Else
                                         Dim proba() As String
-                                        proba = mString(1).Split(New Char() {";"c})
+                                        proba = mString(1).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                                         For i = 0 To UBound(proba)
                                             If i = 0 Then rezultat_broj = CType(proba(i), Integer) + broj : Strr = rezultat_broj.ToString
                                             If i <> 0 Then rezultat_broj = CType(proba(i), Integer) + broj : Strr = Strr & ";" & rezultat_broj.ToString
@@ -888,7 +888,7 @@ Public Class TELVILIOCommands
 
                         dodaj_upis_u_datoteku("*K" & " " & vrijednost_broj)
 
-                        For Each naz As String In (vrijednost_broj.Split(New Char() {";"c}))
+                        For Each naz As String In (vrijednost_broj.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries))
 
                             Dim naziv_kanala As String = "Kanal_" & naz
                             Dim tip_kanala As String = "Mjesoviti"

@@ -348,7 +348,7 @@ Partial Module Module1_h
                         Dim mystring_niz_SEPARATED() As String
                         ' Each listed number is handled exactly as the single-number case above,
                         ' with errors reported against that number.
-                        mystring_niz_SEPARATED = pom_txt_kanal_KANAL.Split(";"c)
+                        mystring_niz_SEPARATED = pom_txt_kanal_KANAL.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                         For ij = 0 To UBound(mystring_niz_SEPARATED)
 
                             Dim X_object_kanal_ID As ObjectIdCollection

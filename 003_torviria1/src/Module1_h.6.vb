@@ -344,7 +344,7 @@ Partial Module Module1_h
 
                         ' Each number in the list is looked up, validated and classified exactly
                         ' like the single-number case above.
-                        Dim s_kanal() As String = br_kable.Split(";")
+                        Dim s_kanal() As String = br_kable.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                         Dim k As Integer
 
                         For k = 0 To UBound(s_kanal)

@@ -28,7 +28,7 @@ Partial Module Module1_h
     Sub ispuni_LISTE_kanalima()
 
         ' Lists are emptied first, so after the call they hold only what this drawing contains. A
-        ' number found on two tagged circles is added twice.
+        ' number found on two tagged circles is added once.
         LISTA_BROJEVA.Clear()
         LISTA_IMENA.Clear()
         LISTA_TIPA.Clear()
@@ -100,7 +100,7 @@ Partial Module Module1_h
 
                         ' An empty number adds nothing to the lists and creates no settings
                         ' circle.
-                        If _broj <> "" Then
+                        If _broj <> "" AndAlso Not LISTA_BROJEVA.Contains(_broj) Then
                             ' These are the defaults used when no settings circle exists. For
                             ' number "12" the name is "Kanal_12", the type is "Mjesoviti" and the
                             ' water kind is "0".
@@ -248,6 +248,7 @@ Partial Module Module1_h
                         predlozak = _broj.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
 
                         For i_WC = 0 To UBound(predlozak)
+                            If LISTA_BROJEVA.Contains(predlozak(i_WC)) Then Continue For
 
                             ' This channel gets the same defaults as in the single-number branch,
                             ' using this piece of the split string.

@@ -237,6 +237,7 @@ Partial Module Module1_h
                                         ' When it equals the channel's own number the channel is a
                                         ' root; otherwise it becomes a branch of that parent.
                                         prvi_deo_naziva_lejera = vrati_broj_lejera_ro(mystring_niz_SEPARATED(0))
+                                        If BROJEVI_KANALA_OKNA.Contains(pom_txt_kanal_KANAL) Or PROSLEDJENA_IMENA_KANALA_OKNA_KANAL.Contains(pom_txt_kanal_KANAL) Then Continue For
                                         '------OVDE PROVERITI DA LI JE TO NADLEJER---------
                                         If pom_txt_kanal_KANAL = prvi_deo_naziva_lejera Then
                                             'Nadjeni smo nasli smo nadlejer
@@ -423,6 +424,7 @@ Partial Module Module1_h
                                     Next
                                     '------------------
                                     prvi_deo_naziva_lejera = vrati_broj_lejera_ro(mystring_niz_SEPARATED2(0))
+                                    If BROJEVI_KANALA_OKNA.Contains(mystring_niz_SEPARATED(ij)) Or PROSLEDJENA_IMENA_KANALA_OKNA_KANAL.Contains(mystring_niz_SEPARATED(ij)) Then Continue For
                                     '------OVDE PROVERITI DA LI JE TO NADLEJER---------
                                     If mystring_niz_SEPARATED(ij) = prvi_deo_naziva_lejera Then
                                         'Nadjeni smo nasli smo nadlejer

@@ -180,11 +180,10 @@ Partial Module Module1_h
             End If
 
 
-            ' The coordinates are converted here with the current culture, before the separator
-            ' normalisation below. They must therefore already use this machine's decimal
-            ' separator.
-            Dim ptStart As New Point3d(CType(tocka_x2, Double), CType(tocka_y2, Double), 0)
-            Dim ptEnd As New Point3d(CType(tocka_x1, Double), CType(tocka_y1, Double), 0)
+            ' The coordinates are converted here, before the separator normalisation below, with
+            ' "," read as the decimal separator, the same as ".", whatever the current culture is.
+            Dim ptStart As New Point3d(Double.Parse(tocka_x2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
+            Dim ptEnd As New Point3d(Double.Parse(tocka_x1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
             ' ptEnd holds (x1, y1) and is passed as the start point, so the line runs from point 1
             ' to point 2.
             Dim blkLine As Line = New Line(ptEnd, ptStart)

@@ -117,6 +117,7 @@ Partial Module Module1_h
                 ' exist in the drawing.
                 Line_de1.Layer = "TELVILIO_KANAL_" + broj_s + "_T_RO"
                 acBlkTblRec.AppendEntity(Line_de1)
+                acTrans.AddNewlyCreatedDBObject(Line_de1, True)
 
                 Dim acRegAppTbl As RegAppTable
                 acRegAppTbl = acTrans.GetObject(acCurDb.RegAppTableId, OpenMode.ForRead)
@@ -156,6 +157,7 @@ Partial Module Module1_h
                     Krug_1.Visible = False
                 End If
                 acBlkTblRec.AppendEntity(Krug_1)
+                acTrans.AddNewlyCreatedDBObject(Krug_1, True)
 
                 If acRegAppTbl.Has("KRUG") = False Then
                     acRegAppTbl.UpgradeOpen()
@@ -192,6 +194,7 @@ Partial Module Module1_h
                 Tekst_1.TextString = ime
                 Tekst_1.Layer = "TELVILIO_KANAL_" + broj_s
                 acBlkTblRec.AppendEntity(Tekst_1)
+                acTrans.AddNewlyCreatedDBObject(Tekst_1, True)
 
                 If acRegAppTbl.Has("IME") = False Then
                     acRegAppTbl.UpgradeOpen()
@@ -227,6 +230,7 @@ Partial Module Module1_h
                 Tekst_2.TextString = stac
                 Tekst_2.Layer = "TELVILIO_KANAL_" + broj_s + "_T_RO"
                 acBlkTblRec.AppendEntity(Tekst_2)
+                acTrans.AddNewlyCreatedDBObject(Tekst_2, True)
 
                 If acRegAppTbl.Has("STAC") = False Then
                     acRegAppTbl.UpgradeOpen()
@@ -258,6 +262,7 @@ Partial Module Module1_h
                 Tekst_3.Layer = "TELVILIO_KANAL_" + broj_s + "_T_RO"
                 Tekst_3.Visible = False
                 acBlkTblRec.AppendEntity(Tekst_3)
+                acTrans.AddNewlyCreatedDBObject(Tekst_3, True)
 
                 If acRegAppTbl.Has("STAC0") = False Then
                     acRegAppTbl.UpgradeOpen()

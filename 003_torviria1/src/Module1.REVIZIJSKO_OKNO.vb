@@ -370,6 +370,7 @@ Partial Module Module1_h
                             Lj1.Visible = True
                             Lj1.Layer = LBseg.Layer + "_T_RO"
                             btr.AppendEntity(Lj1)
+                            tr2.AddNewlyCreatedDBObject(Lj1, True)
                             regTable = tr2.GetObject(db.RegAppTableId, OpenMode.ForRead)
                             ' An application name must be registered before xdata under it can be
                             ' assigned. Each label part gets its own app name holding only "#",
@@ -407,6 +408,7 @@ Partial Module Module1_h
                                 Lshp1.Visible = False
                             End If
                             btr.AppendEntity(Lshp1)
+                            tr2.AddNewlyCreatedDBObject(Lshp1, True)
                             If regTable.Has("KRUG") = False Then
                                 Dim regTableRecord As RegAppTableRecord = New RegAppTableRecord()
                                 regTable.UpgradeOpen()
@@ -442,6 +444,7 @@ Partial Module Module1_h
                             ' label parts go on the "_T_RO" layer.
                             Tekst_1.Layer = LBseg.Layer
                             btr.AppendEntity(Tekst_1)
+                            tr2.AddNewlyCreatedDBObject(Tekst_1, True)
                             If regTable.Has("IME") = False Then
                                 Dim regTableRecord As RegAppTableRecord = New RegAppTableRecord()
                                 regTable.UpgradeOpen()
@@ -490,6 +493,7 @@ Partial Module Module1_h
                             Tekst_2.TextString = DDV & "+" & MMV
                             Tekst_2.Layer = LBseg.Layer + "_T_RO"
                             btr.AppendEntity(Tekst_2)
+                            tr2.AddNewlyCreatedDBObject(Tekst_2, True)
                             If regTable.Has("STAC") = False Then
                                 Dim regTableRecord As RegAppTableRecord = New RegAppTableRecord()
                                 regTable.UpgradeOpen()
@@ -519,6 +523,7 @@ Partial Module Module1_h
                             ' told apart from the live STAC text.
                             Tekst_3.Visible = False '*************** ukloni ovu komandu ukoliko polje treba biti vidljivo ********
                             btr.AppendEntity(Tekst_3)
+                            tr2.AddNewlyCreatedDBObject(Tekst_3, True)
                             If regTable.Has("STAC0") = False Then
                                 Dim regTableRecord As RegAppTableRecord = New RegAppTableRecord()
                                 regTable.UpgradeOpen()

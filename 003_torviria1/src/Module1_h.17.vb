@@ -23,12 +23,12 @@ Partial Module Module1_h
                 If tekst.GetXDataForApplication("STAC") IsNot Nothing Then
                     tekst.Rotation = If(okrenuto, kut90 + kut180, kut90)
                     tekst.HorizontalMode = If(okrenuto, TextHorizontalMode.TextLeft, TextHorizontalMode.TextRight)
-                    tekst.AlignmentPoint = New Point3d(If(okrenuto, -0.3, 0.3), 2.3, 0)
+                    tekst.AlignmentPoint = New Point3d(If(okrenuto, -1, 1) * Math.Abs(tekst.AlignmentPoint.X), tekst.AlignmentPoint.Y, 0)
                 ElseIf tekst.GetXDataForApplication("IME") IsNot Nothing Then
                     tekst.Rotation = If(okrenuto, kut90 + kut180, kut90)
                     If TELVILIO_I_OKNA <> 0 Then
                         tekst.HorizontalMode = If(okrenuto, TextHorizontalMode.TextLeft, TextHorizontalMode.TextRight)
-                        tekst.AlignmentPoint = New Point3d(If(okrenuto, 0.3, -0.3), 2.3, 0)
+                        tekst.AlignmentPoint = New Point3d(If(okrenuto, 1, -1) * Math.Abs(tekst.AlignmentPoint.X), tekst.AlignmentPoint.Y, 0)
                     End If
                 End If
             Next

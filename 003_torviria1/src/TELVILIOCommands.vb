@@ -651,7 +651,7 @@ Public Class TELVILIOCommands
 
                     Dim rbList As ResultBuffer
                     Dim d As Integer = 0
-                    Dim entity As Entity = CType(acTrans.GetObject(obj, OpenMode.ForWrite), Entity)
+                    Dim entity As Entity = CType(acTrans.GetObject(obj, OpenMode.ForRead), Entity)
                     rbList = entity.GetXDataForApplication("ESScad")
                     Dim rb As TypedValue
                     Dim i As Integer = 0
@@ -1766,7 +1766,7 @@ Public Class TELVILIOCommands
                     For Each obj In accColid
                         Dim rbList As ResultBuffer
                         Dim d As Integer = 0
-                        Dim entity As Entity = CType(acTrans.GetObject(obj, OpenMode.ForWrite), Entity)
+                        Dim entity As Entity = CType(acTrans.GetObject(obj, OpenMode.ForRead), Entity)
                         rbList = entity.GetXDataForApplication("ESScad_KANAL" & broj_s)
                         Dim rb As TypedValue
                         Dim i As Integer = 0

@@ -167,7 +167,7 @@ Partial Module Module1_h
                                     For Each X_object_kanal_objekat As Object In X_object_kanal_ID_KANAL
 
                                         Dim entBlk_kanal_objekat As Entity = _
-                                            myTran.GetObject(X_object_kanal_objekat, OpenMode.ForWrite)
+                                            myTran.GetObject(X_object_kanal_objekat, OpenMode.ForRead)
 
                                         Dim brojac_kanal_objekat As Double
                                         Dim pom_txt_kanal_objekat As String
@@ -372,7 +372,7 @@ Partial Module Module1_h
                                 For Each X_object_kanal_objekat As Object In X_object_kanal_ID
 
                                     Dim entBlk_kanal_objekat As Entity = _
-                                        myTran.GetObject(X_object_kanal_objekat, OpenMode.ForWrite)
+                                        myTran.GetObject(X_object_kanal_objekat, OpenMode.ForRead)
 
                                     Dim brojac_kanal_objekat As Double
                                     Dim pom_txt_kanal_objekat As String

@@ -346,7 +346,7 @@ dodo100:
         Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
 
             ' Open the block reference
-            Dim acEnt As Entity = acTrans.GetObject(ID_O, OpenMode.ForWrite)
+            Dim acEnt As Entity = acTrans.GetObject(ID_O, OpenMode.ForRead)
             ' ID_O must refer to a block reference, because this cast has no type check.
             Dim acBlkRef As BlockReference = acEnt
             ' The collection holds only the given reference, so the loop below runs once.
@@ -354,7 +354,7 @@ dodo100:
             ID_OO.Add(acBlkRef.ObjectId)
             Dim acBlkTblRec As BlockTableRecord
             For Each TTID_O In ID_OO
-                Dim acEnt1 As Entity = acTrans.GetObject(TTID_O, OpenMode.ForWrite)
+                Dim acEnt1 As Entity = acTrans.GetObject(TTID_O, OpenMode.ForRead)
                 If TypeOf (acEnt1) Is BlockReference Then
 
                     Dim acBlkRef_1 As BlockReference
@@ -365,7 +365,7 @@ dodo100:
                     ' on this particular insert are never seen. Entities are visited in definition
                     ' order, and the first match wins.
                     For Each objID As ObjectId In acBlkTblRec
-                        Dim acEnt12 As Entity = acTrans.GetObject(objID, OpenMode.ForWrite)
+                        Dim acEnt12 As Entity = acTrans.GetObject(objID, OpenMode.ForRead)
                         Dim acRegAppTbl As RegAppTable
                         ' The regapp table is reopened for each entity, and IME is registered at
                         ' most once per call.

@@ -15,16 +15,16 @@ Partial Module Module1_h
     Dim Doc As Document = Application.DocumentManager.MdiActiveDocument
     Dim DB As Database = Doc.Database
     Using Tr As Transaction = DB.TransactionManager.StartTransaction
-      Dim br As BlockReference = Tr.GetObject(ID_O, OpenMode.ForWrite)
+      Dim br As BlockReference = Tr.GetObject(ID_O, OpenMode.ForRead)
       Dim ids As New ObjectIdCollection
       ids.Add(br.ObjectId)
       For Each obj In ids
-        Dim ent As Entity = Tr.GetObject(obj, OpenMode.ForWrite)
+        Dim ent As Entity = Tr.GetObject(obj, OpenMode.ForRead)
         If TypeOf ent Is BlockReference Then
           Dim blr As BlockReference = ent
           Dim btr As BlockTableRecord = Tr.GetObject(blr.BlockTableRecord, OpenMode.ForWrite)
           For Each id In btr
-            Dim ent1 As Entity = Tr.GetObject(id, OpenMode.ForWrite)
+            Dim ent1 As Entity = Tr.GetObject(id, OpenMode.ForRead)
             Dim rat As RegAppTable
             rat = Tr.GetObject(DB.RegAppTableId, OpenMode.ForRead)
             If Not rat.Has("STAC") Then

@@ -52,6 +52,11 @@ Public Class TorviriaTests
         Command("ESSIMPORT")
     End Sub
 
+    ''' <summary>The palette; made with the first drawing, so only asked for once one is open.</summary>
+    Private Shared Function Paleta() As Control
+        Return torviria_1.Module1_h.mypalleteWD
+    End Function
+
     Private Shared Function Esscad(ByVal ent As Entity) As String()
         Return torviria_1.Module1_h.esscad_polja(ent)
     End Function
@@ -91,10 +96,30 @@ Public Class TorviriaTests
                        krug.XData = New ResultBuffer(New TypedValue(1001, "ESScad_KANAL"), New TypedValue(1000, broj))
                    Next
                    Uvezi()
+                   Command("ESSultimate")
                End Sub)
         Dim okna = Vrste("REVIZIJSKO OKNO")
         Assert.Equal({"TELVILIO_KANAL_6", "TELVILIO_KANAL_6", "TELVILIO_KANAL_7"}, okna.Select(Function(o) o.Layer).ToArray())
         Assert.Equal("6;7", Esscad(okna(1))(22))
+        ' Both lists got the new channels; the palette counts and shows each once.
+        Dim palette = Paleta()
+        Assert.Equal("4", Kontrola(Of TextBox)(palette, "TextBox4").Text)
+        Dim stablo = Kontrola(Of TreeView)(palette, "TreeView1")
+        Assert.Equal({1, 1}, {stablo.Nodes.Count, stablo.Nodes(0).Nodes.Count})
+    End Sub
+
+    <Fact>
+    Public Sub ImportReadsPipeEndsWrittenWithDecimalCommas()
+        Dim datoteka = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".esscad")
+        File.WriteAllLines(datoteka, Zapisi.Select(Function(l) l.Replace("@10@20@40@60", "@10,5@20@40@60,5")).
+                           Concat({"-S 1 @" & Polja("0") & "@1,5@2@3@4,5"}))
+        Ui.Run(Sub()
+                   NewDrawing(GetType(torviria_1.TELVILIOCommands))
+                   AnswerFiles(datoteka)
+                   Command("ESSIMPORT")
+               End Sub)
+        Assert.Equal({"(10.5,20,0)-(40,60.5,0)", "(70,60,0)-(40,60,0)", "(1.5,2,0)-(3,4.5,0)"},
+                     Entities().OfType(Of Line)().Select(Function(l) l.StartPoint.ToString() & "-" & l.EndPoint.ToString()).ToArray())
     End Sub
 
     <Fact>

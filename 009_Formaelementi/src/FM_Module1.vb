@@ -261,6 +261,8 @@ Partial Module FM_Module1
                     trans.Commit()
                     regAppTbl.Dispose()
                     trans.Dispose()
+                Else
+                    blkRef.Dispose()
                 End If
             Else
 
@@ -324,6 +326,8 @@ Partial Module FM_Module1
                     trans.Commit()
                     regAppTbl.Dispose()
                     trans.Dispose()
+                Else
+                    blkRef.Dispose()
                 End If
             End If
         End Using

@@ -171,6 +171,8 @@ Partial Module FM_Module1
 
                     acTrans.Dispose()
 
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             Else

@@ -155,6 +155,8 @@ Partial Module FM_Module1
                     lock.Commit()
                     acRegAppTbl.Dispose()
                     lock.Dispose()
+                Else
+                    objBlref.Dispose()
                 End If
             Else
                 ' The definition already exists, so only a new reference to it is placed. The rest
@@ -249,6 +251,8 @@ Partial Module FM_Module1
                     lock.Commit()
                     acRegAppTbl.Dispose()
                     lock.Dispose()
+                Else
+                    objBlref.Dispose()
                 End If
 
             End If
@@ -384,6 +388,8 @@ Partial Module FM_Module1
                     lock.Commit()
                     acRegAppTbl.Dispose()
                     lock.Dispose()
+                Else
+                    objBlref.Dispose()
                 End If
             Else
                 ' Existing definition branch for the coupling. It must mirror the tagging and
@@ -473,6 +479,8 @@ Partial Module FM_Module1
                     acRegAppTbl.Dispose()
                     lock.Dispose()
 
+                Else
+                    objBlref.Dispose()
                 End If
 
             End If

@@ -155,6 +155,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     rat.Dispose()
                     tr.Dispose()
+                Else
+                    brIns.Dispose()
                 End If
             Else
                 ' The name alone decides reuse: an existing definition is inserted as it stands.
@@ -224,6 +226,8 @@ Partial Module FM_Module1
                     rat.Dispose()
                     tr.Dispose()
 
+                Else
+                    BlockDefinicija.Dispose()
                 End If
             End If
         End Using
@@ -359,6 +363,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     rat.Dispose()
                     tr.Dispose()
+                Else
+                    brIns.Dispose()
                 End If
             Else
                 Dim ms As BlockTableRecord
@@ -424,6 +430,8 @@ Partial Module FM_Module1
                     rat.Dispose()
                     tr.Dispose()
 
+                Else
+                    BlockDefinicija.Dispose()
                 End If
             End If
         End Using

@@ -180,6 +180,8 @@ Partial Module FM_Module1
 
                     RegTable.Dispose()
                     acTrans1.Dispose()
+                Else
+                    blockRef.Dispose()
                 End If
             Else
                 ' Same name rule as the creation branch, so both branches find the same
@@ -240,6 +242,8 @@ Partial Module FM_Module1
 
                     RegTable.Dispose()
                     acTrans1.Dispose()
+                Else
+                    blockRef.Dispose()
                 End If
             End If
         End Using

@@ -113,6 +113,8 @@ Partial Module FM_Module1
                     Trans.Commit()
                     regAppTbl.Dispose()
                     Trans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             Else
                 Dim kljuc1 As String = "Vcad" & NAREDBA & IME_LEJERA
@@ -162,6 +164,8 @@ Partial Module FM_Module1
                     Trans.Commit()
                     regAppTbl.Dispose()
                     Trans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             End If
         End Using

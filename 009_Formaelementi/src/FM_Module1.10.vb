@@ -66,6 +66,7 @@ Partial Module FM_Module1
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 ' The cross stroke at the end of the KUT22 leg also uses 0.24 on each side, turned
                 ' by plus and minus KUT90 from the leg direction.
@@ -76,18 +77,21 @@ Partial Module FM_Module1
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Line(startpoint, donjalevatocka)
 
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Line(donjadesnatocka, startpoint)
 
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 ' kreiram blok
                 Dim acObjId As ObjectId = acBlkTbl(acBlkTblRec.Name)
@@ -300,6 +304,7 @@ Partial Module FM_Module1
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 ' Cross stroke at the end of the KUT30 leg, 0.24 on each side.
                 Dim donjalevatockaox As Point3d = PolarPoint(donjalevatocka, KUT30 + KUT90, 240 / 1000)
@@ -309,18 +314,21 @@ Partial Module FM_Module1
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Line(startpoint, donjalevatocka)
 
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Line(donjadesnatocka, startpoint)
 
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 ' kreiram blok
                 Dim acObjId As ObjectId = acBlkTbl(acBlkTblRec.Name)

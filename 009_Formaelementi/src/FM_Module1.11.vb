@@ -62,22 +62,26 @@ Partial Module FM_Module1
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Line(P5, P9)
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 ' These are end bars through P1 and P2, each reaching 0.24 to either side.
                 acLine = New Line(P4, P6)
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Line(P8, P0)
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 Dim acObjIdBTR As ObjectId
                 ' The definition was just added to the table, so its ObjectId can be looked up

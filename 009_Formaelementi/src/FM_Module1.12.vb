@@ -47,6 +47,7 @@ Partial Module FM_Module1
                 Oluk.SetDatabaseDefaults(db)
                 Oluk.Layer = IME_LEJERA
                 btr.AppendEntity(Oluk)
+                tr.AddNewlyCreatedDBObject(Oluk, True)
 
                 Dim gk1 As Point3d = PolarPoint(oPoint1, KUT90, 0.3)
                 Dim gk2 As Point3d = PolarPoint(oPoint1, KUT180, 0.3)
@@ -58,11 +59,13 @@ Partial Module FM_Module1
                 ln1.SetDatabaseDefaults(db)
                 ln1.Layer = IME_LEJERA
                 btr.AppendEntity(ln1)
+                tr.AddNewlyCreatedDBObject(ln1, True)
 
                 ln1 = New Line(gk2, gk22)
                 ln1.SetDatabaseDefaults(db)
                 ln1.Layer = IME_LEJERA
                 btr.AppendEntity(ln1)
+                tr.AddNewlyCreatedDBObject(ln1, True)
 
                 Dim valj1 As Point3d = PolarPoint(gk2, KUT270, 0.24)
                 Dim valj2 As Point3d = PolarPoint(gk2, KUT90, 0.24)
@@ -71,6 +74,7 @@ Partial Module FM_Module1
                 ln1.SetDatabaseDefaults(db)
                 ln1.Layer = IME_LEJERA
                 btr.AppendEntity(ln1)
+                tr.AddNewlyCreatedDBObject(ln1, True)
 
                 ' KUT90 + KUT90 and KUT90 - KUT90 point in opposite directions, giving a 0.48-wide
                 ' bar centred on gk1.
@@ -81,6 +85,7 @@ Partial Module FM_Module1
                 ln1.SetDatabaseDefaults(db)
                 ln1.Layer = IME_LEJERA
                 btr.AppendEntity(ln1)
+                tr.AddNewlyCreatedDBObject(ln1, True)
 
                 Dim gk111 As Point3d = PolarPoint(oPoint1, KUT270, 0.3)
 
@@ -94,17 +99,20 @@ Partial Module FM_Module1
                 ln1.SetDatabaseDefaults(db)
                 ln1.Layer = IME_LEJERA
                 btr.AppendEntity(ln1)
+                tr.AddNewlyCreatedDBObject(ln1, True)
 
                 ' These two lines run from gk1 down to points 0.1 either side of gk111.
                 ln1 = New Line(gk1, leg11)
                 ln1.SetDatabaseDefaults(db)
                 ln1.Layer = IME_LEJERA
                 btr.AppendEntity(ln1)
+                tr.AddNewlyCreatedDBObject(ln1, True)
 
                 ln1 = New Line(gk1, leg22)
                 ln1.SetDatabaseDefaults(db)
                 ln1.Layer = IME_LEJERA
                 btr.AppendEntity(ln1)
+                tr.AddNewlyCreatedDBObject(ln1, True)
 
 
                 Dim blkRecId As ObjectId = bt(btr.Name)

@@ -39,6 +39,7 @@ Partial Module FM_Module1
                 lik1.Center = pozicija_1
                 lik1.SetDatabaseDefaults(Tekuca_baza)
                 Blok_tabela_zapis.AppendEntity(lik1)
+                Akcija.AddNewlyCreatedDBObject(lik1, True)
 
                 ' End arc centred 0.3 out with radius 0.15, so its nearest point lies 0.15 from
                 ' the origin, where the connecting line ends.
@@ -47,12 +48,14 @@ Partial Module FM_Module1
                 lik2.Center = pozicija_2
                 lik2.SetDatabaseDefaults(Tekuca_baza)
                 Blok_tabela_zapis.AppendEntity(lik2)
+                Akcija.AddNewlyCreatedDBObject(lik2, True)
 
                 Dim pozicija_5 As Point3d = PolarPoint(ishodiste, KUT45, 0.3)
                 Dim lik5 As New Arc(pozicija_5, 0.15, KUT90 + KUT45, KUT270 + KUT45)
                 lik5.Center = pozicija_5
                 lik5.SetDatabaseDefaults(Tekuca_baza)
                 Blok_tabela_zapis.AppendEntity(lik5)
+                Akcija.AddNewlyCreatedDBObject(lik5, True)
 
                 ' The connecting lines run from 0.0414 to 0.15 along the two arms and end on the
                 ' end arcs.
@@ -67,10 +70,12 @@ Partial Module FM_Module1
                 ' built.
                 lik3.Layer = IME_LEJERA
                 Blok_tabela_zapis.AppendEntity(lik3)
+                Akcija.AddNewlyCreatedDBObject(lik3, True)
                 Dim lik4 As New Line(pozicija_4, pozicija_8)
                 lik4.SetDatabaseDefaults(Tekuca_baza)
                 lik4.Layer = IME_LEJERA
                 Blok_tabela_zapis.AppendEntity(lik4)
+                Akcija.AddNewlyCreatedDBObject(lik4, True)
 
                 Dim ID As ObjectId = Blok_tabela(Blok_tabela_zapis.Name)
                 Dim VAR_REFERENCA_1 As New BlockReference(ishodiste, ID)
@@ -207,12 +212,14 @@ Partial Module FM_Module1
                 lik1.Center = pozicija_1
                 lik1.SetDatabaseDefaults(Tekuca_baza)
                 Blok_tabela_zapis.AppendEntity(lik1)
+                Akcija.AddNewlyCreatedDBObject(lik1, True)
 
                 Dim pozicija_2 As Point3d = PolarPoint(ishodiste, KUT180, 0.3)
                 Dim lik2 As New Arc(pozicija_2, 0.15, KUT270, KUT90)
                 lik2.Center = pozicija_2
                 lik2.SetDatabaseDefaults(Tekuca_baza)
                 Blok_tabela_zapis.AppendEntity(lik2)
+                Akcija.AddNewlyCreatedDBObject(lik2, True)
 
                 ' The end arc sits 0.3 out with radius 0.15, like the one on the other arm, so
                 ' both lines end 0.15 from the origin.
@@ -221,6 +228,7 @@ Partial Module FM_Module1
                 lik3.Center = pozicija_3
                 lik3.SetDatabaseDefaults(Tekuca_baza)
                 Blok_tabela_zapis.AppendEntity(lik3)
+                Akcija.AddNewlyCreatedDBObject(lik3, True)
 
                 Dim pozicija_5 As Point3d = PolarPoint(ishodiste, KUT90, 0.15)
                 Dim pozicija_6 As Point3d = PolarPoint(ishodiste, KUT180, 0.15)
@@ -230,10 +238,12 @@ Partial Module FM_Module1
                 lik5.SetDatabaseDefaults(Tekuca_baza)
                 lik5.Layer = IME_LEJERA
                 Blok_tabela_zapis.AppendEntity(lik5)
+                Akcija.AddNewlyCreatedDBObject(lik5, True)
                 Dim lik6 As New Line(pozicija_6, pozicija_8)
                 lik6.SetDatabaseDefaults(Tekuca_baza)
                 lik6.Layer = IME_LEJERA
                 Blok_tabela_zapis.AppendEntity(lik6)
+                Akcija.AddNewlyCreatedDBObject(lik6, True)
 
 
                 Dim ID As ObjectId = Blok_tabela(Blok_tabela_zapis.Name)

@@ -83,21 +83,25 @@ Partial Module FM_Module1
                 ' here creates it.
                 lin1.Layer = IME_LEJERA
                 btrec.AppendEntity(lin1)
+                tr.AddNewlyCreatedDBObject(lin1, True)
 
                 lin1 = New Line(tocka12, tocka22)
                 lin1.SetDatabaseDefaults(database)
                 lin1.Layer = IME_LEJERA
                 btrec.AppendEntity(lin1)
+                tr.AddNewlyCreatedDBObject(lin1, True)
 
                 lin1 = New Line(tocka111, tocka122)
                 lin1.SetDatabaseDefaults(database)
                 lin1.Layer = IME_LEJERA
                 btrec.AppendEntity(lin1)
+                tr.AddNewlyCreatedDBObject(lin1, True)
 
                 lin1 = New Line(tocka222, tocka233)
                 lin1.SetDatabaseDefaults(database)
                 lin1.Layer = IME_LEJERA
                 btrec.AppendEntity(lin1)
+                tr.AddNewlyCreatedDBObject(lin1, True)
 
                 Dim lin2 As Line
                 Dim tocka31 As New Point3d
@@ -124,21 +128,25 @@ Partial Module FM_Module1
                 lin2.SetDatabaseDefaults(database)
                 lin2.Layer = IME_LEJERA
                 btrec.AppendEntity(lin2)
+                tr.AddNewlyCreatedDBObject(lin2, True)
 
                 lin2 = New Line(tocka323, tocka324)
                 lin2.SetDatabaseDefaults(database)
                 lin2.Layer = IME_LEJERA
                 btrec.AppendEntity(lin2)
+                tr.AddNewlyCreatedDBObject(lin2, True)
 
                 lin2 = New Line(tocka321, tocka323)
                 lin2.SetDatabaseDefaults(database)
                 lin2.Layer = IME_LEJERA
                 btrec.AppendEntity(lin2)
+                tr.AddNewlyCreatedDBObject(lin2, True)
 
                 lin2 = New Line(tocka322, tocka324)
                 lin2.SetDatabaseDefaults(database)
                 lin2.Layer = IME_LEJERA
                 btrec.AppendEntity(lin2)
+                tr.AddNewlyCreatedDBObject(lin2, True)
 
                 ' get the new block
                 Dim id As ObjectId = blockTable(btrec.Name)

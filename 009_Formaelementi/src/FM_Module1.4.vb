@@ -47,21 +47,25 @@ Partial Module FM_Module1
                 nline.SetDatabaseDefaults(db)
                 nline.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline)
+                trans.AddNewlyCreatedDBObject(nline, True)
 
                 Dim nline1 As TD.Line = New TD.Line(crta3cetvrti, crta6cetvrti)
                 nline1.SetDatabaseDefaults(db)
                 nline1.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline1)
+                trans.AddNewlyCreatedDBObject(nline1, True)
 
                 Dim nline2 As TD.Line = New TD.Line(crta2osmi, crta3osmi)
                 nline2.SetDatabaseDefaults(db)
                 nline2.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline2)
+                trans.AddNewlyCreatedDBObject(nline2, True)
 
                 Dim nline3 As TD.Line = New TD.Line(crta6sesti, crta7sesti)
                 nline3.SetDatabaseDefaults(db)
                 nline3.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline3)
+                trans.AddNewlyCreatedDBObject(nline3, True)
 
                 ' The diamond's four corners lie 0.15 from the centre, one along each KUT angle.
                 Dim kvadratcrta2prvadonja As Teg.Point3d = PolarPoint(ORIGIN, KUT0, 0.15)
@@ -74,21 +78,25 @@ Partial Module FM_Module1
                 nline.SetDatabaseDefaults(db)
                 nline.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline)
+                trans.AddNewlyCreatedDBObject(nline, True)
 
                 nline = New TD.Line(kvadratcrta2cetvrtalijeva, kvadratcrta3prvagorna)
                 nline.SetDatabaseDefaults(db)
                 nline.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline)
+                trans.AddNewlyCreatedDBObject(nline, True)
 
                 nline = New TD.Line(kvadratcrta2cetvrtalijeva, kvadratcrta3drugaline3donja)
                 nline.SetDatabaseDefaults(db)
                 nline.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline)
+                trans.AddNewlyCreatedDBObject(nline, True)
 
                 nline = New TD.Line(kvadratcrta2prvadonja, kvadratcrta3drugaline3donja)
                 nline.SetDatabaseDefaults(db)
                 nline.Layer = IME_LEJERA
                 btrCirc.AppendEntity(nline)
+                trans.AddNewlyCreatedDBObject(nline, True)
 
                 Dim lineid = btr(btrCirc.Name)
 
@@ -145,6 +153,8 @@ Partial Module FM_Module1
 
                     regTable.Dispose()
                     trans.Dispose()
+                Else
+                    br.Dispose()
                 End If
 
             Else
@@ -191,6 +201,8 @@ Partial Module FM_Module1
                     trans.Commit()
                     regTable.Dispose()
                     trans.Dispose()
+                Else
+                    br.Dispose()
                 End If
             End If
         End Using

@@ -48,21 +48,25 @@ Partial Module FM_Module1
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
 
                 ln = New Line(P7, P5)
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
 
                 ln = New Line(P3, P8)
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
 
                 ln = New Line(P6, P10)
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
 
                 ' A central rectangle 0.2 long (0.1 either side) and 0.3 high (0.15 either side).
                 Dim P11 As Point3d = PolarPoint(tdTest, KUT0, 0.1)
@@ -75,20 +79,24 @@ Partial Module FM_Module1
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
                 ln = New Line(P15, P16)
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
 
                 ln = New Line(P13, P15)
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
 
                 ln = New Line(P14, P16)
                 ln.SetDatabaseDefaults(Db)
                 ln.Layer = IME_LEJERA
                 btTest.AppendEntity(ln)
+                trMain.AddNewlyCreatedDBObject(ln, True)
 
                 Dim btrId As ObjectId
                 btrId = btMain(btTest.Name)
@@ -151,6 +159,8 @@ Partial Module FM_Module1
                     trMain.Commit()
                     regTable.Dispose()
                     trMain.Dispose()
+                Else
+                    brf.Dispose()
                 End If
             Else
                 Dim strBkrje As String = "Vcad" & NAREDBA & IME_LEJERA
@@ -198,6 +208,8 @@ Partial Module FM_Module1
                     trMain.Commit()
                     regTable.Dispose()
                     trMain.Dispose()
+                Else
+                    brf.Dispose()
                 End If
             End If
         End Using

@@ -35,6 +35,7 @@ Partial Public Module FM_Module1
                 kruzic = New Arc(tocka0, 0.15, KUT90, KUT270)
                 kruzic.SetDatabaseDefaults(db) : kruzic.Layer = IME_LEJERA
                 tr.AppendEntity(kruzic)
+                tran.AddNewlyCreatedDBObject(kruzic, True)
 
                 ' The end points sit 0.3 on either side of the centre. Each end cap runs 0.24 to
                 ' both sides, making it 0.48 long, and the caps are 0.6 apart.
@@ -51,15 +52,15 @@ Partial Public Module FM_Module1
                 Dim ravna As Line
                 ' The two diagonals run from 0.2 on one side of one end to 0.2 on the other side
                 ' of the opposite end, so they cross at the centre.
-                ravna = New Line(tocka2, tocka9) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna)
-                ravna = New Line(tocka4, tocka7) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna)
-                ravna = New Line(tocka3, tocka5) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna)
-                ravna = New Line(tocka8, tocka10) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna)
+                ravna = New Line(tocka2, tocka9) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna) : tran.AddNewlyCreatedDBObject(ravna, True)
+                ravna = New Line(tocka4, tocka7) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna) : tran.AddNewlyCreatedDBObject(ravna, True)
+                ravna = New Line(tocka3, tocka5) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna) : tran.AddNewlyCreatedDBObject(ravna, True)
+                ravna = New Line(tocka8, tocka10) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna) : tran.AddNewlyCreatedDBObject(ravna, True)
 
                 Dim tocka11 As Point3d = PolarPoint(tocka0, KUT90, 0.15)
                 Dim tocka12 As Point3d = PolarPoint(tocka0, KUT270, 0.15)
                 ' This line spans the arc's full 0.3 diameter through the insertion point.
-                ravna = New Line(tocka11, tocka12) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna)
+                ravna = New Line(tocka11, tocka12) : ravna.SetDatabaseDefaults(db) : ravna.Layer = IME_LEJERA : tr.AppendEntity(ravna) : tran.AddNewlyCreatedDBObject(ravna, True)
 
                 Dim blo_id As ObjectId = tt.Item(tr.Name)
                 Dim blo_ref As BlockReference = New BlockReference(tocka0, blo_id)
@@ -94,6 +95,8 @@ Partial Public Module FM_Module1
 
                     Dim val As BlockTableRecord = tran.GetObject(tt(BlockTableRecord.ModelSpace), OpenMode.ForWrite) : val.Origin = tocka0 : val.AppendEntity(blo_ref) : tran.AddNewlyCreatedDBObject(blo_ref, True)
                     tran.Commit() : prt.Dispose() : tran.Dispose()
+                Else
+                    blo_ref.Dispose()
                 End If
 
             Else
@@ -118,6 +121,8 @@ Partial Public Module FM_Module1
                     blo_ref.Position = New Point3d(blo_ref.Position.X, blo_ref.Position.Y, 0) : blo_ref.SetDatabaseDefaults(db) : blo_ref.Layer = IME_LEJERA
                     Dim val As BlockTableRecord = tran.GetObject(tt(BlockTableRecord.ModelSpace), OpenMode.ForWrite) : val.AppendEntity(blo_ref) : tran.AddNewlyCreatedDBObject(blo_ref, True)
                     tran.Commit() : prt.Dispose() : tran.Dispose()
+                Else
+                    blo_ref.Dispose()
                 End If
             End If
         End Using

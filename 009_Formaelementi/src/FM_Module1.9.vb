@@ -54,6 +54,7 @@ Partial Module FM_Module1
                 lnEnt.SetDatabaseDefaults(acCurDb)
                 lnEnt.Layer = IME_LEJERA
                 btr.AppendEntity(lnEnt)
+                acTrans.AddNewlyCreatedDBObject(lnEnt, True)
 
                 ' Get the Id of the new block
                 btrId = bt.Item(btr.Name)
@@ -205,6 +206,8 @@ Partial Module FM_Module1
 
                     regTable.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
             End If
         End Using
@@ -268,6 +271,7 @@ Partial Module FM_Module1
                 lnEnt.SetDatabaseDefaults(acCurDb)
                 lnEnt.Layer = IME_LEJERA
                 btr.AppendEntity(lnEnt)
+                acTrans.AddNewlyCreatedDBObject(lnEnt, True)
                 '-----------------------------------------------------------------------------------
                 Dim p14 As Point3d = PolarPoint(p6, KUT0, 0.7066)
                 Dim p15 As Point3d = PolarPoint(p7, KUT0, 0.4066)
@@ -275,16 +279,19 @@ Partial Module FM_Module1
                 lnEnt.SetDatabaseDefaults(acCurDb)
                 lnEnt.Layer = IME_LEJERA
                 btr.AppendEntity(lnEnt)
+                acTrans.AddNewlyCreatedDBObject(lnEnt, True)
                 '-----------------------------------------------------------------------------------
                 lnEnt = New Line(p2, p8)
                 lnEnt.SetDatabaseDefaults(acCurDb)
                 lnEnt.Layer = IME_LEJERA
                 btr.AppendEntity(lnEnt)
+                acTrans.AddNewlyCreatedDBObject(lnEnt, True)
                 '-----------------------------------------------------------------------------------
                 lnEnt = New Line(p4, p10)
                 lnEnt.SetDatabaseDefaults(acCurDb)
                 lnEnt.Layer = IME_LEJERA
                 btr.AppendEntity(lnEnt)
+                acTrans.AddNewlyCreatedDBObject(lnEnt, True)
                 '-----------------------------------------------------------------------------------
                 lnEnt = New Line(p3, p5)
                 ' This line joins p3 and p5, each 0.24 from p1, in the KUT270 and KUT90
@@ -292,6 +299,7 @@ Partial Module FM_Module1
                 lnEnt.SetDatabaseDefaults(acCurDb)
                 lnEnt.Layer = IME_LEJERA
                 btr.AppendEntity(lnEnt)
+                acTrans.AddNewlyCreatedDBObject(lnEnt, True)
 
                 ' Get the Id of the new block
                 btrId = bt.Item(btr.Name)
@@ -434,6 +442,8 @@ Partial Module FM_Module1
 
                     regTable.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             End If

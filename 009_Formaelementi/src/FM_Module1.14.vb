@@ -52,6 +52,7 @@ Partial Module FM_Module1
                 ' is set on them. Only the lines are put on IME_LEJERA.
                 C_Arc1.SetDatabaseDefaults(acCurDb)
                 acBlkTblRec.AppendEntity(C_Arc1)
+                acTrans.AddNewlyCreatedDBObject(C_Arc1, True)
 
                 ' The second arc is offset by KUT22 in both position and span, so it turns with
                 ' the 22 leg. It is 0.3 out with a 0.15 radius, so it meets L1 at 0.15.
@@ -61,6 +62,7 @@ Partial Module FM_Module1
                 C_Arc2.Center = C2
                 C_Arc2.SetDatabaseDefaults(acCurDb)
                 acBlkTblRec.AppendEntity(C_Arc2)
+                acTrans.AddNewlyCreatedDBObject(C_Arc2, True)
 
                 L1 = PolarPoint(BoxOrigin, KUT22, 0.15)
                 L2 = PolarPoint(BoxOrigin, KUT180, 0.15)
@@ -71,11 +73,13 @@ Partial Module FM_Module1
                 ' creates it.
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Teigha.DatabaseServices.Line(L2, BoxOrigin)
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 Dim blockId As ObjectId = acBlkTbl(acBlkTblRec.Name)
 
@@ -250,6 +254,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             End If
@@ -291,6 +297,7 @@ Partial Module FM_Module1
                 C_Arc1.Center = C1
                 C_Arc1.SetDatabaseDefaults(acCurDb)
                 acBlkTblRec.AppendEntity(C_Arc1)
+                acTrans.AddNewlyCreatedDBObject(C_Arc1, True)
 
                 ' As in the 22 symbol: the center is 0.3 along KUT30 with a 0.15 radius, so the
                 ' arc meets L1 at 0.15 from the origin.
@@ -300,6 +307,7 @@ Partial Module FM_Module1
                 C_Arc2.Center = C2
                 C_Arc2.SetDatabaseDefaults(acCurDb)
                 acBlkTblRec.AppendEntity(C_Arc2)
+                acTrans.AddNewlyCreatedDBObject(C_Arc2, True)
 
                 L1 = PolarPoint(BoxOrigin, KUT30, 0.15)
                 L2 = PolarPoint(BoxOrigin, KUT180, 0.15)
@@ -308,11 +316,13 @@ Partial Module FM_Module1
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 acLine = New Teigha.DatabaseServices.Line(L2, BoxOrigin)
                 acLine.SetDatabaseDefaults(acCurDb)
                 acLine.Layer = IME_LEJERA
                 acBlkTblRec.AppendEntity(acLine)
+                acTrans.AddNewlyCreatedDBObject(acLine, True)
 
                 Dim blockId As ObjectId = acBlkTbl(acBlkTblRec.Name)
 
@@ -391,6 +401,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             Else
@@ -467,6 +479,8 @@ Partial Module FM_Module1
                     acTrans.Commit()
                     acRegAppTbl.Dispose()
                     acTrans.Dispose()
+                Else
+                    acBlkRef.Dispose()
                 End If
 
             End If

@@ -50,12 +50,14 @@ Partial Module FM_Module1
                 ' lines are put on IME_LEJERA.
                 ar1.SetDatabaseDefaults(acdbase)
                 btr.AppendEntity(ar1)
+                tr.AddNewlyCreatedDBObject(ar1, True)
 
                 Dim c2 As Point3d = PolarPoint(point1, KUT0, 0.3)
                 Dim ar2 As New Arc(c2, 0.15, KUT90, KUT270)
 
                 ar2.SetDatabaseDefaults(acdbase)
                 btr.AppendEntity(ar2)
+                tr.AddNewlyCreatedDBObject(ar2, True)
 
 
                 '' Open arc
@@ -73,12 +75,14 @@ Partial Module FM_Module1
                 l1.SetDatabaseDefaults(acdbase)
                 l1.Layer = IME_LEJERA
                 btr.AppendEntity(l1)
+                tr.AddNewlyCreatedDBObject(l1, True)
 
 
                 Dim l4 As New Line(p2, p4)
                 l4.SetDatabaseDefaults(acdbase)
                 l4.Layer = IME_LEJERA
                 btr.AppendEntity(l4)
+                tr.AddNewlyCreatedDBObject(l4, True)
 
 
 
@@ -151,6 +155,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     acRegAppTbl.Dispose()
                     tr.Dispose()
+                Else
+                    blkref.Dispose()
                 End If
 
 
@@ -219,6 +225,8 @@ Partial Module FM_Module1
                     tr.Commit()
                     acRegAppTbl.Dispose()
                     tr.Dispose()
+                Else
+                    blkref.Dispose()
                 End If
 
             End If

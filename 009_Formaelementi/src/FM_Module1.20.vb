@@ -33,6 +33,7 @@ Partial Module FM_Module1
                     ent.SetDatabaseDefaults(db)
                     ent.Layer = IME_LEJERA
                     btr.AppendEntity(ent)
+                    trans.AddNewlyCreatedDBObject(ent, True)
                 Next
             End If
 
@@ -66,6 +67,8 @@ Partial Module FM_Module1
                 btrGeomBlock.AppendEntity(blkRef)
                 trans.AddNewlyCreatedDBObject(blkRef, True)
                 trans.Commit()
+            Else
+                blkRef.Dispose()
             End If
         End Using
     End Sub

@@ -46,13 +46,18 @@ Public Class FormaelementiTests
 
     <Fact>
     Public Sub VodubaciPlacesTheChosenFittingOfEachGroupWithItsXdata()
+        Dim sloj As LayerTableRecord = Nothing
         Ui.Run(Sub()
                    Paleta()
+                   ' The current layer is off: placing a fitting turns it on.
+                   sloj = CType(HostApplicationServices.WorkingDatabase.Clayer.GetObject(OpenMode.ForWrite), LayerTableRecord)
+                   sloj.IsOff = True
                    Ubaci("Button1", "Okrugli zasun", 2, "1,0")
                    Ubaci("Button2", "Povratni ventil", 0, "2,0")
                    Ubaci("Button3", "PE Luk 90", 1, "3,0")
                    Ubaci("Button4", "Nadzemni hidrant", 0, "4,0")
                    Ubaci("Button5", "T komad", 0, "5,0")
+                   Ubaci("Button6", "MMA komad", 91, "5,1")
                    Ubaci("Button6", "UEM komad", 0, "6,0")
                End Sub)
         Assert.Equal({"VcadOKRUGLI_ZASUN0: VcadShema|Okrugli zasun|DN 80|10|0|0|0|0|0|0|0",
@@ -60,8 +65,10 @@ Public Class FormaelementiTests
                       "VcadPE_LUK_900: VcadShema|PE Luk 90|DN 63|10|0|0|0|0|0|0|0",
                       "VcadNADZEMNI_HIDRANT0: VcadShema|Nadzemni hidrant|NO 80|10|0|0|0|0|0|0|0",
                       "VcadT_KOMAD0: VcadShema|T komad|DN 80x50|10|0|0|0|0|0|0|0",
+                      "VcadMMA_KOMAD0: VcadShema|MMA komad|DN 1200x200|10|0|0|0|0|0|0|0",
                       "VcadUEM_KOMAD0: VcadShema|UEM komad|DN 80|10|0|0|0|0|0|0|0"}, Simboli())
         Assert.Equal("(6,0,0)", Entities().OfType(Of BlockReference)().Last().Position.ToString())
+        Assert.False(sloj.IsOff)
     End Sub
 
     <Fact>

@@ -570,12 +570,12 @@ greska:
             If scrn.DeviceName.ToString = ekran_naziv Then
                 Me.StartPosition = FormStartPosition.Manual
                 ' Offsets are taken from the working area, rounded to Integer, and added to the
-                ' screen's Bounds origin. For example, a 1920 x 1040 working area and an 872 x 468
+                ' working area's origin. For example, a 1920 x 1040 working area and an 872 x 468
                 ' form give l = 524 and T = 286, and a screen at (1920, 0) puts the form at (2444,
                 ' 286).
                 Dim T As Integer = (scrn.WorkingArea.Height / 2) - (Me.Height / 2)
                 Dim l As Integer = (scrn.WorkingArea.Width / 2) - (Me.Width / 2)
-                Me.Location = scrn.Bounds.Location + New Point(l, T)
+                Me.Location = scrn.WorkingArea.Location + New Point(l, T)
                 Exit For
             End If
         Next

@@ -199,10 +199,10 @@ Public Class Form6_g1
             If screen.DeviceName.ToString() = screenTelvilio Then
                 Me.StartPosition = FormStartPosition.Manual
                 ' Centres the form in the working area. For a 1920x1040 area and a 284x356 form
-                ' the offsets are 818 and 342, added to the screen's Bounds origin.
+                ' the offsets are 818 and 342, added to the working area's origin.
                 Dim ScreenHeight As Integer = CInt((screen.WorkingArea.Height / 2) - (Me.Height / 2))
                 Dim ScreenWidth As Integer = CInt((screen.WorkingArea.Width / 2) - (Me.Width / 2))
-                Me.Location = screen.Bounds.Location + New Size(ScreenWidth, ScreenHeight)
+                Me.Location = screen.WorkingArea.Location + New Size(ScreenWidth, ScreenHeight)
                 Exit For
             End If
         Next screen

@@ -145,7 +145,7 @@ Public Class Form_mail
                 Me.StartPosition = FormStartPosition.Manual
                 Dim y As Integer = scrn.WorkingArea.Height / 2 - Me.Height / 2
                 Dim x As Integer = scrn.WorkingArea.Width / 2 - Me.Width / 2
-                Me.Location = scrn.Bounds.Location + New System.Drawing.Point(x, y)
+                Me.Location = scrn.WorkingArea.Location + New System.Drawing.Point(x, y)
                 Exit For
             End If
         Next

@@ -882,7 +882,7 @@ Public Class Form2
                 Me.StartPosition = FormStartPosition.Manual
                 Dim centerY As Integer = (scr.WorkingArea.Height / 2) - (Me.Height / 2)
                 Dim centerX As Integer = (scr.WorkingArea.Width / 2) - (Me.Width / 2)
-                Me.Location = scr.Bounds.Location + New Point(centerX, centerY)
+                Me.Location = scr.WorkingArea.Location + New Point(centerX, centerY)
                 Exit For
             End If
         Next

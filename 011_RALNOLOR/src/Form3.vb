@@ -2254,10 +2254,10 @@ Public Class Form3
                 ' 660 and iTop = 520 - 150 = 370.
                 Dim iTop As Integer = (scr.WorkingArea.Height / 2) - (Me.Height / 2)
                 Dim iLeft As Integer = (scr.WorkingArea.Width / 2) - (Me.Width / 2)
-                ' The offsets are added to the screen's Bounds origin, because Location is in
-                ' virtual-desktop coordinates. For a second screen whose bounds start at (1920,
-                ' 0), the example above puts the dialog at (2580, 370).
-                Me.Location = scr.Bounds.Location + New Point(iLeft, iTop)
+                ' The offsets are added to the working area's origin, because Location is in
+                ' virtual-desktop coordinates. For a second screen whose working area starts at
+                ' (1920, 0), the example above puts the dialog at (2580, 370).
+                Me.Location = scr.WorkingArea.Location + New Point(iLeft, iTop)
                 Exit For
             End If
 

@@ -122,6 +122,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images.Item(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            image3.Dispose()
         End If
         '*****************************************************************************************************
 
@@ -250,6 +251,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images.Item(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            image2.Dispose()
 
 
             If kut_3D > 360 Then
@@ -405,6 +407,7 @@ Partial Public Class Paleta1
                 End If
                 mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images.Item(0)
                 rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+                image2.Dispose()
 
                 If kut_3D > 360 Then
                     kut_3D -= 360
@@ -501,6 +504,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images.Item(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            image2.Dispose()
 
         End If
 
@@ -529,6 +533,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images.Item(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            image3.Dispose()
         End If
 
         SetFocus(Application.MainWindow.Handle)

@@ -249,6 +249,7 @@ Partial Public Class Paleta1
                     End If
                     mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
                     rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+                    target_png.Dispose()
                 End If
                 ' Siphons leave here, so the CheckBox2 part and the SetFocus call at the end are
                 ' skipped for them.
@@ -290,6 +291,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            target_png.Dispose()
 
         End If
 
@@ -316,6 +318,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            target_png.Dispose()
 
             Dim kut_slike_1 As Double = 0
             Dim kut_slike_2 As Double = 0
@@ -460,6 +463,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            target_png.Dispose()
         End If
         ISPUNI_LISTVIEW_SA_PROFILIMA("LUK")
         ' In secondary mode ImageList2 gets the V1 image, replacing the main PNG loaded just
@@ -480,6 +484,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), kut_3D - mypalleteWD.NumericUpDown4.Value)
+            target_png.Dispose()
         End If
 
         SetFocus(BCAD.MainWindow.Handle)

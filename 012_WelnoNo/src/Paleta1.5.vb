@@ -89,6 +89,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img.Dispose()
         End If
         '<<< BITNE VARIJABLE *********************************
         ISPUNI_LISTVIEW_SA_PROFILIMA("RACVA")
@@ -114,6 +115,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img2.Dispose()
         End If
         ' Gives keyboard focus back to the CAD window, so the user can keep working in the drawing
         ' without clicking into it first.
@@ -187,6 +189,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img.Dispose()
         End If
         '<<< BITNE VARIJABLE *********************************
         ISPUNI_LISTVIEW_SA_PROFILIMA("RACVA")
@@ -208,6 +211,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img2.Dispose()
         End If
         SetFocus(Application.MainWindow.Handle)
 
@@ -279,6 +283,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img.Dispose()
         End If
         '<<< BITNE VARIJABLE *********************************
         ISPUNI_LISTVIEW_SA_PROFILIMA("RACVA")
@@ -299,6 +304,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img2.Dispose()
         End If
 
         SetFocus(Application.MainWindow.Handle)
@@ -411,6 +417,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img.Dispose()
         End If
         '<<< BITNE VARIJABLE *********************************
         ISPUNI_LISTVIEW_SA_PROFILIMA("SIFON")
@@ -484,6 +491,7 @@ Partial Public Class Paleta1
             End If
             mypalleteWD.PictureBox2.Image = mypalleteWD.ImageList2.Images(0)
             rotacija_PICTUREBOX2(mypalleteWD.ImageList2.Images(0), (kut_3D - mypalleteWD.NumericUpDown4.Value))
+            img.Dispose()
         End If
         ' Fills the profile list after the previews, using the "LUK" key for this fitting.
         ISPUNI_LISTVIEW_SA_PROFILIMA("LUK")

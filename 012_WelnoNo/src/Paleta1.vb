@@ -218,13 +218,14 @@ Partial Public Class Paleta1
     End Sub
 
     ''' <summary>
-    ''' Queues ISSOPRORACUNA after cancelling any running command. There is no On Error Resume Next
-    ''' here, so a missing active document raises instead of being skipped.
+    ''' Queues ISSOPRORACUNA after cancelling any running command; without an active document it
+    ''' does nothing.
     ''' </summary>
     Private Sub Button25_Click(sender As System.Object, e As System.EventArgs) Handles Button25.Click
         SetFocus(Bricscad.ApplicationServices.Application.MainWindow.Handle)
         Dim acDoc As Document
         acDoc = Application.DocumentManager.MdiActiveDocument
+        If acDoc Is Nothing Then Exit Sub
         acDoc.SendStringToExecute(Chr(27) + Chr(27), True, False, False)
         acDoc.SendStringToExecute("ISSOPRORACUNA ", True, False, False)
     End Sub
@@ -238,13 +239,13 @@ Partial Public Class Paleta1
     End Sub
 
     ''' <summary>
-    ''' Queues ISSODODVOD after cancelling any running command. There is no On Error Resume Next, as
-    ''' in Button25.
+    ''' Queues ISSODODVOD after cancelling any running command, as Button25 does.
     ''' </summary>
     Private Sub Button26_Click(sender As System.Object, e As System.EventArgs) Handles Button26.Click
         SetFocus(Bricscad.ApplicationServices.Application.MainWindow.Handle)
         Dim acDoc As Document
         acDoc = Application.DocumentManager.MdiActiveDocument
+        If acDoc Is Nothing Then Exit Sub
         acDoc.SendStringToExecute(Chr(27) + Chr(27), True, False, False)
         acDoc.SendStringToExecute("ISSODODVOD ", True, False, False)
     End Sub

@@ -336,6 +336,7 @@ Partial Public Class Paleta1
         SetFocus(Application.MainWindow.Handle)
         ' There has to be an active drawing to send the command to.
         Dim doc As Document = Application.DocumentManager.MdiActiveDocument
+        If doc Is Nothing Then Exit Sub
         ' Two Escape characters cancel any command still running, including a nested prompt,
         ' before the new command starts. The arguments activate the document, do not wrap up an
         ' inactive one, and do not echo the text.

@@ -12,6 +12,7 @@ Partial Public Class Paleta1
         If sender Is Button4 Then naredba = "ISSCADCOM4 "
         SetFocus(Bricscad.ApplicationServices.Application.MainWindow.Handle)
         Dim acDoc As Document = Application.DocumentManager.MdiActiveDocument
+        If acDoc Is Nothing Then Exit Sub
         acDoc.SendStringToExecute(Chr(27) + Chr(27), True, False, False)
         acDoc.SendStringToExecute(naredba, True, False, False)
     End Sub

@@ -98,6 +98,22 @@ Public Class MelremexTests
                End Sub)
     End Sub
 
+    ' A line drawn right to left (180°, whole 45° steps) adds no angle. Its button is premium: the
+    ' routine is called directly, behind the licence check.
+    <Fact>
+    Public Sub LineAlongAWholeStepAddsNoAngle()
+        Ui.Run(Sub()
+                   NewMelremex()
+                   Dim line = GstarCad.Add(New Line(New Point3d(10, 0, 0), Point3d.Origin))
+                   GstarCad.Command("ISSobjektO")
+                   Gssoft.Gscad.ApplicationServices.CadHost.Type(line.Handle.ToString())
+                   frm.stari_select()
+                   Pick("Button1", "RadioButton1", "PictureBox3")
+                   Size(Of Form2)("Button3", "10,10")
+                   Assert.Equal(Math.PI / 2, GstarCad.Entities().OfType(Of BlockReference)().Single().Rotation, 6)
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub SiphonIsDrawnAtOnceWithItsOutletOnThePoint()
         Ui.Run(Sub()

@@ -6,10 +6,10 @@ Imports Teigha.Geometry
 Public Class WelnoNoTests
     ' A drawing whose marker circle holds three storeys (names, levels, then the x and y of three
     ' points), and the palette shown on its storeys (or, with trodimenzionalno, on its 3D objects).
-    Private Shared Function Otvori(ByVal trodimenzionalno As Boolean) As Circle
+    Private Shared Function Otvori(ByVal trodimenzionalno As Boolean, Optional ByVal prva As String = "Prizemlje") As Circle
         NewDrawing(GetType(WelnoNo.WelnoNoCommands))
         Dim krug = Add(New Circle(Point3d.Origin, Vector3d.ZAxis, 1))
-        krug.XData = New ResultBuffer({New TypedValue(1001, "ISScad_INFO")}.Concat({"Prizemlje;Kat1;Kat2", "0.00;3.20;6.40", "0;0;0", "0;0;0", "10;10;10", "10;10;10", "5;6;7", "5;6;7"}.Select(Function(s) New TypedValue(1000, s))).ToArray())
+        krug.XData = New ResultBuffer({New TypedValue(1001, "ISScad_INFO")}.Concat({prva & ";Kat1;Kat2", "0.00;3.20;6.40", "0;0;0", "0;0;0", "10;10;10", "10;10;10", "5;6;7", "5;6;7"}.Select(Function(s) New TypedValue(1000, s))).ToArray())
         Command("Paleta1")
         Nadji(Of CheckBox)("CheckBox3").Checked = trodimenzionalno
         Return krug
@@ -78,6 +78,24 @@ Public Class WelnoNoTests
         Assert.Equal("Kat1 0 0 10 6", prikazano)
         Assert.Equal("Prizemlje;Kat 1;Kat2 | 0.00;3.3;6.40 | 0;0;0 | 0;0;0 | 10;12;10 | 10;10;10 | 5;6;7 | 5;6;7", Liste(krug))
         Assert.Equal("Prizemlje@0.00 Kat 1@3.3 Kat2@6.40", redovi_sada)
+    End Sub
+
+    ' Only the base level Nivo0 itself is refused, not the storeys after it.
+    <Fact>
+    Public Sub StoreyAfterNivo0IsEdited()
+        Dim krug As Circle = Nothing
+        Ui.Run(Sub()
+                   krug = Otvori(False, "Nivo0")
+                   OnForm(Sub(f)
+                              If Not TypeOf f Is WelnoNo.Form_n1 Then Return
+                              f.Controls("TextBox1").Text = "Kat 1"
+                              Click(f, "Button1")
+                          End Sub)
+                   Nadji(Of ListView)("ListView1").Items(1).Selected = True
+                   Gumb("Button2")
+               End Sub)
+        Assert.Empty(Ui.Messages)
+        Assert.StartsWith("Nivo0;Kat 1;Kat2 |", Liste(krug))
     End Sub
 
     <Fact>

@@ -305,7 +305,7 @@ Public Class jig_din_crtanje_cijevovoda_2
 
                     End If
 
-                    If kut_rotacije >= kut0 Then
+                    If kut_rotacije >= kut0 And kut_rotacije <= kut45 Then
                         steta_hipot_L = sX1
                         sDuzinaXY_koso = steta_hipot_L / Math.Cos(kut03)
                     End If

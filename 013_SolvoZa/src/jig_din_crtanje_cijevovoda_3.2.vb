@@ -168,9 +168,8 @@ Partial Public Class jig_din_crtanje_cijevovoda_3
 
                 ' This is the sector around CX. The third clause accepts directions near kut360 +
                 ' CX, so a cursor just short of a full turn still snaps here. The four sector
-                ' tests are separate Ifs, not ElseIf. A direction inside none of them draws no
-                ' pipe this frame. A direction that matches two of them runs both, and the later
-                ' one moves the second point again.
+                ' tests are separate Ifs, not ElseIf. A direction that matches two of them runs
+                ' both, and the later one moves the second point again.
                 If (kut_rotacije >= CX And kut_rotacije <= (CX + kut45)) Or (kut_rotacije <= CX And kut_rotacije >= (CX - kut45)) Or (kut_rotacije >= ((kut360 + CX) - kut45) And kut_rotacije <= ((kut360 + CX) + kut45)) Then
                     Dim razmakX, razmakY, razmak As Double
 
@@ -191,8 +190,7 @@ Partial Public Class jig_din_crtanje_cijevovoda_3
                     Dim kateta As Double = razmak / Math.Cos(CC)
 
                     ' These tests run in sequence, and each one that matches overwrites razmak and
-                    ' kateta, so the last matching test decides. The kut0 test comes last and wins
-                    ' whenever kut_rotacije is at least kut0.
+                    ' kateta, so the last matching test decides.
                     If kut_rotacije >= kut45 Then
                         razmak = razmakY
                         kateta = razmak / Math.Sin(CC)
@@ -211,7 +209,7 @@ Partial Public Class jig_din_crtanje_cijevovoda_3
                         kateta = razmak / Math.Cos(CC)
                     End If
 
-                    If kut_rotacije >= kut0 Then
+                    If kut_rotacije >= kut0 And kut_rotacije <= kut45 Then
                         razmak = razmakX
                         kateta = razmak / Math.Cos(CC)
                     End If
@@ -615,7 +613,7 @@ Partial Public Class jig_din_crtanje_cijevovoda_3
 
                 End If
 
-                If (kut_rotacije >= (CX + kut270) And kut_rotacije <= (kut270 + CX + kut45)) Or (kut_rotacije <= (kut270 + CX) And kut_rotacije >= (kut270 + CX - kut45)) Then
+                If (kut_rotacije >= (CX + kut270) And kut_rotacije <= (kut270 + CX + kut45)) Or (kut_rotacije <= (kut270 + CX) And kut_rotacije >= (kut270 + CX - kut45)) Or kut_rotacije <= (kut270 + CX + kut45 - kut360) Then
 
                     Dim razmakX, razmakY, razmak As Double
 
@@ -630,11 +628,11 @@ Partial Public Class jig_din_crtanje_cijevovoda_3
 
                     ' At exactly kut315, both tests match and the razmakY / Cos form set second
                     ' wins.
-                    If kut_rotacije >= kut315 Then
+                    If kut_rotacije >= kut315 Or kut_rotacije <= kut45 Then
                         razmak = razmakX
                         kateta = razmak / Math.Sin(CC)
                     End If
-                    If kut_rotacije <= kut315 Then
+                    If kut_rotacije <= kut315 And kut_rotacije > kut45 Then
                         razmak = razmakY
                         kateta = razmak / Math.Cos(CC)
                     End If

@@ -44,6 +44,7 @@ Class EditorSample
                                 ctx.DrawContext.Geometry.Circle(din_pt3_druga_t_crtanje, 3, Vector3d.ZAxis)
                                 objekt = linija
                                 ES_LIN_PM_ID = linija.ObjectId
+                                temp = linija.Layer
                             End If
 
                             ' Only the first Line, by lowest index, is checked. A Line on another

@@ -66,6 +66,7 @@ Friend Class EditorSample_3
                                 ' last matched line after the cursor leaves it.
                                 objekt = ent
                                 ES_LIN_PM_ID = ent.ObjectId
+                                toolTip = ent.Layer
                             End If
 
 

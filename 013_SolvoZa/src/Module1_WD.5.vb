@@ -351,8 +351,8 @@ Partial Module Module1_WD
 
 
                                 tr1.Commit()
-                            Catch
-
+                            Catch ex As System.Exception
+                                ed.WriteMessage(vbLf & ex.Message)
                             End Try
                         End Using
 

@@ -115,9 +115,11 @@ Partial Module Module1_WD
                         Dim i2 As Integer = 0
                         ' Item 0 of the buffer is the application name, so the stored fields start
                         ' at position 1, and anything past position 15 is ignored. The fields are
-                        ' declared outside the loop and are not reset, so a block whose XData
-                        ' holds fewer than 15 fields keeps the previous block's values for the
-                        ' missing ones.
+                        ' reset to "0" for each block, so no value carries over from the previous
+                        ' block.
+                        sirina = "0" : vrsta_objekta = "0" : sirina_reduk = "0" : tip_cijevi = "0" : duzina_veze = "0"
+                        minimalna_kota = "0" : maksimalna_kota = "0" : maksimalna_dubina = "0" : LR = "0" : DN_W = "0"
+                        eksp = "0" : suf = "0" : odv = "0" : DN_C = "0" : DN_H = "0"
                         For Each rb1 As TypedValue In rbResult
 
                             If i2 = 1 Then sirina = rb1.Value.ToString()

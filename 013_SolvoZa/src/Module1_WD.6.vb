@@ -239,8 +239,9 @@ Partial Module Module1_WD
                 ' running the command again moves it one more place.
                 mypalleteWD.ListView1.Items(trenutna_etaza - 1).Selected = True
 
-                ' The list is already swapped at this point. Errors in the drawing update below
-                ' are swallowed, and the rows stay swapped.
+                ' The list is already swapped at this point. A statement that throws inside the
+                ' Using blocks below leaves them without a commit, so nothing is written; the rows
+                ' are then swapped back.
                 Using myDocument.LockDocument
                     Using myTransaction As Transaction = currentDatabase.TransactionManager.StartTransaction
                         'Add a collection to put the found objects from the selectAll
@@ -508,6 +509,15 @@ Partial Module Module1_WD
                         myTransaction.Dispose()
                     End Using
                 End Using
+                If Err.Number <> 0 Then
+                    MsgBox("Promjena nije upisana u crtež: " & Err.Description, , Naziv_aplikacije)
+                    mypalleteWD.ListView1.Items(trenutna_etaza - 1).SubItems(1).Text = STRING_NOV
+                    mypalleteWD.ListView1.Items(trenutna_etaza - 1).SubItems(2).Text = STRING2_NOV
+                    mypalleteWD.ListView1.Items(trenutna_etaza).SubItems(1).Text = STRING_NOV1
+                    mypalleteWD.ListView1.Items(trenutna_etaza).SubItems(2).Text = STRING2_NOV1
+                    mypalleteWD.ListView1.Items(trenutna_etaza - 1).Selected = False
+                    mypalleteWD.ListView1.Items(trenutna_etaza).Selected = True
+                End If
             End If
 
             ' This has the same flag rule as WDCADCOM2. It also runs when nothing was moved,

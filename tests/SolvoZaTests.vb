@@ -168,6 +168,23 @@ Public Class SolvoZaTests
         Return String.Format("{0:0.##},{1:0.##} {2:0.##},{3:0.##}", l.StartPoint.X, l.StartPoint.Y, l.EndPoint.X, l.EndPoint.Y)
     End Function
 
+    <Fact>
+    Public Sub AngleLockSnapsThePipeToTheNearestRay()
+        Ui.Run(Sub()
+                   GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                   GstarCad.Command("Control1_Nivo")
+                   Ctl(Of CheckBox)(mypalleteWD, "CheckBox1").Checked = True
+                   Ctl(Of NumericUpDown)(mypalleteWD, "NumericUpDown1").Value = 60
+                   Try
+                       GstarCad.Command("jig_din_crtanje_cijevovoda", "0,0", "0,100", "")
+                       GstarCad.Command("jig_din_crtanje_cijevovoda", "0,0", "100,1", "")
+                   Finally
+                       Ctl(Of CheckBox)(mypalleteWD, "CheckBox1").Checked = False
+                   End Try
+                   Assert.Equal({"0,0 57.74,100", "0,0 100,-57.74"}, Of_(Of Line)().Select(AddressOf Ends))
+               End Sub)
+    End Sub
+
     ' Two two-run pipes: A turns a corner, B ends on A's first HL line.
     Private Shared Function TwoRunPipes() As List(Of Line)
         GstarCad.NewDrawing(GetType(SolvoZaCommands))

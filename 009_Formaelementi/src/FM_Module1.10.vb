@@ -158,7 +158,6 @@ Partial Module FM_Module1
 
                     '-------------------------------------
 
-                    acBlkTblRecModelSpace.Origin = startpoint
 
 
                     acBlkTblRecModelSpace.AppendEntity(acBlkRef)
@@ -386,7 +385,6 @@ Partial Module FM_Module1
 
                     '-------------------------------------
 
-                    acBlkTblRecModelSpace.Origin = startpoint
 
 
                     acBlkTblRecModelSpace.AppendEntity(acBlkRef)

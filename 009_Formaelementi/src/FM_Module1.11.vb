@@ -173,7 +173,6 @@ Partial Module FM_Module1
                     Dim acBlkTblRecCrtEnt As BlockTableRecord
                     acBlkTblRecCrtEnt = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace),
                                                           OpenMode.ForWrite)
-                    acBlkTblRecCrtEnt.Origin = BP
                     acBlkTblRecCrtEnt.AppendEntity(acBlkRef)
 
                     acTrans.AddNewlyCreatedDBObject(acBlkRef, True)

@@ -171,7 +171,6 @@ Partial Module FM_Module1
                     Ref.SetDatabaseDefaults(db)
                     Ref.Layer = IME_LEJERA
                     Dim btr2 As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    btr2.Origin = oPoint1
                     btr2.AppendEntity(Ref)
                     tr.AddNewlyCreatedDBObject(Ref, True)
                     tr.Commit()

@@ -172,7 +172,6 @@ Partial Module FM_Module1
 
                     Dim acBlkTbl As BlockTableRecord
                     acBlkTbl = acTrans1.GetObject(blokTableXY(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    acBlkTbl.Origin = Zaptok
                     acBlkTbl.AppendEntity(blockRef)
                     acTrans1.AddNewlyCreatedDBObject(blockRef, True)
 

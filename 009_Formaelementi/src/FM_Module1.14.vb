@@ -156,7 +156,6 @@ Partial Module FM_Module1
                     Dim acBlkTblRecSpace As BlockTableRecord =
                                             acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace),
                                                                     OpenMode.ForWrite)
-                    acBlkTblRecSpace.Origin = BoxOrigin ' Add the new object to drawings origin
                     ' The reference is appended to model space before it is registered with the
                     ' transaction. AddNewlyCreatedDBObject expects an object that already belongs
                     ' to the database.
@@ -392,7 +391,6 @@ Partial Module FM_Module1
                     Dim acBlkTblRecSpace As BlockTableRecord =
                                         acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace),
                                                                 OpenMode.ForWrite)
-                    acBlkTblRecSpace.Origin = BoxOrigin ' Add the new object to drawings origin
                     acBlkTblRecSpace.AppendEntity(acBlkRef)
 
                     acTrans.AddNewlyCreatedDBObject(acBlkRef, True)

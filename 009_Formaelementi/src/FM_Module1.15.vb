@@ -129,7 +129,6 @@ Partial Module FM_Module1
                     VAR_REFERENCA_1.SetDatabaseDefaults(Tekuca_baza)
                     VAR_REFERENCA_1.Layer = IME_LEJERA
                     Dim ZapisBlokTabela As BlockTableRecord = Akcija.GetObject(Blok_tabela(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    ZapisBlokTabela.Origin = ishodiste
                     ZapisBlokTabela.AppendEntity(VAR_REFERENCA_1)
                     Akcija.AddNewlyCreatedDBObject(VAR_REFERENCA_1, True)
                     Akcija.Commit()
@@ -284,7 +283,6 @@ Partial Module FM_Module1
                     VAR_REFERENCA_1.SetDatabaseDefaults(Tekuca_baza)
                     VAR_REFERENCA_1.Layer = IME_LEJERA
                     Dim ZapisBlokTabela As BlockTableRecord = Akcija.GetObject(Blok_tabela(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    ZapisBlokTabela.Origin = ishodiste
                     ZapisBlokTabela.AppendEntity(VAR_REFERENCA_1)
                     Akcija.AddNewlyCreatedDBObject(VAR_REFERENCA_1, True)
                     Akcija.Commit()

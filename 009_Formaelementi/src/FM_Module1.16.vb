@@ -148,7 +148,6 @@ Partial Module FM_Module1
                     '' Obtain the current space, add our reference, then finish the transaction
                     Dim cs As BlockTableRecord = CType(tr.GetObject(current_Drawing(Teigha.DatabaseServices.BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
 
-                    cs.Origin = point1
                     cs.AppendEntity(blkref)
                     tr.AddNewlyCreatedDBObject(blkref, True)
 

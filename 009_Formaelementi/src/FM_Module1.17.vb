@@ -103,7 +103,6 @@ Partial Module FM_Module1
                     acBlkTblRecSp = Trans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace),
                                                     OpenMode.ForWrite)
 
-                    acBlkTblRecSp.Origin = pt_Korisnika
 
                     acBlkTblRecSp.AppendEntity(acBlkRef)
                     Trans.AddNewlyCreatedDBObject(acBlkRef, True)

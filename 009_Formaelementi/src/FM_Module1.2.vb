@@ -213,7 +213,6 @@ Partial Module FM_Module1
                         DirectCast(tr.GetObject(blockTable(BlockTableRecord.ModelSpace),
                                                          OpenMode.ForWrite),
                                    BlockTableRecord)
-                    curSpaceBlkTblRcd.Origin = UCS_Orig
 
                     curSpaceBlkTblRcd.AppendEntity(br)
                     tr.AddNewlyCreatedDBObject(br, True)

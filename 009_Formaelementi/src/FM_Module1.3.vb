@@ -162,7 +162,6 @@ Partial Module FM_Module1
 
                     Dim acBlkTblRecSp As BlockTableRecord
                     acBlkTblRecSp = acTrans.GetObject(acBlkTbl.Item(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    acBlkTblRecSp.Origin = basePt
                     acBlkTblRecSp.AppendEntity(acBlkRef)
                     acTrans.AddNewlyCreatedDBObject(acBlkRef, True)
 

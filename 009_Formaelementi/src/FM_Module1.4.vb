@@ -146,7 +146,6 @@ Partial Module FM_Module1
                     br.SetDatabaseDefaults(db)
                     br.Layer = IME_LEJERA
                     Dim btrModel = DirectCast(trans.GetObject(btr(TD.BlockTableRecord.ModelSpace), TD.OpenMode.ForWrite), TD.BlockTableRecord)
-                    btrModel.Origin = ORIGIN
                     btrModel.AppendEntity(br)
                     trans.AddNewlyCreatedDBObject(br, True)
                     trans.Commit()

@@ -153,7 +153,6 @@ Partial Module FM_Module1
                     ' lines use the same layer.
                     brf.Layer = IME_LEJERA
                     Dim btr As BlockTableRecord = DirectCast(trMain.GetObject(btMain(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
-                    btr.Origin = tdTest
                     btr.AppendEntity(brf)
                     trMain.AddNewlyCreatedDBObject(brf, True)
                     trMain.Commit()

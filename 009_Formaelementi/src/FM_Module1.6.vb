@@ -93,7 +93,7 @@ Partial Public Module FM_Module1
                     ' drawing plane.
                     blo_ref.Position = New Point3d(blo_ref.Position.X, blo_ref.Position.Y, 0) : blo_ref.SetDatabaseDefaults(db) : blo_ref.Layer = IME_LEJERA
 
-                    Dim val As BlockTableRecord = tran.GetObject(tt(BlockTableRecord.ModelSpace), OpenMode.ForWrite) : val.Origin = tocka0 : val.AppendEntity(blo_ref) : tran.AddNewlyCreatedDBObject(blo_ref, True)
+                    Dim val As BlockTableRecord = tran.GetObject(tt(BlockTableRecord.ModelSpace), OpenMode.ForWrite) : val.AppendEntity(blo_ref) : tran.AddNewlyCreatedDBObject(blo_ref, True)
                     tran.Commit() : prt.Dispose() : tran.Dispose()
                 Else
                     blo_ref.Dispose()

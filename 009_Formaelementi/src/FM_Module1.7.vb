@@ -149,7 +149,6 @@ Partial Module FM_Module1
                     Dim btr1 As Teigha.DatabaseServices.BlockTableRecord
                     btr1 = lock.GetObject(acBlkTbl(Teigha.DatabaseServices.BlockTableRecord.ModelSpace), _
                                         Teigha.DatabaseServices.OpenMode.ForWrite)
-                    btr1.Origin = basePt
                     btr1.AppendEntity(objBlref)
                     lock.AddNewlyCreatedDBObject(objBlref, True)
                     lock.Commit()
@@ -382,7 +381,6 @@ Partial Module FM_Module1
                     Dim btr1 As Teigha.DatabaseServices.BlockTableRecord
                     btr1 = lock.GetObject(acBlkTbl(Teigha.DatabaseServices.BlockTableRecord.ModelSpace), _
                                         Teigha.DatabaseServices.OpenMode.ForWrite)
-                    btr1.Origin = basePt
                     btr1.AppendEntity(objBlref)
                     lock.AddNewlyCreatedDBObject(objBlref, True)
                     lock.Commit()

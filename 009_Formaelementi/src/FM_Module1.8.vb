@@ -145,7 +145,6 @@ Partial Module FM_Module1
                     Dim ms As BlockTableRecord
 
                     ms = tr.GetObject(btl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    ms.Origin = ptOrigin
 
                     ' Add the new object to the model space
                     ms.AppendEntity(brIns)
@@ -353,7 +352,6 @@ Partial Module FM_Module1
                     Dim ms As BlockTableRecord
 
                     ms = tr.GetObject(btl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    ms.Origin = ptOrigin
 
                     ' Add the new object to the model space
                     ms.AppendEntity(brIns)

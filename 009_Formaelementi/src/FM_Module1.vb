@@ -251,10 +251,8 @@ Partial Module FM_Module1
                     ' it would be overwritten.
                     blkRef.SetDatabaseDefaults(db)
                     blkRef.Layer = IME_LEJERA
-                    ' Set the origin for the block defintion
                     Dim btrGeomBlock As BlockTableRecord = DirectCast(trans.GetObject(bt.Item(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
 
-                    btrGeomBlock.Origin = ins_pt
                     ' Add to the database
                     btrGeomBlock.AppendEntity(blkRef)
                     trans.AddNewlyCreatedDBObject(blkRef, True)

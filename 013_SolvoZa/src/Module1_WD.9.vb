@@ -194,7 +194,6 @@ Partial Module Module1_WD
                     acBlkRef.Layer = "SolvoZa_PRORACUN"
                     Dim acBlkTblRec2 As BlockTableRecord
                     acBlkTblRec2 = acTrans.GetObject(acBlkTbl.Item(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                    acBlkTblRec2.Origin = p3d
                     acBlkTblRec2.AppendEntity(acBlkRef)
                     ' The reference is appended to model space first so that it has an ObjectId to
                     ' pass. Slots 8 to 15 are always written as "0".

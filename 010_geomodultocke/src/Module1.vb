@@ -34,10 +34,13 @@ Module Module1
         btr.Name = "TOCKA"
         bt.Add(btr)
         tr.AddNewlyCreatedDBObject(btr, True)
-        btr.AppendEntity(New Circle(Point3d.Origin, Vector3d.ZAxis, 0.1))
+        Dim krug As New Circle(Point3d.Origin, Vector3d.ZAxis, 0.1)
+        btr.AppendEntity(krug)
+        tr.AddNewlyCreatedDBObject(krug, True)
         Dim broj As New AttributeDefinition(New Point3d(0.15, 0.15, 0), "", "BROJ", "Broj tocke", ObjectId.Null)
         broj.Height = 0.2
         btr.AppendEntity(broj)
+        tr.AddNewlyCreatedDBObject(broj, True)
         Return btr.ObjectId
     End Function
 

@@ -31,8 +31,9 @@ Public Class Form_gt
                 Do
                     Dim bref As New BlockReference(Point3d.Origin, blok_tocke(tr))
                     ' An accepted point places the block; a cancelled jig ends the placing.
-                    If doc.Editor.Drag(New insertBlock(bref)).Status <> Bricscad.EditorInput.PromptStatus.OK Then Exit Do
+                    If doc.Editor.Drag(New insertBlock(bref)).Status <> Bricscad.EditorInput.PromptStatus.OK Then bref.Dispose() : Exit Do
                     Dim p As Point3d = bref.Position
+                    bref.Dispose()
                     If ucrtaj_3d_tocke = 0 Then p = New Point3d(p.X, p.Y, NumericUpDown1.Value)
                     ucrtaj_tocku(tr, n, p)
                     n += 1

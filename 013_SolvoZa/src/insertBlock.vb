@@ -45,7 +45,13 @@ Public Class insertBlock
 
         ' Drag keeps calling Sampler and WorldDraw until the user picks a point, presses Enter or
         ' cancels.
-        myPR = oEd.Drag(Me) ' Executes the jig
+        Try
+            myPR = oEd.Drag(Me) ' Executes the jig
+        Finally
+            For Each ent As Entity In New Entity() {myLine_p, CIR1, CIR_C1, CIR_C2, CIR_C3, CIR_C4, CIR_C5, CIR_C6, CIR_C7, CIR_C8, CIR_C9, MELREMEXText1, MELREMEXText2}
+                ent.Dispose()
+            Next
+        End Try
 
         ' Here we check the prompt status so we know what to do at run-time
 

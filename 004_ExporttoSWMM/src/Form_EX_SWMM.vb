@@ -843,9 +843,9 @@ Public Class Form_EX_SWMM
                 ' rounds the halves.
                 y = scr.WorkingArea.Height / 2 - Me.Height / 2
                 x = scr.WorkingArea.Width / 2 - Me.Width / 2
-                ' The offset is added to the screen's origin so the form lands on that monitor in
+                ' The offset is added to the working area's origin so the form lands on that monitor in
                 ' virtual-desktop coordinates.
-                Me.Location = scr.Bounds.Location + New Point(x, y)
+                Me.Location = scr.WorkingArea.Location + New Point(x, y)
                 Exit For
             End If
         Next

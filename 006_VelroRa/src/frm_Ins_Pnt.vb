@@ -1285,13 +1285,13 @@ greska:
             If CurrentScreen.DeviceName.ToString = screennumber Then
                 Me.StartPosition = FormStartPosition.Manual
                 ' The form is centred in that screen's working area. For example, a 1920 x 1080
-                ' area and a 760 x 450 form give an offset of (580, 315) from the screen's
+                ' area and a 760 x 450 form give an offset of (580, 315) from the working area's
                 ' top-left corner.
                 PictureBoxHeight = CurrentScreen.WorkingArea.Height / 2 - Me.Height / 2
                 pictureboxwidth = CurrentScreen.WorkingArea.Width / 2 - Me.Width / 2
-                ' Bounds.Location is added so the position is correct on screens that do not start
+                ' WorkingArea.Location is added so the position is correct on screens that do not start
                 ' at (0, 0).
-                Me.Location = CurrentScreen.Bounds.Location + New Point(pictureboxwidth, PictureBoxHeight)
+                Me.Location = CurrentScreen.WorkingArea.Location + New Point(pictureboxwidth, PictureBoxHeight)
                 Exit For
             End If
         Next

@@ -210,7 +210,7 @@ Public Class Form_OBJEKT
                 ' 1040/2 - 199/2 = 420.5, which becomes 420 under banker's rounding.
                 Dim y As Integer = scr.WorkingArea.Height / 2 - Me.Height / 2
                 Dim x As Integer = scr.WorkingArea.Width / 2 - Me.Width / 2
-                Me.Location = scr.Bounds.Location + New System.Drawing.Point(x, y)
+                Me.Location = scr.WorkingArea.Location + New System.Drawing.Point(x, y)
                 Exit For
             End If
         Next

@@ -50,7 +50,7 @@ Public Class F_elem1
                 Me.StartPosition = FormStartPosition.Manual
                 Dim locX As Integer = ((scrn.WorkingArea.Height / 2) - (Me.Height / 2))
                 Dim locY As Integer = ((scrn.WorkingArea.Width / 2) - (Me.Width / 2))
-                Me.Location = scrn.Bounds.Location + New Point(locY, locX)
+                Me.Location = scrn.WorkingArea.Location + New Point(locY, locX)
                 Exit For
             End If
         Next

@@ -7,6 +7,8 @@ Imports Teigha.Runtime
 Public Class MiravioCommands
     <CommandMethod("FormFilter")> _
     Public Sub ShowFormFilter()
-        Application.ShowModalDialog(New FormFilter)
+        Using f As New FormFilter
+            Application.ShowModalDialog(f)
+        End Using
     End Sub
 End Class

@@ -7,6 +7,8 @@ Imports Teigha.Runtime
 Public Class WindowsApplication1Commands
     <CommandMethod("Form1_stat")> _
     Public Sub PokreniStatiku()
-        Application.ShowModalDialog(New Form1_stat)
+        Using f As New Form1_stat
+            Application.ShowModalDialog(f)
+        End Using
     End Sub
 End Class

@@ -126,7 +126,6 @@ Partial Module FM_Module1
                     acBlkRef.SetDatabaseDefaults(acCurDb)
                     acBlkRef.Layer = IME_LEJERA
                     Dim btr1 As BlockTableRecord = acTrans.GetObject(blockBtr, OpenMode.ForWrite)
-                    btr1.Origin = acPt3d
                     btr1.AppendEntity(acBlkRef)
                     acTrans.AddNewlyCreatedDBObject(acBlkRef, True)
                     ' Only this commit keeps the reference, the XData application record and, on
@@ -362,7 +361,6 @@ Partial Module FM_Module1
                     acBlkRef.SetDatabaseDefaults(acCurDb)
                     acBlkRef.Layer = IME_LEJERA
                     Dim btr1 As BlockTableRecord = acTrans.GetObject(blockBtr, OpenMode.ForWrite)
-                    btr1.Origin = acPt3d
                     btr1.AppendEntity(acBlkRef)
                     acTrans.AddNewlyCreatedDBObject(acBlkRef, True)
                     ' Without this commit, the new block definition and the reference are both

@@ -60,10 +60,10 @@ Partial Module Module1_h
 
                     Dim acBlkRef As BlockReference = acEnt
                     Dim dbno As Integer = 0
-                    ' The app name is built from the block's own layer, not from lejer_r. If this
+                    ' The app name is lejer_r, the same name the selection filter required. If this
                     ' XData is missing, the run ends without a commit, so texts already rewritten
                     ' in this call are rolled back.
-                    Dim xda As ResultBuffer = acEnt.GetXDataForApplication(acBlkRef.Layer & "_P")
+                    Dim xda As ResultBuffer = acEnt.GetXDataForApplication(lejer_r & "_P")
                     If xda Is Nothing Then
 
                         acTrans.Dispose()
@@ -217,7 +217,7 @@ Partial Module Module1_h
 
                     Dim acBlkRef As BlockReference = acEnt
                     Dim dbno As Integer = 0
-                    Dim xda As ResultBuffer = acEnt.GetXDataForApplication(acBlkRef.Layer & "_P")
+                    Dim xda As ResultBuffer = acEnt.GetXDataForApplication(lejer_r & "_P")
                     If xda Is Nothing Then
 
                         ' Ends without a commit, so texts already changed in this call are rolled

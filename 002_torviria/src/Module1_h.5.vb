@@ -112,6 +112,7 @@ Partial Module Module1_h
                     ' must already exist.
                     novi_krug.Layer = "TELVILIO_RO"
                     Slog_tablice_simbola.AppendEntity(novi_krug)
+                    Tx.AddNewlyCreatedDBObject(novi_krug, True)
                     ' The outer ring is drawn only for sizes above 10. It sits 0.06 times the
                     ' factor outside the inner circle; for "40" with "m", that is radius 0.26
                     ' around 0.2.
@@ -122,6 +123,7 @@ Partial Module Module1_h
                         novi_krug1.Radius = CDec(G_PODATAK_11) / 100 * mjerilo / 2 + 0.06 * mjerilo
                         novi_krug1.Layer = "TELVILIO_RO"
                         Slog_tablice_simbola.AppendEntity(novi_krug1)
+                        Tx.AddNewlyCreatedDBObject(novi_krug1, True)
                     End If
                 Else '-------------------------------------------------------------------------------------------- | P | ---------
                     ' The angles are pi/2, pi, 0 and 3*pi/2 rounded to eight decimals. The points
@@ -136,18 +138,22 @@ Partial Module Module1_h
                     nova_linija.SetDatabaseDefaults(Baza)
                     nova_linija.Layer = "TELVILIO_RO"
                     Slog_tablice_simbola.AppendEntity(nova_linija)
+                    Tx.AddNewlyCreatedDBObject(nova_linija, True)
                     nova_linija = New Line(tocka_3, tocka_4)
                     nova_linija.SetDatabaseDefaults(Baza)
                     nova_linija.Layer = "TELVILIO_RO"
                     Slog_tablice_simbola.AppendEntity(nova_linija)
+                    Tx.AddNewlyCreatedDBObject(nova_linija, True)
                     nova_linija = New Line(tocka_4, tocka_5)
                     nova_linija.SetDatabaseDefaults(Baza)
                     nova_linija.Layer = "TELVILIO_RO"
                     Slog_tablice_simbola.AppendEntity(nova_linija)
+                    Tx.AddNewlyCreatedDBObject(nova_linija, True)
                     nova_linija = New Line(tocka_5, tocka_2)
                     nova_linija.SetDatabaseDefaults(Baza)
                     nova_linija.Layer = "TELVILIO_RO"
                     Slog_tablice_simbola.AppendEntity(nova_linija)
+                    Tx.AddNewlyCreatedDBObject(nova_linija, True)
                     ' The outer outline lies 0.1 times the factor outside each side. For 40 by 20
                     ' with "m", the inner rectangle is 0.4 by 0.2 and the outer one 0.6 by 0.4.
                     ' Only the width is tested against 10.
@@ -161,18 +167,22 @@ Partial Module Module1_h
                         nova_linija.SetDatabaseDefaults(Baza)
                         nova_linija.Layer = "TELVILIO_RO"
                         Slog_tablice_simbola.AppendEntity(nova_linija)
+                        Tx.AddNewlyCreatedDBObject(nova_linija, True)
                         nova_linija = New Line(tocka_9, tocka_10)
                         nova_linija.SetDatabaseDefaults(Baza)
                         nova_linija.Layer = "TELVILIO_RO"
                         Slog_tablice_simbola.AppendEntity(nova_linija)
+                        Tx.AddNewlyCreatedDBObject(nova_linija, True)
                         nova_linija = New Line(tocka_10, tocka_6)
                         nova_linija.SetDatabaseDefaults(Baza)
                         nova_linija.Layer = "TELVILIO_RO"
                         Slog_tablice_simbola.AppendEntity(nova_linija)
+                        Tx.AddNewlyCreatedDBObject(nova_linija, True)
                         nova_linija = New Line(tocka_6, tocka_8)
                         nova_linija.SetDatabaseDefaults(Baza)
                         nova_linija.Layer = "TELVILIO_RO"
                         Slog_tablice_simbola.AppendEntity(nova_linija)
+                        Tx.AddNewlyCreatedDBObject(nova_linija, True)
                     End If
                 End If
 

@@ -135,7 +135,7 @@ Public Class Form_h2
                                 oSelectionSet = selectionResult.Value
                                 acCol_ObjID = New ObjectIdCollection(oSelectionSet.GetObjectIds())
                                 For Each obj_kanala As Object In acCol_ObjID
-                                    oEntity = acTrans.GetObject(obj_kanala, OpenMode.ForWrite)
+                                    oEntity = acTrans.GetObject(obj_kanala, OpenMode.ForRead)
                                     Counter_ar = 0
                                     aRb = oEntity.GetXDataForApplication("ESScad_KANAL" & ime_kanala)
                                     If aRb Is Nothing Then
@@ -232,7 +232,7 @@ Public Class Form_h2
                         ime_kanala = ret_val
                         ' A circle tagged with several channel numbers is processed as if each
                         ' number had its own circle.
-                        ss_A = ime_kanala.Split(";")
+                        ss_A = ime_kanala.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
                         For k = 0 To UBound(ss_A)
                             acCol_ObjID = New ObjectIdCollection()
                             ' Assign criteria to the filter array
@@ -246,7 +246,7 @@ Public Class Form_h2
                                 oSelectionSet = selectionResult.Value
                                 acCol_ObjID = New ObjectIdCollection(oSelectionSet.GetObjectIds())
                                 For Each obj_kanala As Object In acCol_ObjID
-                                    oEntity = acTrans.GetObject(obj_kanala, OpenMode.ForWrite)
+                                    oEntity = acTrans.GetObject(obj_kanala, OpenMode.ForRead)
                                     Counter_ar = 0
                                     aRb = oEntity.GetXDataForApplication("ESScad_KANAL" & ss_A(k))
                                     If aRb Is Nothing Then
@@ -521,10 +521,10 @@ Public Class Form_h2
                 Me.StartPosition = FormStartPosition.Manual
                 top = (screen.WorkingArea.Height / 2) - (Me.Height / 2)
                 left = (screen.WorkingArea.Width / 2) - (Me.Width / 2)
-                ' The working-area size gives the offset and Bounds.Location the origin. For a
+                ' The working-area size gives the offset and WorkingArea.Location the origin. For a
                 ' 1920×1040 working area and a 1050×630 form: left = 960 − 525 = 435, top = 520 −
                 ' 315 = 205.
-                Me.Location = screen.Bounds.Location + New Point(left, top)
+                Me.Location = screen.WorkingArea.Location + New Point(left, top)
                 Exit For
             End If
         Next

@@ -66,13 +66,12 @@ Partial Module Module1_h
                         Next
 
                         ' 0.6 formatted under the current culture puts the decimal separator at
-                        ' character 2. Every field is switched to that separator so CDbl can parse
-                        ' it, including the non-numeric OIB and type fields. Any other separator
-                        ' leaves the fields unchanged.
+                        ' character 2. Every field after the OIB is switched to that separator so
+                        ' CDbl can parse it, including the non-numeric type field. Any other
+                        ' separator leaves the fields unchanged.
                         Dim decimalis_brojki As Double = 0.6
 
                         If Mid(decimalis_brojki.ToString, 2, 1) = "." Then
-                            OIB_C_p = OIB_C_p.Replace(",", ".")
                             TIP_C_p = TIP_C_p.Replace(",", ".")
                             DN_DE_p = DN_DE_p.Replace(",", ".")
                             MATERIJAL_p = MATERIJAL_p.Replace(",", ".")
@@ -80,7 +79,6 @@ Partial Module Module1_h
                             KOTA_DNA_p = KOTA_DNA_p.Replace(",", ".")
                         End If
                         If Mid(decimalis_brojki.ToString, 2, 1) = "," Then
-                            OIB_C_p = OIB_C_p.Replace(".", ",")
                             TIP_C_p = TIP_C_p.Replace(".", ",")
                             DN_DE_p = DN_DE_p.Replace(".", ",")
                             MATERIJAL_p = MATERIJAL_p.Replace(".", ",")
@@ -323,7 +321,6 @@ Partial Module Module1_h
                         Dim decimalis_brojki As Double = 0.6
 
                         If Mid(decimalis_brojki.ToString, 2, 1) = "." Then
-                            OIB_C_p = OIB_C_p.Replace(",", ".")
                             TIP_C_p = TIP_C_p.Replace(",", ".")
                             DN_DE_p = DN_DE_p.Replace(",", ".")
                             MATERIJAL_p = MATERIJAL_p.Replace(",", ".")
@@ -331,7 +328,6 @@ Partial Module Module1_h
                             KOTA_DNA_p = KOTA_DNA_p.Replace(",", ".")
                         End If
                         If Mid(decimalis_brojki.ToString, 2, 1) = "," Then
-                            OIB_C_p = OIB_C_p.Replace(".", ",")
                             TIP_C_p = TIP_C_p.Replace(".", ",")
                             DN_DE_p = DN_DE_p.Replace(".", ",")
                             MATERIJAL_p = MATERIJAL_p.Replace(".", ",")

@@ -124,7 +124,6 @@ Partial Module Module1_h
                             ' under a comma culture "1.25" becomes "1,25".
                             Dim t_text As Double = 0.6
                             If Mid(t_text.ToString, 2, 1) = "." Then
-                                dub_iskopa = dub_iskopa.Replace(",", ".")
                                 graf_prikaz = graf_prikaz.Replace(",", ".")
                                 tol_gornji = tol_gornji.Replace(",", ".")
                                 tol_donji = tol_donji.Replace(",", ".")
@@ -132,7 +131,6 @@ Partial Module Module1_h
                                 fi = fi.Replace(",", ".")
                             End If
                             If Mid(t_text.ToString, 2, 1) = "," Then
-                                dub_iskopa = dub_iskopa.Replace(".", ",")
                                 graf_prikaz = graf_prikaz.Replace(".", ",")
                                 tol_gornji = tol_gornji.Replace(".", ",")
                                 tol_donji = tol_donji.Replace(".", ",")
@@ -260,7 +258,6 @@ Partial Module Module1_h
 
                             Dim t_text As Double = 0.6
                             If Mid(t_text.ToString, 2, 1) = "." Then
-                                dub_iskopa = dub_iskopa.Replace(",", ".")
                                 graf_prikaz = graf_prikaz.Replace(",", ".")
                                 tol_gornji = tol_gornji.Replace(",", ".")
                                 tol_donji = tol_donji.Replace(",", ".")
@@ -268,7 +265,6 @@ Partial Module Module1_h
                                 fi = fi.Replace(",", ".")
                             End If
                             If Mid(t_text.ToString, 2, 1) = "," Then
-                                dub_iskopa = dub_iskopa.Replace(".", ",")
                                 graf_prikaz = graf_prikaz.Replace(".", ",")
                                 tol_gornji = tol_gornji.Replace(".", ",")
                                 tol_donji = tol_donji.Replace(".", ",")

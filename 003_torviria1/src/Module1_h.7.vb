@@ -372,7 +372,6 @@ Module Module1_h
                 Dim acBlkTblRec1 As BlockTableRecord
                 acBlkTblRec1 = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
 
-                acBlkTblRec1.Origin = ins_tocka
                 acBlkTblRec1.AppendEntity(oKanal)
                 oKanal.Rotation = ins_kut
                 ' Exact, case-sensitive match on the stored flag; the reference is still added

@@ -284,7 +284,6 @@ Partial Module Module1_h
                 Dim oWipe2Blk As db.BlockReference = New BlockReference(blok_tocka, btrid)
                 Dim acBlkTblRec222 As BlockTableRecord
                 acBlkTblRec222 = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                acBlkTblRec222.Origin = blok_tocka
                 acBlkTblRec222.AppendEntity(oWipe2Blk)
                 If acRegAppTbl.Has("ESScad") = False Then
                     acRegAppTbl.UpgradeOpen()
@@ -367,7 +366,6 @@ Partial Module Module1_h
                 Dim oWipe2Blk As db.BlockReference = New BlockReference(blok_tocka, btrid)
                 Dim acBlkTblRec222 As BlockTableRecord
                 acBlkTblRec222 = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                acBlkTblRec222.Origin = blok_tocka
                 acBlkTblRec222.AppendEntity(oWipe2Blk)
                 Dim acRegAppTbl As RegAppTable
                 acRegAppTbl = acTrans.GetObject(acCurDb.RegAppTableId, OpenMode.ForRead)

@@ -93,9 +93,9 @@ Partial Module Module1_h
                         Exit Sub
                     End If
                     ' The first TypedValue is the ESScad regapp name itself, so the data fields
-                    ' start at i = 1. Entries past 30 are ignored. A shorter buffer leaves the
-                    ' missing fields with the value read for the previous entity, or "0" for the
-                    ' first one.
+                    ' start at i = 1. Entries past 30 are ignored. The fields are reset to "0"
+                    ' before each entity, so a shorter buffer leaves the missing fields at "0".
+                    broj_predmeta = "0" : oznaka_faze = "0" : podatak_3 = "0" : podatak_4 = "0" : ime_RO = "0" : podatak_6 = "0" : podatak_7 = "0" : stacionaza = "0" : podatak_9 = "0" : podatak_10 = "0" : podatak_11 = "0" : podatak_12 = "0" : podatak_13 = "0" : podatak_14 = "0" : podatak_15 = "0" : podatak_16 = "0" : podatak_17 = "0" : oznaka_ro3 = "0" : podatak_19 = "0" : podatak_20 = "0" : podatak_21 = "0" : podatak_22 = "0" : podatak_23 = "0" : podatak_24 = "0" : podatak_25 = "0" : podatak_26 = "0" : podatak_27 = "0" : podatak_28 = "0" : podatak_29 = "0" : podatak_30 = "0"
                     For Each tv As TypedValue In resbuf_x
                         If i = 1 Then broj_predmeta = tv.Value.ToString
                         If i = 2 Then oznaka_faze = tv.Value.ToString
@@ -229,6 +229,7 @@ Partial Module Module1_h
                     tr2.Dispose()
                     Exit Sub
                 End If
+                broj_predmeta = "0" : oznaka_faze = "0" : podatak_3 = "0" : podatak_4 = "0" : ime_RO = "0" : podatak_6 = "0" : podatak_7 = "0" : stacionaza = "0" : podatak_9 = "0" : podatak_10 = "0" : podatak_11 = "0" : podatak_12 = "0" : podatak_13 = "0" : podatak_14 = "0" : podatak_15 = "0" : podatak_16 = "0" : podatak_17 = "0" : oznaka_ro3 = "0" : podatak_19 = "0" : podatak_20 = "0" : podatak_21 = "0" : podatak_22 = "0" : podatak_23 = "0" : podatak_24 = "0" : podatak_25 = "0" : podatak_26 = "0" : podatak_27 = "0" : podatak_28 = "0" : podatak_29 = "0" : podatak_30 = "0"
                 For Each tv As TypedValue In resbuf_x
                     If i = 1 Then broj_predmeta = tv.Value.ToString
                     If i = 2 Then oznaka_faze = tv.Value.ToString
@@ -545,8 +546,6 @@ Partial Module Module1_h
                             ' Open the Model Space in BlockTable as the current space is paper space
                             ' in this case
                             Dim ms As BlockTableRecord = tr2.GetObject(bt2(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                            ' Establish the block origin to fix the rotation problems
-                            ms.Origin = LBseg.Position
                             ms.AppendEntity(Bref_nova)
                             ' itemArr_r_rot and itemArr_x are parallel lists. Each label id is
                             ' added together with its manhole's rotation, so index jj pairs them
@@ -626,8 +625,6 @@ Partial Module Module1_h
                             ' Open the Model Space in BlockTable as the current space is paper space
                             ' in this case
                             Dim ms As BlockTableRecord = tr2.GetObject(bt2(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-                            ' Establish the block origin to fix the rotation problems
-                            ms.Origin = LBseg.Position
                             ms.AppendEntity(Bref_nova)
                             itemArr_r_rot.Add(Bref_nova.ObjectId)
                             itemArr_x.Add(LBseg.Rotation) ' trenutna rotacija bloka, na kraju sve rotirati na 0 rotaciju

@@ -171,7 +171,7 @@ Partial Module Module1_h
                                 ' be attached under it. The table is opened for write only when a
                                 ' record has to be added.
                                 If regAppTbl.Has("ESScad_KANAL_POSTAVKE_" & _broj) = False Then
-                                    regAppTbl.UpgradeOpen()
+                                    If Not regAppTbl.IsWriteEnabled Then regAppTbl.UpgradeOpen()
                                     Dim regAppTblRcd As New RegAppTableRecord
                                     regAppTblRcd.Name = "ESScad_KANAL_POSTAVKE_" & _broj
                                     regAppTbl.Add(regAppTblRcd)
@@ -315,7 +315,7 @@ Partial Module Module1_h
                                 ' Same registration rule as above: the application name is added
                                 ' before the XData that uses it.
                                 If regAppTbl.Has("ESScad_KANAL_POSTAVKE_" & predlozak(i_WC)) = False Then
-                                    regAppTbl.UpgradeOpen()
+                                    If Not regAppTbl.IsWriteEnabled Then regAppTbl.UpgradeOpen()
                                     Dim regAppTblRcd As New RegAppTableRecord
                                     regAppTblRcd.Name = "ESScad_KANAL_POSTAVKE_" & predlozak(i_WC)
                                     regAppTbl.Add(regAppTblRcd)

@@ -237,6 +237,7 @@ Public Class TorviriaTests
         Assert.Equal(New Point3d(10, 20, 0), ro1.Position)
         Assert.NotNull(ro1.GetXDataForApplication(p(1)))
         Assert.Equal({"Neispravno upisan podatak!"}, Messages)
+        Assert.Equal(Point3d.Origin, prije)
         Assert.Equal(prije, Ishodiste())
     End Sub
 End Class

@@ -182,7 +182,7 @@ Namespace Teigha.DatabaseServices
             Select Case code
                 Case 8 : Return Layer
                 Case 6 : Return Linetype
-                Case 62 : Return CInt(ColorIndex)
+                Case 62 : Return ColorIndex
                 Case 60 : Return If(Visible, 0, 1)
             End Select
             Return Nothing

@@ -37,7 +37,7 @@ Namespace Bricscad.EditorInput
             While pos < items.Length
                 Dim tv = items(pos)
                 pos += 1
-                If tv.TypeCode = -4 Then
+                If tv.TypeCode = DxfCode.Operator Then
                     Dim word = Convert.ToString(tv.Value).Trim().ToLowerInvariant()
                     If word.StartsWith("<") AndAlso word.Length > 1 AndAlso Char.IsLetter(word(1)) Then
                         Dim inner = word.Substring(1)
@@ -63,12 +63,12 @@ Namespace Bricscad.EditorInput
         Private Shared Function Test(ByVal ent As Entity, ByVal tv As TypedValue, ByVal relational As String) As Boolean
             Dim code = CInt(tv.TypeCode)
             Select Case code
-                Case 0
+                Case DxfCode.Start
                     Return WildMatch(DBObject.DxfNameOf(ent.GetType()), tv.Value)
-                Case 1001
+                Case DxfCode.ExtendedDataRegAppName
                     Return ent.appData.Any(Function(p) WildMatch(p.Key, tv.Value))
-                Case 1000
-                    Return ent.appData.Any(Function(p) p.Value.Any(Function(x) x.TypeCode = 1000 AndAlso WildMatch(Convert.ToString(x.Value), tv.Value)))
+                Case DxfCode.ExtendedDataAsciiString
+                    Return ent.appData.Any(Function(p) p.Value.Any(Function(x) x.TypeCode = DxfCode.ExtendedDataAsciiString AndAlso WildMatch(Convert.ToString(x.Value), tv.Value)))
             End Select
             Dim actual = ent.DxfValue(code)
             If actual Is Nothing Then Return False

@@ -11,7 +11,7 @@ Public Class SolvoZaTests
         GstarCad.NewDrawing(GetType(SolvoZaCommands))
         Dim info = {"P;1K;2K", "0;3;6", "0;100;200", "0;0;0", "50;150;250", "40;40;40", "1;2;3", "4;5;6"}
         Dim c = New Circle(New Point3d(0, 0, 0), Vector3d.ZAxis, 1)
-        c.XData = New ResultBuffer({New TypedValue(1001, "SolvoZa_INFO")}.Concat(info.Concat(Enumerable.Repeat("0", 7)).Select(Function(s) New TypedValue(1000, s))).ToArray())
+        c.XData = New ResultBuffer({New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa_INFO")}.Concat(info.Concat(Enumerable.Repeat("0", 7)).Select(Function(s) New TypedValue(DxfCode.ExtendedDataAsciiString, s))).ToArray())
         GstarCad.Add(c)
         GstarCad.Command("Control1_Nivo")
         Return c
@@ -87,7 +87,7 @@ Public Class SolvoZaTests
     ' A SAN pipe (line with SolvoZa xdata: [1] run, [4] size) or fixture (block with [2] type, [3] count).
     Private Shared Function Pipe(ByVal a As Point3d, ByVal b As Point3d, ByVal size As String) As String
         Dim l = New Line(a, b) With {.Layer = "SolvoZa_SAN_HL_VOD"}
-        l.XData = New ResultBuffer(New TypedValue(1001, "SolvoZa"), New TypedValue(1000, "HL1"), New TypedValue(1000, "0"), New TypedValue(1000, "0"), New TypedValue(1000, size), New TypedValue(1000, "JEDNA_LINIJA"))
+        l.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa"), New TypedValue(DxfCode.ExtendedDataAsciiString, "HL1"), New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), New TypedValue(DxfCode.ExtendedDataAsciiString, size), New TypedValue(DxfCode.ExtendedDataAsciiString, "JEDNA_LINIJA"))
         Return GstarCad.Add(l).Handle.ToString()
     End Function
 
@@ -101,7 +101,7 @@ Public Class SolvoZaTests
             tr.Commit()
         End Using
         Dim r = New BlockReference(New Point3d(500, 500, 0), b.ObjectId)
-        r.XData = New ResultBuffer(New TypedValue(1001, "SolvoZa"), New TypedValue(1000, "S1"), New TypedValue(1000, type), New TypedValue(1000, "1"))
+        r.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa"), New TypedValue(DxfCode.ExtendedDataAsciiString, "S1"), New TypedValue(DxfCode.ExtendedDataAsciiString, type), New TypedValue(DxfCode.ExtendedDataAsciiString, "1"))
         Return GstarCad.Add(r).Handle.ToString()
     End Function
 

@@ -93,7 +93,7 @@ Public Class TorviriaTests
                    NewDrawing(GetType(torviria_1.TELVILIOCommands))
                    For Each broj In {"5", "3"}
                        Dim krug = Add(New Circle(Point3d.Origin, Vector3d.ZAxis, 2))
-                       krug.XData = New ResultBuffer(New TypedValue(1001, "ESScad_KANAL"), New TypedValue(1000, broj))
+                       krug.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "ESScad_KANAL"), New TypedValue(DxfCode.ExtendedDataAsciiString, broj))
                    Next
                    Uvezi()
                    Command("ESSultimate")

@@ -9,7 +9,7 @@ Public Class WelnoNoTests
     Private Shared Function Otvori(ByVal trodimenzionalno As Boolean, Optional ByVal prva As String = "Prizemlje") As Circle
         NewDrawing(GetType(WelnoNo.WelnoNoCommands))
         Dim krug = Add(New Circle(Point3d.Origin, Vector3d.ZAxis, 1))
-        krug.XData = New ResultBuffer({New TypedValue(1001, "ISScad_INFO")}.Concat({prva & ";Kat1;Kat2", "0.00;3.20;6.40", "0;0;0", "0;0;0", "10;10;10", "10;10;10", "5;6;7", "5;6;7"}.Select(Function(s) New TypedValue(1000, s))).ToArray())
+        krug.XData = New ResultBuffer({New TypedValue(DxfCode.ExtendedDataRegAppName, "ISScad_INFO")}.Concat({prva & ";Kat1;Kat2", "0.00;3.20;6.40", "0;0;0", "0;0;0", "10;10;10", "10;10;10", "5;6;7", "5;6;7"}.Select(Function(s) New TypedValue(DxfCode.ExtendedDataAsciiString, s))).ToArray())
         Command("Paleta1")
         Nadji(Of CheckBox)("CheckBox3").Checked = trodimenzionalno
         Return krug

@@ -2,7 +2,7 @@ Imports Bricscad.ApplicationServices
 Imports Teigha.DatabaseServices
 Imports Teigha.Geometry
 
-' 005_WindowsApplication1: the statics sheet of one pipe (J1) and of a channel's sections (J2).
+' 005_WindowsApplication1: the statics sheet of one pipe and the sheets of a channel's sections.
 ' The expected values are a hand calculation of the code's formulas for the same inputs.
 Public Class StatikaTests
     Private Shared Sub Postavi(ByVal f As Form, ByVal name As String, ByVal value As Object)
@@ -37,7 +37,7 @@ Public Class StatikaTests
     End Sub
 
     <Fact>
-    Public Sub J1DrawsTheSheetOfOnePipe()
+    Public Sub PipeButtonDrawsTheSheetOfOnePipe()
         Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
         ' Ht 1 m; wall 6.03 mm from SN 8; E 16 for mQ, mP, mV and 40 for mVO. The long-term safety
         ' factors fall below the required 2.
@@ -59,7 +59,7 @@ Public Class StatikaTests
     End Sub
 
     <Fact>
-    Public Sub J1EscapeAtThePointDrawsNothing()
+    Public Sub PipeButtonEscapeAtThePointDrawsNothing()
         Ui.Run(Sub() NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands)))
         Assert.Empty(Crtaj("Button2", {"ESC"}))
         Assert.Empty(Entities())
@@ -99,7 +99,7 @@ Public Class StatikaTests
     End Sub
 
     <Fact>
-    Public Sub J2DrawsASheetPerSectionOfTheChannel()
+    Public Sub ChannelButtonDrawsASheetPerSectionOfTheChannel()
         Ui.Run(Sub()
                    NewDrawing(GetType(WindowsApplication1.WindowsApplication1Commands))
                    Dim kanal As New Circle(Point3d.Origin, Vector3d.ZAxis, 2)

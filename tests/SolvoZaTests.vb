@@ -160,7 +160,7 @@ Public Class SolvoZaTests
         Return If(rb Is Nothing, Nothing, rb.AsArray().Skip(1).Select(Function(v) v.Value.ToString()).ToArray())
     End Function
 
-    Private Shared Function Of_(Of T As Entity)() As List(Of T)
+    Private Shared Function EntitiesOf(Of T As Entity)() As List(Of T)
         Return GstarCad.Entities().OfType(Of T)().ToList()
     End Function
 
@@ -181,7 +181,7 @@ Public Class SolvoZaTests
                    Finally
                        Ctl(Of CheckBox)(mypalleteWD, "CheckBox1").Checked = False
                    End Try
-                   Assert.Equal({"0,0 57.74,100", "0,0 100,-57.74"}, Of_(Of Line)().Select(AddressOf Ends))
+                   Assert.Equal({"0,0 57.74,100", "0,0 100,-57.74"}, EntitiesOf(Of Line)().Select(AddressOf Ends))
                End Sub)
     End Sub
 
@@ -190,7 +190,7 @@ Public Class SolvoZaTests
         GstarCad.NewDrawing(GetType(SolvoZaCommands))
         GstarCad.Command("jig_din_crtanje_cijevovoda_2", "0,0", "200,0", "200,300", "")
         GstarCad.Command("jig_din_crtanje_cijevovoda_2", "100,150", "100,0", "")
-        Return Of_(Of Line)()
+        Return EntitiesOf(Of Line)()
     End Function
 
     <Fact>
@@ -230,7 +230,7 @@ Public Class SolvoZaTests
 
     ' The drawing's texts: string, alignment point and horizontal mode.
     Private Shared Function Texts() As IEnumerable(Of String)
-        Return Of_(Of DBText)().Select(Function(t) String.Format("{0} {1:0.##},{2:0.##} {3}", t.TextString, t.AlignmentPoint.X, t.AlignmentPoint.Y, t.HorizontalMode))
+        Return EntitiesOf(Of DBText)().Select(Function(t) String.Format("{0} {1:0.##},{2:0.##} {3}", t.TextString, t.AlignmentPoint.X, t.AlignmentPoint.Y, t.HorizontalMode))
     End Function
 
     <Fact>
@@ -238,7 +238,7 @@ Public Class SolvoZaTests
         Ui.Run(Sub()
                    GstarCad.NewDrawing(GetType(SolvoZaCommands))
                    GstarCad.Command("jig_din_crtanje_cijevovoda_3", "0,0", "200,0", "200,300", "")
-                   Dim l = Of_(Of Line)()
+                   Dim l = EntitiesOf(Of Line)()
                    GstarCad.Command("tekstcijevi", l(0).Handle.ToString() & " " & l(1).Handle.ToString() & " " & l(2).Handle.ToString())
                    Assert.Equal({"L=2m 97.75,1 TextCenter", "d20 79.75,-22 TextRight", "d20 115.75,-22 TextLeft", "d20 97.75,-49 TextCenter"}, Texts())
                End Sub)
@@ -250,7 +250,7 @@ Public Class SolvoZaTests
                    GstarCad.NewDrawing(GetType(SolvoZaCommands))
                    GstarCad.Command("Insert_Block2", "WC", "50,60")
                    GstarCad.Command("insertBlock", "VENTIL", "70,60")
-                   Dim b = Of_(Of BlockReference)()
+                   Dim b = EntitiesOf(Of BlockReference)()
                    Assert.Equal({"(50,60,0) SolvoZa_SAN_HL_VOD", "(70,60,0) SolvoZa_SAN_HL_VOD"}, b.Select(Function(r) r.Position.ToString() & " " & r.Layer))
                    Assert.Equal({"WC", "1", "0", "0", "0", "0", "0", "0", "0"}, XD(b(0), "SolvoZa").Skip(1).Take(9))
                    Assert.Equal({"VENTIL", "1", "20", "JEDNA_LINIJA"}, XD(b(1), "SolvoZa").Skip(1).Take(4))
@@ -279,7 +279,7 @@ Public Class SolvoZaTests
                    Finally
                        Ctl(Of CheckBox)(mypalleteWD, "CheckBox8").Checked = False
                    End Try
-                   Dim label = Of_(Of BlockReference)().Last()
+                   Dim label = EntitiesOf(Of BlockReference)().Last()
                    Assert.Equal("(500,400,0) SolvoZa_PRORACUN", label.Position.ToString() & " " & label.Layer)
                    Assert.Equal({"0.5", "d32", "HOLENDER;UMIVAONIK;TUS", "2.5;0.5;1", "4", "1"}, XD(label, "WDproracun").Take(6))
                    Assert.EndsWith("Hv", label.Name)
@@ -292,7 +292,7 @@ Public Class SolvoZaTests
                    GstarCad.NewDrawing(GetType(SolvoZaCommands))
                    GstarCad.Command("jig_din_crtanje_cijevovoda", "0,100", "100,100", "100,200", "")
                    GstarCad.Command("otkrij_poziciju_luka", "ALL")
-                   Dim s = Of_(Of Solid3d)()
+                   Dim s = EntitiesOf(Of Solid3d)()
                    Assert.Equal(3, s.Count)
                    Assert.Equal({"20", "20", "20"}, s.Select(Function(x) XD(x, "WDObjekt3D")(3)))
                    Assert.Equal({"LUK", "1"}, XD(s(2), "WDObjekt3D").Take(2))
@@ -310,7 +310,7 @@ Public Class SolvoZaTests
                    Ctl(Of DataGridView)(f, "DataGridView1").Rows(2).Cells(0).Value = True
                    Gssoft.Gscad.ApplicationServices.CadHost.Type(p)
                    Click(f, "Button1")
-                   Dim l = Of_(Of Line)()
+                   Dim l = EntitiesOf(Of Line)()
                    Assert.Equal({"10,10 40,10", "12,12 42,12"}, l.Select(AddressOf Ends))
                    Assert.Equal("25", XD(l(1), "SolvoZa")(3))
 
@@ -324,12 +324,12 @@ Public Class SolvoZaTests
         Ui.Run(Sub()
                    GstarCad.NewDrawing(GetType(SolvoZaCommands))
                    GstarCad.Command("jig_granica_obuhvata", "10,20", "310,220")
-                   Dim g = Of_(Of Polyline)().Single()
+                   Dim g = EntitiesOf(Of Polyline)().Single()
                    Assert.Equal("SolvoZa_SIMBOLI", g.Layer)
                    Assert.Equal({"10,20", "10,220", "310,220", "310,20"}, Enumerable.Range(0, 4).Select(Function(i) String.Format("{0},{1}", g.GetPoint2dAt(i).X, g.GetPoint2dAt(i).Y)))
                    Assert.Equal({"10", "20", "310", "220", "10", "20"}, {Box(frm_nivo, "TextBox2").Text, Box(frm_nivo, "TextBox3").Text, Box(frm_nivo, "TextBox5").Text, Box(frm_nivo, "TextBox6").Text, Box(frm_nivo, "TextBox8").Text, Box(frm_nivo, "TextBox9").Text})
                    Click(frm_nivo, "Button1")
-                   Assert.Equal("10;20;310;220;10;20", String.Join(";", XD(Of_(Of Circle)().Single(), "SolvoZa_INFO").Skip(2).Take(6)))
+                   Assert.Equal("10;20;310;220;10;20", String.Join(";", XD(EntitiesOf(Of Circle)().Single(), "SolvoZa_INFO").Skip(2).Take(6)))
                End Sub)
     End Sub
 End Class

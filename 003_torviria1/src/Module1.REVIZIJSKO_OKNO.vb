@@ -365,7 +365,7 @@ Partial Module Module1_h
                             tr2.AddNewlyCreatedDBObject(btr, True)
 
                             ' Add some entities to the block
-                            Dim Lk1 As Point3d = PolarPoint(Lk1_pos, 1.57079633, 2.5 * skala_faktor)
+                            Dim Lk1 As Point3d = PolarPoint(Lk1_pos, kut90, 2.5 * skala_faktor)
                             Dim Lj1 As Entity = New Line(Lk1_pos, Lk1)
                             Lj1.SetDatabaseDefaults(db)
                             Lj1.Visible = True
@@ -395,7 +395,7 @@ Partial Module Module1_h
                             ' The circle centre sits one radius above the leader's end, so the
                             ' circle touches it. At scale 1 the centre is (0,3.15) with radius
                             ' 0.65, and the circle's lowest point is at 2.5.
-                            Dim Lk2 As Point3d = PolarPoint(Lk1, 1.57079633, 0.65 * skala_faktor)
+                            Dim Lk2 As Point3d = PolarPoint(Lk1, kut90, 0.65 * skala_faktor)
                             Dim Lshp1 As New Circle
                             Lshp1.SetDatabaseDefaults(db)
                             Lshp1.Center = Lk2
@@ -437,7 +437,7 @@ Partial Module Module1_h
                                 Tekst_1.VerticalMode = TextVerticalMode.TextVerticalMid
                                 Tekst_1.AlignmentPoint = New Point3d(-0.3 * skala_faktor, 2.3 * skala_faktor, 0)
                             End If
-                            Tekst_1.Rotation = 1.57079633
+                            Tekst_1.Rotation = kut90
                             Tekst_1.Height = 0.25 * skala_faktor
                             Tekst_1.WidthFactor = 0.8
                             Tekst_1.TextString = ime_RO
@@ -462,7 +462,7 @@ Partial Module Module1_h
                             ' The chainage text is anchored 2.3 * skala_faktor up the leader and
                             ' 0.3 * skala_faktor to the side. Because it is right-aligned there,
                             ' its end lines up at that point.
-                            Dim Lk3 As Point3d = PolarPoint(Lk1_pos, 1.57079633, 2.3 * skala_faktor)
+                            Dim Lk3 As Point3d = PolarPoint(Lk1_pos, kut90, 2.3 * skala_faktor)
                             Dim Lk4 As Point3d = PolarPoint(Lk3, 0, 0.3 * skala_faktor)
                             ' A chainage that is not numeric in the current culture makes CDbl
                             ' throw. That ends the command with this transaction uncommitted.
@@ -488,7 +488,7 @@ Partial Module Module1_h
                             Tekst_2.HorizontalMode = TextHorizontalMode.TextRight
                             Tekst_2.VerticalMode = TextVerticalMode.TextVerticalMid
                             Tekst_2.AlignmentPoint = Lk4
-                            Tekst_2.Rotation = 1.57079633
+                            Tekst_2.Rotation = kut90
                             Tekst_2.Height = 0.25 * skala_faktor
                             Tekst_2.WidthFactor = 0.8
                             Tekst_2.TextString = DDV & "+" & MMV
@@ -515,7 +515,7 @@ Partial Module Module1_h
                             Tekst_3.HorizontalMode = TextHorizontalMode.TextRight
                             Tekst_3.VerticalMode = TextVerticalMode.TextVerticalMid
                             Tekst_3.AlignmentPoint = Lk03
-                            Tekst_3.Rotation = 1.57079633
+                            Tekst_3.Rotation = kut90
                             Tekst_3.Height = 0.25 * skala_faktor
                             Tekst_3.WidthFactor = 0.8
                             Tekst_3.TextString = "0+000,00"

@@ -190,12 +190,12 @@ Module Module1_h
                     ' Corners are reached in quarter turns given in radians (π/2, π, 0, 3π/2).
                     ' Starting from the centre, t2 is top left, t3 top right, t4 bottom right,
                     ' and kraj bottom left. For 40 x 20 the corners lie at x = ±0.2, y = ±0.1.
-                    t1 = PolarPoint(ins_tocka, 1.57079633, CDec(Podatak12) / 100 * mjerilo / 2)
-                    t2 = PolarPoint(t1, 3.14159265, CDec(Podatak11) / 100 * mjerilo / 2)
+                    t1 = PolarPoint(ins_tocka, kut90, CDec(Podatak12) / 100 * mjerilo / 2)
+                    t2 = PolarPoint(t1, kut180, CDec(Podatak11) / 100 * mjerilo / 2)
                     t3 = PolarPoint(t2, 0, CDec(Podatak11) / 100 * mjerilo)
-                    t4 = PolarPoint(t3, 4.71238898, CDec(Podatak12) / 100 * mjerilo)
+                    t4 = PolarPoint(t3, kut270, CDec(Podatak12) / 100 * mjerilo)
                     Dim kraj As Point3d
-                    kraj = PolarPoint(t4, 3.14159265, CDec(Podatak11) / 100 * mjerilo)
+                    kraj = PolarPoint(t4, kut180, CDec(Podatak11) / 100 * mjerilo)
                     Pravo_1 = New Line(t2, t3)
                     Pravo_1.SetDatabaseDefaults(acCurDb)
                     Pravo_1.Layer = "TELVILIO_RO"
@@ -224,11 +224,11 @@ Module Module1_h
                     Dim t9 As Point3d
                     ' Outer frame 0.1 units beyond the inner rectangle on every side. For 40 x
                     ' 20 the corners lie at x = ±0.3, y = ±0.2.
-                    t5 = PolarPoint(ins_tocka, 1.57079633, CDec(Podatak12) / 100 * mjerilo / 2 + 0.1 * mjerilo)
-                    t6 = PolarPoint(t5, 3.14159265, CDec(Podatak11) / 100 * mjerilo / 2 + 0.1 * mjerilo)
+                    t5 = PolarPoint(ins_tocka, kut90, CDec(Podatak12) / 100 * mjerilo / 2 + 0.1 * mjerilo)
+                    t6 = PolarPoint(t5, kut180, CDec(Podatak11) / 100 * mjerilo / 2 + 0.1 * mjerilo)
                     t7 = PolarPoint(t6, 0, CDec(Podatak11) / 100 * mjerilo + 0.2 * mjerilo)
-                    t8 = PolarPoint(t7, 4.71238898, CDec(Podatak12) / 100 * mjerilo + 0.2 * mjerilo)
-                    t9 = PolarPoint(t8, 3.14159265, CDec(Podatak11) / 100 * mjerilo + 0.2 * mjerilo)
+                    t8 = PolarPoint(t7, kut270, CDec(Podatak12) / 100 * mjerilo + 0.2 * mjerilo)
+                    t9 = PolarPoint(t8, kut180, CDec(Podatak11) / 100 * mjerilo + 0.2 * mjerilo)
 
                     Pravo_1 = New Line(t6, t7)
                     Pravo_1.SetDatabaseDefaults(acCurDb)

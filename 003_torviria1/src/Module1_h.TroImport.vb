@@ -109,7 +109,7 @@ Partial Module Module1_h
                 acBlkTbl.Add(acBlkTblRec)
                 acTrans.AddNewlyCreatedDBObject(acBlkTblRec, True)
                 'dodaj prvi line od bloka
-                Dim kraj_linije As Point3d = PolarPoint(posXY, 1.57079633, 2.5 * trenutna_velicina)
+                Dim kraj_linije As Point3d = PolarPoint(posXY, kut90, 2.5 * trenutna_velicina)
                 Dim Line_de1 As db.Line = New Line(posXY, kraj_linije)
                 Line_de1.SetDatabaseDefaults(acCurDb)
                 Line_de1.Visible = True
@@ -142,7 +142,7 @@ Partial Module Module1_h
                 Dim rb As New db.ResultBuffer(acDataLin)
                 Line_de1.XData = rb
                 'dodaj krug od bloka
-                Dim centar_kruga As Point3d = PolarPoint(kraj_linije, 1.57079633, 0.65 * trenutna_velicina)
+                Dim centar_kruga As Point3d = PolarPoint(kraj_linije, kut90, 0.65 * trenutna_velicina)
                 Dim Krug_1 As db.Circle = New Circle
                 Krug_1.SetDatabaseDefaults(acCurDb)
                 Krug_1.Center = centar_kruga
@@ -188,7 +188,7 @@ Partial Module Module1_h
                     Tekst_1.AlignmentPoint = New Point3d(-0.3, 2.3, 0)
                 End If
                 ' π/2 turns the texts to run along the line.
-                Tekst_1.Rotation = 1.57079633
+                Tekst_1.Rotation = kut90
                 Tekst_1.Height = CDbl(0.25 * trenutna_velicina)
                 Tekst_1.WidthFactor = CDbl(0.8)
                 Tekst_1.TextString = ime
@@ -216,7 +216,7 @@ Partial Module Module1_h
                 ' to (0.3,2.3), and the hidden zero stationing 0.3 to the left. The fixed points
                 ' (±0.3, 2.3) in the reorientation loop assume these offsets at size 1, so a
                 ' change here must be repeated there.
-                pos_tekst = PolarPoint(posXY, 1.57079633, 2.3 * trenutna_velicina)
+                pos_tekst = PolarPoint(posXY, kut90, 2.3 * trenutna_velicina)
                 Dim pos_tekst2 As Point3d
                 pos_tekst2 = PolarPoint(pos_tekst, 0.0, 0.3 * trenutna_velicina)
                 Dim Tekst_2 As db.DBText = New db.DBText
@@ -224,7 +224,7 @@ Partial Module Module1_h
                 Tekst_2.HorizontalMode = db.TextHorizontalMode.TextRight
                 Tekst_2.VerticalMode = db.TextVerticalMode.TextVerticalMid
                 Tekst_2.AlignmentPoint = pos_tekst2
-                Tekst_2.Rotation = 1.57079633
+                Tekst_2.Rotation = kut90
                 Tekst_2.Height = CDbl(0.25 * trenutna_velicina)
                 Tekst_2.WidthFactor = CDbl(0.8)
                 Tekst_2.TextString = stac
@@ -253,7 +253,7 @@ Partial Module Module1_h
                 Tekst_3.HorizontalMode = db.TextHorizontalMode.TextRight
                 Tekst_3.VerticalMode = db.TextVerticalMode.TextVerticalMid
                 Tekst_3.AlignmentPoint = pos_tekst3
-                Tekst_3.Rotation = 1.57079633
+                Tekst_3.Rotation = kut90
                 Tekst_3.Height = CDbl(0.25 * trenutna_velicina)
                 Tekst_3.WidthFactor = CDbl(0.8)
                 ' This text is hidden and tagged STAC0. The reorientation loop looks only for IME

@@ -129,11 +129,11 @@ Partial Module Module1_h
                     ' The angles are pi/2, pi, 0 and 3*pi/2 rounded to eight decimals. The points
                     ' run top middle, top-left, top-right, bottom-right, bottom-left, so the
                     ' rectangle is centred on the block origin.
-                    tocka_1 = PolarPoint(TocStoSvi, 1.57079633, CDec(G_PODATAK_12) / 100 * mjerilo / 2)
-                    tocka_2 = PolarPoint(tocka_1, 3.14159265, CDec(G_PODATAK_11) / 100 * mjerilo / 2)
+                    tocka_1 = PolarPoint(TocStoSvi, kut90, CDec(G_PODATAK_12) / 100 * mjerilo / 2)
+                    tocka_2 = PolarPoint(tocka_1, kut180, CDec(G_PODATAK_11) / 100 * mjerilo / 2)
                     tocka_3 = PolarPoint(tocka_2, 0, CDec(G_PODATAK_11) / 100 * mjerilo)
-                    tocka_4 = PolarPoint(tocka_3, 4.71238898, CDec(G_PODATAK_12) / 100 * mjerilo)
-                    tocka_5 = PolarPoint(tocka_4, 3.14159265, CDec(G_PODATAK_11) / 100 * mjerilo)
+                    tocka_4 = PolarPoint(tocka_3, kut270, CDec(G_PODATAK_12) / 100 * mjerilo)
+                    tocka_5 = PolarPoint(tocka_4, kut180, CDec(G_PODATAK_11) / 100 * mjerilo)
                     nova_linija = New Line(tocka_2, tocka_3)
                     nova_linija.SetDatabaseDefaults(Baza)
                     nova_linija.Layer = "TELVILIO_RO"
@@ -157,11 +157,11 @@ Partial Module Module1_h
                     ' The outer outline lies 0.1 times the factor outside each side. For 40 by 20
                     ' with "m", the inner rectangle is 0.4 by 0.2 and the outer one 0.6 by 0.4.
                     ' Only the width is tested against 10.
-                    tocka_7 = PolarPoint(TocStoSvi, 1.57079633, CDec(G_PODATAK_12) / 100 * mjerilo / 2 + 0.1 * mjerilo)
-                    tocka_8 = PolarPoint(tocka_7, 3.14159265, CDec(G_PODATAK_11) / 100 * mjerilo / 2 + 0.1 * mjerilo)
+                    tocka_7 = PolarPoint(TocStoSvi, kut90, CDec(G_PODATAK_12) / 100 * mjerilo / 2 + 0.1 * mjerilo)
+                    tocka_8 = PolarPoint(tocka_7, kut180, CDec(G_PODATAK_11) / 100 * mjerilo / 2 + 0.1 * mjerilo)
                     tocka_9 = PolarPoint(tocka_8, 0, CDec(G_PODATAK_11) / 100 * mjerilo + 0.2 * mjerilo)
-                    tocka_10 = PolarPoint(tocka_9, 4.71238898, CDec(G_PODATAK_12) / 100 * mjerilo + 0.2 * mjerilo)
-                    tocka_6 = PolarPoint(tocka_10, 3.14159265, CDec(G_PODATAK_11) / 100 * mjerilo + 0.2 * mjerilo)
+                    tocka_10 = PolarPoint(tocka_9, kut270, CDec(G_PODATAK_12) / 100 * mjerilo + 0.2 * mjerilo)
+                    tocka_6 = PolarPoint(tocka_10, kut180, CDec(G_PODATAK_11) / 100 * mjerilo + 0.2 * mjerilo)
                     If CDec(G_PODATAK_11) > 10 Then
                         nova_linija = New Line(tocka_8, tocka_9)
                         nova_linija.SetDatabaseDefaults(Baza)

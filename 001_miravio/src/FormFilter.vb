@@ -380,7 +380,7 @@ Public Class FormFilter
                         lPickItem2.SubItems.Add(String.Empty)
                         lPickItem2.SubItems.Add(String.Empty)
                         lPickItem2.SubItems.Add(String.Empty)
-                        lPickItem2.SubItems(1).Text = "= " + g_dbtext.Layer.ToString.ToString
+                        lPickItem2.SubItems(1).Text = "= " + g_dbtext.Layer.ToString
 
                         lPickItem3 = ListView1.Items.Add("Linetype")
                         lPickItem3.SubItems.Add(String.Empty)

@@ -190,7 +190,7 @@ Partial Module Module1_h
                 ' π/2 turns the texts to run along the line.
                 Tekst_1.Rotation = kut90
                 Tekst_1.Height = CDbl(0.25 * trenutna_velicina)
-                Tekst_1.WidthFactor = CDbl(0.8)
+                Tekst_1.WidthFactor = 0.8
                 Tekst_1.TextString = ime
                 Tekst_1.Layer = "TELVILIO_KANAL_" + broj_s
                 acBlkTblRec.AppendEntity(Tekst_1)
@@ -226,7 +226,7 @@ Partial Module Module1_h
                 Tekst_2.AlignmentPoint = pos_tekst2
                 Tekst_2.Rotation = kut90
                 Tekst_2.Height = CDbl(0.25 * trenutna_velicina)
-                Tekst_2.WidthFactor = CDbl(0.8)
+                Tekst_2.WidthFactor = 0.8
                 Tekst_2.TextString = stac
                 Tekst_2.Layer = "TELVILIO_KANAL_" + broj_s + "_T_RO"
                 acBlkTblRec.AppendEntity(Tekst_2)
@@ -255,7 +255,7 @@ Partial Module Module1_h
                 Tekst_3.AlignmentPoint = pos_tekst3
                 Tekst_3.Rotation = kut90
                 Tekst_3.Height = CDbl(0.25 * trenutna_velicina)
-                Tekst_3.WidthFactor = CDbl(0.8)
+                Tekst_3.WidthFactor = 0.8
                 ' This text is hidden and tagged STAC0. The reorientation loop looks only for IME
                 ' and STAC tags, so this text keeps its orientation.
                 Tekst_3.TextString = "0+000,00"

@@ -442,7 +442,7 @@ Partial Public Class Form1_stat
                                                 If r12 = "OD" Or r12 = "ID" Then
                                                     promjer_OD_cijev(prirast_k) = r11
                                                 Else
-                                                    promjer_OD_cijev(prirast_k) = CType(0, String)
+                                                    promjer_OD_cijev(prirast_k) = "0"
                                                 End If
 
                                                 kote2(prirast_k) = cijev_br

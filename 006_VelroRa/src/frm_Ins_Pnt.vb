@@ -1271,27 +1271,27 @@ greska:
 
     Private Sub frm_Ins_Pnt_Shown(sender As System.Object, e As System.EventArgs) Handles MyBase.Shown
         Dim CurrentScreen As Screen
-        Dim screennumber As String = "0"
+        Dim ime_ekrana As String = "0"
         Dim intPictureBoxScreenNumber As Integer
-        Dim pictureboxwidth As Integer
-        Dim PictureBoxHeight As Integer
+        Dim x As Integer
+        Dim y As Integer
         ' A screen device name is read from the current user's registry. If it is missing, "0"
         ' stays and no screen matches, so the form keeps its default position.
         If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\ESSmonitor", "ESSmonitorTELVILIO", Nothing) Is Nothing Then
         Else
-            screennumber = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\ESSmonitor", "ESSmonitorTELVILIO", Nothing)
+            ime_ekrana = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\ESSmonitor", "ESSmonitorTELVILIO", Nothing)
         End If
         For Each CurrentScreen In Screen.AllScreens
-            If CurrentScreen.DeviceName.ToString = screennumber Then
+            If CurrentScreen.DeviceName.ToString = ime_ekrana Then
                 Me.StartPosition = FormStartPosition.Manual
                 ' The form is centred in that screen's working area. For example, a 1920 x 1080
                 ' area and a 760 x 450 form give an offset of (580, 315) from the working area's
                 ' top-left corner.
-                PictureBoxHeight = CurrentScreen.WorkingArea.Height / 2 - Me.Height / 2
-                pictureboxwidth = CurrentScreen.WorkingArea.Width / 2 - Me.Width / 2
+                y = CurrentScreen.WorkingArea.Height / 2 - Me.Height / 2
+                x = CurrentScreen.WorkingArea.Width / 2 - Me.Width / 2
                 ' WorkingArea.Location is added so the position is correct on screens that do not start
                 ' at (0, 0).
-                Me.Location = CurrentScreen.WorkingArea.Location + New Point(pictureboxwidth, PictureBoxHeight)
+                Me.Location = CurrentScreen.WorkingArea.Location + New Point(x, y)
                 Exit For
             End If
         Next

@@ -1272,7 +1272,6 @@ greska:
     Private Sub frm_Ins_Pnt_Shown(sender As System.Object, e As System.EventArgs) Handles MyBase.Shown
         Dim CurrentScreen As Screen
         Dim ime_ekrana As String = "0"
-        Dim intPictureBoxScreenNumber As Integer
         Dim x As Integer
         Dim y As Integer
         ' A screen device name is read from the current user's registry. If it is missing, "0"

@@ -19,10 +19,10 @@ Public Class Form_h2
             dodaj_upis_u_datoteku = True
             Exit Function
         End If
-        Dim foo As StreamWriter = File.AppendText(SaveFileDialog1.FileName)
-        foo.WriteLine(red_teksta)
-        foo.Flush()
-        foo.Close()
+        Dim sw As StreamWriter = File.AppendText(SaveFileDialog1.FileName)
+        sw.WriteLine(red_teksta)
+        sw.Flush()
+        sw.Close()
         dodaj_upis_u_datoteku = True
     End Function
 

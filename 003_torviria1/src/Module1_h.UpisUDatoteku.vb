@@ -10,8 +10,8 @@ Partial Module Module1_h
     ''' </summary>
     Public Function dodaj_upis_u_datoteku(ByVal red_teksta As String)
         If My.Computer.FileSystem.FileExists(mypalleteWD.SaveFileDialog1.FileName) = False Then Return True
-        Using foo As StreamWriter = File.AppendText(mypalleteWD.SaveFileDialog1.FileName)
-            foo.WriteLine(red_teksta)
+        Using sw As StreamWriter = File.AppendText(mypalleteWD.SaveFileDialog1.FileName)
+            sw.WriteLine(red_teksta)
         End Using
         Return True
     End Function

@@ -38,10 +38,10 @@ Public Class Form_OBJEKT
                 selOpt.SingleOnly = True
 
                 Dim selRes As PromptSelectionResult = ed.GetSelection(selOpt)
-                ' Any status other than 5100 leaves here without Commit, so disposing the
+                ' Any status other than OK leaves here without Commit, so disposing the
                 ' transaction discards everything opened so far and nothing in the drawing
                 ' changes.
-                If selRes.Status <> 5100 Then Exit Sub
+                If selRes.Status <> PromptStatus.OK Then Exit Sub
                 Dim selset As SelectionSet = selRes.Value
 
                 Dim sOids As ObjectId() = selset.GetObjectIds

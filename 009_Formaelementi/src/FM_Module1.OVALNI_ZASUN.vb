@@ -150,7 +150,7 @@ Partial Module FM_Module1
 
                     Dim acRb = New Teigha.DatabaseServices.ResultBuffer(acXDataReq)
 
-                    CType(acBlkRef, Entity).XData = acRb
+                    acBlkRef.XData = acRb
 
                     ' Z is forced to 0 so the symbol sits on the XY plane whatever the drag
                     ' produced.
@@ -222,7 +222,7 @@ Partial Module FM_Module1
 
                     Dim acRb = New Teigha.DatabaseServices.ResultBuffer(acXDataReq)
 
-                    CType(acBlkRef, Entity).XData = acRb
+                    acBlkRef.XData = acRb
 
                     acBlkRef.Position = New Point3d(acBlkRef.Position.X, acBlkRef.Position.Y, 0)
                     acBlkRef.SetDatabaseDefaults(acDB)

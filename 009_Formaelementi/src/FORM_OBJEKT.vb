@@ -50,7 +50,7 @@ Public Class Form_OBJEKT
                 Dim pt As New Teigha.Geometry.Point3d(0.0, 0.0, 0.0)
 
                 ' get BlockTable from the Database
-                Dim bt As BlockTable = CType(CType(dwg.BlockTableId, ObjectId).GetObject(OpenMode.ForRead), BlockTable)
+                Dim bt As BlockTable = CType(dwg.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)
 
                 ' Check the block name, and create it if it doesn't exist
                 Dim newBlockName As String = "VS" & Timedate() & "block"
@@ -180,7 +180,7 @@ Public Class Form_OBJEKT
                 acBlkRef.Position = New Teigha.Geometry.Point3d(0.0, 0.0, 0.0)
 
                 ' Set the default database settings
-                CType(acBlkRef, Entity).SetDatabaseDefaults(dwg)
+                acBlkRef.SetDatabaseDefaults(dwg)
 
                 ' Add the block reference to the database
                 Dim btr2 As BlockTableRecord = CType(Tr.GetObject(bt.Item(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)

@@ -82,7 +82,6 @@ Public Class Form_OBJEKT
                 bt.Add(btr)
                 Tr.AddNewlyCreatedDBObject(btr, True)
 
-                Dim objId As ObjectId = bt.Item(btr.Name)
                 ' Create a deep clone of the entitie
                 Dim map As New IdMapping()
                 dwg.DeepCloneObjects(colEnt, btr.ObjectId, map, False)
@@ -124,8 +123,7 @@ Public Class Form_OBJEKT
                 ' Get the id of our new block
                 ' Create a new 'external' block reference
                 Dim btrId As ObjectId = bt(newBlockName)
-                Dim pt11 As New Teigha.Geometry.Point3d(0.0, 0.0, 0.0)
-                Dim acBlkRef As New BlockReference(pt11, btrId)
+                Dim acBlkRef As New BlockReference(New Teigha.Geometry.Point3d(0.0, 0.0, 0.0), btrId)
 
 
                 ' Add our new xdata to the block reference

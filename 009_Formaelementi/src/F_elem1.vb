@@ -42,15 +42,14 @@ Public Class F_elem1
 
     Private Sub F_elem1_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
-        ' Centers the dialog on the screen that holds the palette. locX is the vertical offset and
-        ' locY the horizontal one, hence Point(locY, locX).
+        ' Centers the dialog on the screen that holds the palette.
         Dim myScreen As Screen = Screen.FromControl(myPalette)
         For Each scrn As Screen In Screen.AllScreens
             If scrn.ToString = myScreen.ToString Then
                 Me.StartPosition = FormStartPosition.Manual
-                Dim locX As Integer = ((scrn.WorkingArea.Height / 2) - (Me.Height / 2))
-                Dim locY As Integer = ((scrn.WorkingArea.Width / 2) - (Me.Width / 2))
-                Me.Location = scrn.WorkingArea.Location + New Point(locY, locX)
+                Dim locY As Integer = ((scrn.WorkingArea.Height / 2) - (Me.Height / 2))
+                Dim locX As Integer = ((scrn.WorkingArea.Width / 2) - (Me.Width / 2))
+                Me.Location = scrn.WorkingArea.Location + New Point(locX, locY)
                 Exit For
             End If
         Next

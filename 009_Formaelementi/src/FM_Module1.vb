@@ -90,7 +90,7 @@ Partial Module FM_Module1
     Function lejer() As String
         Dim doc As Document = Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        Dim occurences As System.Object = db.Clayer
+        Dim currentLayerId As System.Object = db.Clayer
 
         Dim trans As Transaction = db.TransactionManager.StartTransaction()
         Using (trans)
@@ -106,7 +106,7 @@ Partial Module FM_Module1
                 layerTableRecord = DirectCast(trans.GetObject(layerId, OpenMode.ForWrite), LayerTableRecord)
 
                 ' test for current layer
-                If (layerId = occurences) Then
+                If (layerId = currentLayerId) Then
                     IME_LEJERA = layerTableRecord.Name
                     layerTableRecord.IsHidden = False
                     layerTableRecord.IsLocked = False

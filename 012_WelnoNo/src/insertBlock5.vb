@@ -59,9 +59,9 @@ Public Class insertBlock5
         ui.UserInputControls = UserInputControls.NoNegativeResponseAccepted
         Dim res = prompts.AcquirePoint(ui)
 
-        ' Any status other than 5100 ends the jig with Cancel and resets identifikator to 0, so
+        ' Any status other than OK ends the jig with Cancel and resets identifikator to 0, so
         ' code that reads identifikator afterwards sees 0 whenever no point was taken.
-        If Not (res.Status = 5100) Then
+        If Not (res.Status = PromptStatus.OK) Then
             identifikator = 0
             Return SamplerStatus.Cancel
         End If

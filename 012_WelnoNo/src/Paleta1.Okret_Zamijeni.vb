@@ -222,8 +222,8 @@ Partial Public Class Paleta1
                     RadioButton14.Visible = False
                     provjera_rb_a()
                 End If
-                Dim YYY As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
-                Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(YYY)
+                Dim PUTANJA_OBJEKTA_PICTUREBOX1 As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
+                Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(PUTANJA_OBJEKTA_PICTUREBOX1)
                 ' Clear leaves the list empty, so the thumbnail is always added, and index 0 is
                 ' what the PictureBox and the rotation read. ImageSize scales stored images to 100
                 ' by 100.
@@ -270,8 +270,8 @@ Partial Public Class Paleta1
                 IME_OBJEKTA_3D = temp_1 & "1"
 
             End If
-            Dim YYY As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
-            Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(YYY)
+            Dim PUTANJA_OBJEKTA_PICTUREBOX1 As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
+            Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(PUTANJA_OBJEKTA_PICTUREBOX1)
             mypalleteWD.ImageList1.Images.Clear()
             mypalleteWD.ImageList1.ImageSize = New Size(100, 100)
             If mypalleteWD.ImageList1.Images.Count = 0 Then
@@ -382,8 +382,8 @@ Partial Public Class Paleta1
             ' Without a highlighted button, IME_OBJEKTA_3D stays as it was and PictureBox1 is not
             ' reloaded.
             If mypalleteWD.Button34.UseVisualStyleBackColor = False Or mypalleteWD.Button39.UseVisualStyleBackColor = False Or mypalleteWD.Button40.UseVisualStyleBackColor = False Or mypalleteWD.Button42.UseVisualStyleBackColor = False Or mypalleteWD.Button43.UseVisualStyleBackColor = False Then
-                Dim YYY As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
-                Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(YYY)
+                Dim PUTANJA_OBJEKTA_PICTUREBOX1 As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
+                Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(PUTANJA_OBJEKTA_PICTUREBOX1)
                 mypalleteWD.ImageList1.Images.Clear()
                 mypalleteWD.ImageList1.ImageSize = New Size(100, 100)
                 If mypalleteWD.ImageList1.Images.Count = 0 Then
@@ -441,8 +441,8 @@ Partial Public Class Paleta1
         IME_OBJEKTA_3D = "Luk_451"
         ROTACIJA_OBJEKTA_3D = 0
         kut_3D = 0
-        Dim YYY As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
-        Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(YYY)
+        Dim PUTANJA_OBJEKTA_PICTUREBOX1 As String = Putanja_Glavnog_Foldera & "3D_Blokovi\Picturebox1\" & IME_OBJEKTA_3D & ".dwg"
+        Dim thumbnailImage As Image = ThumbnailReader.GetBitmap(PUTANJA_OBJEKTA_PICTUREBOX1)
         mypalleteWD.ImageList1.Images.Clear()
         mypalleteWD.ImageList1.ImageSize = New Size(100, 100)
         If mypalleteWD.ImageList1.Images.Count = 0 Then

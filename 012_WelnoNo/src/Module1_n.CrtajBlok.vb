@@ -175,7 +175,7 @@ Partial Module Module1_n
                         pBlockRef.ScaleFactors = New Teigha.Geometry.Scale3d(1, 1, 1)
 
 
-                        Dim blagaOdustaniIme2 As insertBlock5
+                        Dim jig_bloka As insertBlock5
 
                         identifikator = 0
                         pBlockRef.Rotation = 0
@@ -186,9 +186,9 @@ Partial Module Module1_n
                         Else
                             pBlockRef.Rotation = KUT_V
                         End If
-                        blagaOdustaniIme2 = New insertBlock5(pBlockRef)
+                        jig_bloka = New insertBlock5(pBlockRef)
                         With acAdoc.Editor
-                            .Drag(blagaOdustaniIme2)
+                            .Drag(jig_bloka)
                         End With
                         ' Drag was not accepted. The transaction ends without Commit, so the
                         ' reference is never added to the drawing.
@@ -309,7 +309,7 @@ Partial Module Module1_n
                             pBlockRefNew.TransformBy(ucs_new)
                             pBlockRefNew.ScaleFactors = New Teigha.Geometry.Scale3d(1, 1, 1)
 
-                            Dim blagaOdustaniIme2 As insertBlock5
+                            Dim jig_bloka As insertBlock5
 
                             identifikator = 0
                             pBlockRefNew.Rotation = 0
@@ -318,9 +318,9 @@ Partial Module Module1_n
                             Else
                                 pBlockRefNew.Rotation = KUT_V
                             End If
-                            blagaOdustaniIme2 = New insertBlock5(pBlockRefNew)
+                            jig_bloka = New insertBlock5(pBlockRefNew)
                             With acAdoc.Editor
-                                .Drag(blagaOdustaniIme2)
+                                .Drag(jig_bloka)
                             End With
                             ' Drag was not accepted. Exit without Commit, so the reference is not
                             ' appended to the drawing.

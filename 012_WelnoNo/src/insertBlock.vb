@@ -79,8 +79,8 @@ Public Class insertBlock
 
         Dim rotacija As Double = 0.0
 
-        Dim konvert As Integer
-        konvert = 111
+        Dim boja As Integer
+        boja = 111
 
         Dim R_RalnoLor As Double = 1.6
 
@@ -91,55 +91,55 @@ Public Class insertBlock
         ' draw.
         CIR_C1.Center = tocka1
         CIR_C1.Radius = R_RalnoLor
-        CIR_C1.ColorIndex = konvert
+        CIR_C1.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C1)
 
         CIR_C2.Center = tocka1
         CIR_C2.Radius = R_RalnoLor / 1.2
-        CIR_C2.ColorIndex = konvert
+        CIR_C2.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C2)
 
         CIR_C3.Center = tocka1
         CIR_C3.Radius = R_RalnoLor / 1.4
-        CIR_C3.ColorIndex = konvert
+        CIR_C3.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C3)
 
         CIR_C4.Center = tocka1
         CIR_C4.Radius = R_RalnoLor / 1.6
-        CIR_C4.ColorIndex = konvert
+        CIR_C4.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C4)
 
         CIR_C5.Center = tocka1
         CIR_C5.Radius = R_RalnoLor / 1.8
-        CIR_C5.ColorIndex = konvert
+        CIR_C5.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C5)
 
         CIR_C6.Center = tocka1
         CIR_C6.Radius = R_RalnoLor / 2
-        CIR_C6.ColorIndex = konvert
+        CIR_C6.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C6)
 
         CIR_C7.Center = tocka1
         CIR_C7.Radius = R_RalnoLor / 3
-        CIR_C7.ColorIndex = konvert
+        CIR_C7.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C7)
 
         CIR_C8.Center = tocka1
         CIR_C8.Radius = R_RalnoLor / 4
-        CIR_C8.ColorIndex = konvert
+        CIR_C8.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C8)
 
         CIR_C9.Center = tocka1
         CIR_C9.Radius = R_RalnoLor / 5
-        CIR_C9.ColorIndex = konvert
+        CIR_C9.ColorIndex = boja
 
         draw.Geometry.Draw(CIR_C9)
 

@@ -39,8 +39,7 @@ Public Class insertBlock
         End Try
 
         Do
-            Dim ps As PromptStatus = myPR.Status
-            If ps = PromptStatus.OK Then
+            If myPR.Status = PromptStatus.OK Then
                 crt_ident = 1
                 Return myPR
             End If

@@ -87,7 +87,7 @@ Public Class Form6_g1
             Dim bt As Gssoft.Gscad.DatabaseServices.BlockTable = DirectCast(tr.GetObject(db.BlockTableId, Gssoft.Gscad.DatabaseServices.OpenMode.ForRead), Gssoft.Gscad.DatabaseServices.BlockTable)
             ' grupa1_id must be set before the dialog opens; the object is opened for write so its
             ' xdata can be replaced.
-            Dim entLine_1 As Gssoft.Gscad.DatabaseServices.DBObject = tr.GetObject(grupa1_id, Gssoft.Gscad.DatabaseServices.OpenMode.ForWrite)
+            Dim objekt As Gssoft.Gscad.DatabaseServices.DBObject = tr.GetObject(grupa1_id, Gssoft.Gscad.DatabaseServices.OpenMode.ForWrite)
             Dim regAppTable As Gssoft.Gscad.DatabaseServices.RegAppTable = tr.GetObject(db.RegAppTableId, Gssoft.Gscad.DatabaseServices.OpenMode.ForRead)
             ' The app name must be registered in the drawing before xdata tagged with it can be
             ' attached.
@@ -101,27 +101,27 @@ Public Class Form6_g1
             ' Sixteen slots: slot 0 is the app name and slots 1 to 15 hold podatak1 to podatak15
             ' in order, so the fixture type sits at slot 14. Every field is rewritten together, so
             ' the other podatak values must already hold the entity's current data.
-            Dim typedValues_LaststanicaL(15) As Gssoft.Gscad.DatabaseServices.TypedValue
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "MELREMEXObjekt"), 0)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak1_form6_c), 1)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak2_form6_c), 2)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak3_form6_c), 3)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak4_form6_c), 4)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak5_form6_c), 5)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak6_form6_c), 6)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak7_form6_c), 7)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak8_form6_c), 8)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak9_form6_c), 9)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak10_form6_c), 10)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak11_form6_c), 11)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak12_form6_c), 12)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak13_form6_c), 13)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak14_form6_c), 14)
-            typedValues_LaststanicaL.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak15_form6_c), 15)
-            Dim resBuf_LaststanicaL As Gssoft.Gscad.DatabaseServices.ResultBuffer = New Gssoft.Gscad.DatabaseServices.ResultBuffer(typedValues_LaststanicaL)
+            Dim typedValues(15) As Gssoft.Gscad.DatabaseServices.TypedValue
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "MELREMEXObjekt"), 0)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak1_form6_c), 1)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak2_form6_c), 2)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak3_form6_c), 3)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak4_form6_c), 4)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak5_form6_c), 5)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak6_form6_c), 6)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak7_form6_c), 7)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak8_form6_c), 8)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak9_form6_c), 9)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak10_form6_c), 10)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak11_form6_c), 11)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak12_form6_c), 12)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak13_form6_c), 13)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak14_form6_c), 14)
+            typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak15_form6_c), 15)
+            Dim resBuf_LaststanicaL As Gssoft.Gscad.DatabaseServices.ResultBuffer = New Gssoft.Gscad.DatabaseServices.ResultBuffer(typedValues)
             ' Assigning XData under this app name replaces the MELREMEXObjekt xdata already on the
             ' entity.
-            entLine_1.XData = resBuf_LaststanicaL
+            objekt.XData = resBuf_LaststanicaL
             regAppTable.Dispose()
             tr.Commit()
             tr.Dispose()

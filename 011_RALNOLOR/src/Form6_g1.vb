@@ -118,10 +118,9 @@ Public Class Form6_g1
             typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak13_form6_c), 13)
             typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak14_form6_c), 14)
             typedValues.SetValue(New Gssoft.Gscad.DatabaseServices.TypedValue(DxfCode.ExtendedDataAsciiString, podatak15_form6_c), 15)
-            Dim resBuf_LaststanicaL As Gssoft.Gscad.DatabaseServices.ResultBuffer = New Gssoft.Gscad.DatabaseServices.ResultBuffer(typedValues)
             ' Assigning XData under this app name replaces the MELREMEXObjekt xdata already on the
             ' entity.
-            objekt.XData = resBuf_LaststanicaL
+            objekt.XData = New Gssoft.Gscad.DatabaseServices.ResultBuffer(typedValues)
             regAppTable.Dispose()
             tr.Commit()
             tr.Dispose()

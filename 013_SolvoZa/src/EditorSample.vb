@@ -16,7 +16,7 @@ Class EditorSample
         Dim idEnt As ObjectId = ObjectId.Null
         Dim ed As Editor = CType(sender, Editor)
         Dim acDoc As Document = ed.Document
-        Dim ctx As InputPointContext = CType(eventArgs.Context, InputPointContext)
+        Dim ctx As InputPointContext = eventArgs.Context
 
         Try
             Dim temp As String = Nothing

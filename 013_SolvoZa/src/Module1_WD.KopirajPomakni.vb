@@ -305,7 +305,7 @@ Partial Module Module1_WD
                         Dim oLine As Line = CType(ent, Line)
                         Dim pt_START As Point3d = oLine.StartPoint
                         Dim pt_END As Point3d = oLine.EndPoint
-                        Dim BOJA_LINIJE As Integer = CInt(ent.ColorIndex)
+                        Dim BOJA_LINIJE As Integer = ent.ColorIndex
                         BOJA_LINIJE_KOPIRAJ.Add(BOJA_LINIJE)
 
                         ' Distance and angle are measured in XY only. For base (0,0) and a line

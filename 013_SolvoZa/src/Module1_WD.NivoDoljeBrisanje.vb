@@ -177,7 +177,7 @@ Partial Module Module1_WD
                                 ' Elements i and i+1 are exchanged in each of the eight lists, the
                                 ' same swap as in the palette. Each list needs at least i+2
                                 ' elements. For example, "a;b;c" with i = 0 becomes "b;a;c".
-                                Dim myarray1() As String = CType(sStaradaljina.Split(";"), String())
+                                Dim myarray1() As String = sStaradaljina.Split(";")
 
                                 Dim temp1 As String = myarray1(i)
                                 Dim temp2 As String = myarray1(i + 1)
@@ -192,7 +192,7 @@ Partial Module Module1_WD
                                     End If
                                 Next
 
-                                myarray1 = CType(sSdubina.Split(";"), String())
+                                myarray1 = sSdubina.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -206,7 +206,7 @@ Partial Module Module1_WD
                                     End If
                                 Next
 
-                                myarray1 = CType(sNtup_.Split(";"), String())
+                                myarray1 = sNtup_.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -221,7 +221,7 @@ Partial Module Module1_WD
                                 Next
 
 
-                                myarray1 = CType(sOsvjetljenje.Split(";"), String())
+                                myarray1 = sOsvjetljenje.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -234,7 +234,7 @@ Partial Module Module1_WD
                                         sOsvjetljenje = sOsvjetljenje & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = CType(sprohrada.Split(";"), String())
+                                myarray1 = sprohrada.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -247,7 +247,7 @@ Partial Module Module1_WD
                                         sprohrada = sprohrada & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = CType(svrsta.Split(";"), String())
+                                myarray1 = svrsta.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -260,7 +260,7 @@ Partial Module Module1_WD
                                         svrsta = svrsta & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = CType(snaziv.Split(";"), String())
+                                myarray1 = snaziv.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -273,7 +273,7 @@ Partial Module Module1_WD
                                         snaziv = snaziv & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = CType(sNPrem.Split(";"), String())
+                                myarray1 = sNPrem.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -498,7 +498,7 @@ Partial Module Module1_WD
 
 
                                 '======oprez
-                                Dim myarray1() As String = CType(sStaradaljina.Split(";"), String())
+                                Dim myarray1() As String = sStaradaljina.Split(";")
                                 ' Element i is dropped from each of the eight lists. br counts the
                                 ' kept elements so that ';' goes only between them. For example,
                                 ' "a;b;c" with i = 1 becomes "a;c". If a list has no element at
@@ -516,7 +516,7 @@ Partial Module Module1_WD
                                     End If
                                 Next
 
-                                myarray1 = CType(sSdubina.Split(";"), String())
+                                myarray1 = sSdubina.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
@@ -529,7 +529,7 @@ Partial Module Module1_WD
                                     End If
                                 Next
 
-                                myarray1 = CType(sNtup_.Split(";"), String())
+                                myarray1 = sNtup_.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
@@ -542,7 +542,7 @@ Partial Module Module1_WD
                                     End If
                                 Next
 
-                                myarray1 = CType(sOsvjetljenje.Split(";"), String())
+                                myarray1 = sOsvjetljenje.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
@@ -554,7 +554,7 @@ Partial Module Module1_WD
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = CType(sprohrada.Split(";"), String())
+                                myarray1 = sprohrada.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
@@ -566,7 +566,7 @@ Partial Module Module1_WD
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = CType(svrsta.Split(";"), String())
+                                myarray1 = svrsta.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
@@ -578,7 +578,7 @@ Partial Module Module1_WD
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = CType(snaziv.Split(";"), String())
+                                myarray1 = snaziv.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
@@ -590,7 +590,7 @@ Partial Module Module1_WD
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = CType(sNPrem.Split(";"), String())
+                                myarray1 = sNPrem.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then

@@ -88,7 +88,7 @@ Partial Module Module1_WD
                 Dim brojac As Double
                 For Each id As Object In Ids
 
-                    Dim ent As Entity = CType(tr.GetObject(id, OpenMode.ForWrite), Object)
+                    Dim ent As Entity = tr.GetObject(id, OpenMode.ForWrite)
 
                     ' Selected solids are erased. Together with the block-reference rule below,
                     ' this clears an earlier result when the same pipes are selected again. An

@@ -43,16 +43,16 @@ Partial Module Module1_WD
             If mypalleteWD.ListView1.Items.Count > 1 And i < mypalleteWD.ListView1.Items.Count - 1 Then
 
                 'zamjeni stavke 
-                Dim staradaljina As String = mypalleteWD.ListView1.Items(i + 1).SubItems(1).Text
-                Dim nPrem As String = mypalleteWD.ListView1.Items(i + 1).SubItems(2).Text
-                Dim staradaljina_ As String = mypalleteWD.ListView1.Items(i).SubItems(1).Text
-                Dim nPrem_ As String = mypalleteWD.ListView1.Items(i).SubItems(2).Text
+                Dim naziv_ispod As String = mypalleteWD.ListView1.Items(i + 1).SubItems(1).Text
+                Dim visina_ispod As String = mypalleteWD.ListView1.Items(i + 1).SubItems(2).Text
+                Dim naziv_odabrane As String = mypalleteWD.ListView1.Items(i).SubItems(1).Text
+                Dim visina_odabrane As String = mypalleteWD.ListView1.Items(i).SubItems(2).Text
                 ' Only columns 1 and 2 of rows i and i+1 are exchanged. Column 0 stays with its
                 ' row, so it keeps showing the position.
-                mypalleteWD.ListView1.Items(i + 1).SubItems(1).Text = staradaljina_
-                mypalleteWD.ListView1.Items(i + 1).SubItems(2).Text = nPrem_
-                mypalleteWD.ListView1.Items(i).SubItems(1).Text = staradaljina
-                mypalleteWD.ListView1.Items(i).SubItems(2).Text = nPrem
+                mypalleteWD.ListView1.Items(i + 1).SubItems(1).Text = naziv_odabrane
+                mypalleteWD.ListView1.Items(i + 1).SubItems(2).Text = visina_odabrane
+                mypalleteWD.ListView1.Items(i).SubItems(1).Text = naziv_ispod
+                mypalleteWD.ListView1.Items(i).SubItems(2).Text = visina_ispod
 
                 mypalleteWD.ListView1.Focus()
                 ' The selection follows the moved floor to i+1, so running the command again keeps
@@ -89,38 +89,38 @@ Partial Module Module1_WD
 
                                 acEnt = acTrans.GetObject(suid, OpenMode.ForRead)
                                 Dim brojac As Integer = 0
-                                Dim json_xdata As ResultBuffer
-                                json_xdata = acEnt.GetXDataForApplication("SolvoZa_INFO")
+                                Dim info_xdata As ResultBuffer
+                                info_xdata = acEnt.GetXDataForApplication("SolvoZa_INFO")
 
                                 ' The filter already asks for SolvoZa_INFO, so this is only a guard.
                                 ' Disposing the transaction without Commit discards changes
                                 ' already made to earlier circles in this loop.
-                                If json_xdata Is Nothing Then 'nije etaza
+                                If info_xdata Is Nothing Then 'nije etaza
                                     acTrans.Dispose()
                                     Exit Sub
                                 End If
 
-                                Dim sStaradaljina As String = ""
-                                Dim sSdubina As String = ""
-                                Dim sNtup_ As String = ""
-                                Dim sOsvjetljenje As String = ""
-                                Dim sprohrada As String = ""
-                                Dim svrsta As String = ""
-                                Dim snaziv As String = ""
-                                Dim sNPrem As String = ""
+                                Dim sNazivi As String = ""
+                                Dim sVisine As String = ""
+                                Dim sPt1_X As String = ""
+                                Dim sPt1_Y As String = ""
+                                Dim sPt2_X As String = ""
+                                Dim sPt2_Y As String = ""
+                                Dim sPt_X As String = ""
+                                Dim sPt_Y As String = ""
                                 ' Entry 0 is the application name. Entries 1 to 8 are the eight
                                 ' per-floor lists. Each one is a ';'-separated string with one
                                 ' value per palette row, in row order. Entries after 8 are read
                                 ' but not kept.
-                                For Each Xdata As TypedValue In json_xdata
-                                    If brojac = 1 Then : sStaradaljina = Xdata.Value.ToString() : End If
-                                    If brojac = 2 Then : sSdubina = Xdata.Value.ToString() : End If
-                                    If brojac = 3 Then : sNtup_ = Xdata.Value.ToString() : End If
-                                    If brojac = 4 Then : sOsvjetljenje = Xdata.Value.ToString() : End If
-                                    If brojac = 5 Then : sprohrada = Xdata.Value.ToString() : End If
-                                    If brojac = 6 Then : svrsta = Xdata.Value.ToString() : End If
-                                    If brojac = 7 Then : snaziv = Xdata.Value.ToString() : End If
-                                    If brojac = 8 Then : sNPrem = Xdata.Value.ToString() : End If
+                                For Each Xdata As TypedValue In info_xdata
+                                    If brojac = 1 Then : sNazivi = Xdata.Value.ToString() : End If
+                                    If brojac = 2 Then : sVisine = Xdata.Value.ToString() : End If
+                                    If brojac = 3 Then : sPt1_X = Xdata.Value.ToString() : End If
+                                    If brojac = 4 Then : sPt1_Y = Xdata.Value.ToString() : End If
+                                    If brojac = 5 Then : sPt2_X = Xdata.Value.ToString() : End If
+                                    If brojac = 6 Then : sPt2_Y = Xdata.Value.ToString() : End If
+                                    If brojac = 7 Then : sPt_X = Xdata.Value.ToString() : End If
+                                    If brojac = 8 Then : sPt_Y = Xdata.Value.ToString() : End If
 
                                     brojac = brojac + 1
                                 Next
@@ -132,24 +132,24 @@ Partial Module Module1_WD
                                 ' then rewritten to use it. For example, "2.5;3" becomes "2,5;3"
                                 ' under a comma culture. The list separator ';' is never changed.
                                 If Mid(sVar.ToString, 2, 1) = "." Then
-                                    sStaradaljina = sStaradaljina.Replace(",", ".")
-                                    sSdubina = sSdubina.Replace(",", ".")
-                                    sNtup_ = sNtup_.Replace(",", ".")
-                                    sOsvjetljenje = sOsvjetljenje.Replace(",", ".")
-                                    sprohrada = sprohrada.Replace(",", ".")
-                                    svrsta = svrsta.Replace(",", ".")
-                                    snaziv = snaziv.Replace(",", ".")
-                                    sNPrem = sNPrem.Replace(",", ".")
+                                    sNazivi = sNazivi.Replace(",", ".")
+                                    sVisine = sVisine.Replace(",", ".")
+                                    sPt1_X = sPt1_X.Replace(",", ".")
+                                    sPt1_Y = sPt1_Y.Replace(",", ".")
+                                    sPt2_X = sPt2_X.Replace(",", ".")
+                                    sPt2_Y = sPt2_Y.Replace(",", ".")
+                                    sPt_X = sPt_X.Replace(",", ".")
+                                    sPt_Y = sPt_Y.Replace(",", ".")
                                 End If
                                 If Mid(sVar.ToString, 2, 1) = "," Then
-                                    sStaradaljina = sStaradaljina.Replace(".", ",")
-                                    sSdubina = sSdubina.Replace(".", ",")
-                                    sNtup_ = sNtup_.Replace(".", ",")
-                                    sOsvjetljenje = sOsvjetljenje.Replace(".", ",")
-                                    sprohrada = sprohrada.Replace(".", ",")
-                                    svrsta = svrsta.Replace(".", ",")
-                                    snaziv = snaziv.Replace(".", ",")
-                                    sNPrem = sNPrem.Replace(".", ",")
+                                    sNazivi = sNazivi.Replace(".", ",")
+                                    sVisine = sVisine.Replace(".", ",")
+                                    sPt1_X = sPt1_X.Replace(".", ",")
+                                    sPt1_Y = sPt1_Y.Replace(".", ",")
+                                    sPt2_X = sPt2_X.Replace(".", ",")
+                                    sPt2_Y = sPt2_Y.Replace(".", ",")
+                                    sPt_X = sPt_X.Replace(".", ",")
+                                    sPt_Y = sPt_Y.Replace(".", ",")
                                 End If
 
 
@@ -177,7 +177,7 @@ Partial Module Module1_WD
                                 ' Elements i and i+1 are exchanged in each of the eight lists, the
                                 ' same swap as in the palette. Each list needs at least i+2
                                 ' elements. For example, "a;b;c" with i = 0 becomes "b;a;c".
-                                Dim myarray1() As String = sStaradaljina.Split(";")
+                                Dim myarray1() As String = sNazivi.Split(";")
 
                                 Dim temp1 As String = myarray1(i)
                                 Dim temp2 As String = myarray1(i + 1)
@@ -186,13 +186,13 @@ Partial Module Module1_WD
                                 ' The elements are rejoined with ';' in array order.
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        sStaradaljina = myarray1(k)
+                                        sNazivi = myarray1(k)
                                     Else
-                                        sStaradaljina = sStaradaljina & ";" & myarray1(k)
+                                        sNazivi = sNazivi & ";" & myarray1(k)
                                     End If
                                 Next
 
-                                myarray1 = sSdubina.Split(";")
+                                myarray1 = sVisine.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -200,13 +200,13 @@ Partial Module Module1_WD
                                 myarray1(i) = temp2
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        sSdubina = myarray1(k)
+                                        sVisine = myarray1(k)
                                     Else
-                                        sSdubina = sSdubina & ";" & myarray1(k)
+                                        sVisine = sVisine & ";" & myarray1(k)
                                     End If
                                 Next
 
-                                myarray1 = sNtup_.Split(";")
+                                myarray1 = sPt1_X.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -214,14 +214,14 @@ Partial Module Module1_WD
                                 myarray1(i) = temp2
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        sNtup_ = myarray1(k)
+                                        sPt1_X = myarray1(k)
                                     Else
-                                        sNtup_ = sNtup_ & ";" & myarray1(k)
+                                        sPt1_X = sPt1_X & ";" & myarray1(k)
                                     End If
                                 Next
 
 
-                                myarray1 = sOsvjetljenje.Split(";")
+                                myarray1 = sPt1_Y.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -229,12 +229,12 @@ Partial Module Module1_WD
                                 myarray1(i) = temp2
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        sOsvjetljenje = myarray1(k)
+                                        sPt1_Y = myarray1(k)
                                     Else
-                                        sOsvjetljenje = sOsvjetljenje & ";" & myarray1(k)
+                                        sPt1_Y = sPt1_Y & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = sprohrada.Split(";")
+                                myarray1 = sPt2_X.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -242,12 +242,12 @@ Partial Module Module1_WD
                                 myarray1(i) = temp2
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        sprohrada = myarray1(k)
+                                        sPt2_X = myarray1(k)
                                     Else
-                                        sprohrada = sprohrada & ";" & myarray1(k)
+                                        sPt2_X = sPt2_X & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = svrsta.Split(";")
+                                myarray1 = sPt2_Y.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -255,12 +255,12 @@ Partial Module Module1_WD
                                 myarray1(i) = temp2
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        svrsta = myarray1(k)
+                                        sPt2_Y = myarray1(k)
                                     Else
-                                        svrsta = svrsta & ";" & myarray1(k)
+                                        sPt2_Y = sPt2_Y & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = snaziv.Split(";")
+                                myarray1 = sPt_X.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -268,12 +268,12 @@ Partial Module Module1_WD
                                 myarray1(i) = temp2
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        snaziv = myarray1(k)
+                                        sPt_X = myarray1(k)
                                     Else
-                                        snaziv = snaziv & ";" & myarray1(k)
+                                        sPt_X = sPt_X & ";" & myarray1(k)
                                     End If
                                 Next
-                                myarray1 = sNPrem.Split(";")
+                                myarray1 = sPt_Y.Split(";")
 
                                 temp1 = myarray1(i)
                                 temp2 = myarray1(i + 1)
@@ -281,9 +281,9 @@ Partial Module Module1_WD
                                 myarray1(i) = temp2
                                 For k = 0 To UBound(myarray1)
                                     If k = 0 Then
-                                        sNPrem = myarray1(k)
+                                        sPt_Y = myarray1(k)
                                     Else
-                                        sNPrem = sNPrem & ";" & myarray1(k)
+                                        sPt_Y = sPt_Y & ";" & myarray1(k)
                                     End If
                                 Next
 
@@ -294,14 +294,14 @@ Partial Module Module1_WD
                                 Dim acxDataTypedArray(15) As TypedValue
 
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa_INFO"), 0)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sStaradaljina), 1)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sSdubina), 2)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sNtup_), 3)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sOsvjetljenje), 4)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sprohrada), 5)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, svrsta), 6)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, snaziv), 7)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sNPrem), 8)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sNazivi), 1)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sVisine), 2)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt1_X), 3)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt1_Y), 4)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt2_X), 5)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt2_Y), 6)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt_X), 7)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt_Y), 8)
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), 9)
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), 10)
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), 11)
@@ -325,10 +325,10 @@ Partial Module Module1_WD
                 ' nothing is written; the rows are then swapped back.
                 If Err.Number <> 0 Then
                     MsgBox("Promjena nije upisana u crtež: " & Err.Description, vbOKOnly, Naziv_aplikacije)
-                    mypalleteWD.ListView1.Items(i + 1).SubItems(1).Text = staradaljina
-                    mypalleteWD.ListView1.Items(i + 1).SubItems(2).Text = nPrem
-                    mypalleteWD.ListView1.Items(i).SubItems(1).Text = staradaljina_
-                    mypalleteWD.ListView1.Items(i).SubItems(2).Text = nPrem_
+                    mypalleteWD.ListView1.Items(i + 1).SubItems(1).Text = naziv_ispod
+                    mypalleteWD.ListView1.Items(i + 1).SubItems(2).Text = visina_ispod
+                    mypalleteWD.ListView1.Items(i).SubItems(1).Text = naziv_odabrane
+                    mypalleteWD.ListView1.Items(i).SubItems(2).Text = visina_odabrane
                     mypalleteWD.ListView1.Items(i + 1).Selected = False
                     mypalleteWD.ListView1.Items(i).Selected = True
                 End If
@@ -418,37 +418,37 @@ Partial Module Module1_WD
                                 'uzmi XDATA
 
                                 acEnt = acTrans.GetObject(suid, OpenMode.ForRead)
-                                ' Staradaljina counts the position of each XData entry, as brojac
-                                ' does in WDCADCOM4.
-                                Dim Staradaljina As Integer = 0
-                                Dim json_xdata As ResultBuffer
-                                json_xdata = acEnt.GetXDataForApplication("SolvoZa_INFO")
+                                ' brojac counts the position of each XData entry, as it does in
+                                ' WDCADCOM4.
+                                Dim brojac As Integer = 0
+                                Dim info_xdata As ResultBuffer
+                                info_xdata = acEnt.GetXDataForApplication("SolvoZa_INFO")
 
                                 ' This is only a guard. Disposing without Commit discards changes
                                 ' already made to earlier circles in this loop.
-                                If json_xdata Is Nothing Then 'nije etaza
+                                If info_xdata Is Nothing Then 'nije etaza
                                     acTrans.Dispose()
                                     Exit Sub
                                 End If
 
-                                Dim sStaradaljina As String = ""
-                                Dim sSdubina As String = ""
-                                Dim sNtup_ As String = ""
-                                Dim sOsvjetljenje As String = ""
-                                Dim sprohrada As String = ""
-                                Dim svrsta As String = ""
-                                Dim snaziv As String = ""
-                                Dim sNPrem As String = ""
-                                For Each Xdata As TypedValue In json_xdata
-                                    If Staradaljina = 1 Then : sStaradaljina = Xdata.Value.ToString() : End If
-                                    If Staradaljina = 2 Then : sSdubina = Xdata.Value.ToString() : End If
-                                    If Staradaljina = 3 Then : sNtup_ = Xdata.Value.ToString() : End If
-                                    If Staradaljina = 4 Then : sOsvjetljenje = Xdata.Value.ToString() : End If
-                                    If Staradaljina = 5 Then : sprohrada = Xdata.Value.ToString() : End If
-                                    If Staradaljina = 6 Then : svrsta = Xdata.Value.ToString() : End If
-                                    If Staradaljina = 7 Then : snaziv = Xdata.Value.ToString() : End If
-                                    If Staradaljina = 8 Then : sNPrem = Xdata.Value.ToString() : End If
-                                    Staradaljina = Staradaljina + 1
+                                Dim sNazivi As String = ""
+                                Dim sVisine As String = ""
+                                Dim sPt1_X As String = ""
+                                Dim sPt1_Y As String = ""
+                                Dim sPt2_X As String = ""
+                                Dim sPt2_Y As String = ""
+                                Dim sPt_X As String = ""
+                                Dim sPt_Y As String = ""
+                                For Each Xdata As TypedValue In info_xdata
+                                    If brojac = 1 Then : sNazivi = Xdata.Value.ToString() : End If
+                                    If brojac = 2 Then : sVisine = Xdata.Value.ToString() : End If
+                                    If brojac = 3 Then : sPt1_X = Xdata.Value.ToString() : End If
+                                    If brojac = 4 Then : sPt1_Y = Xdata.Value.ToString() : End If
+                                    If brojac = 5 Then : sPt2_X = Xdata.Value.ToString() : End If
+                                    If brojac = 6 Then : sPt2_Y = Xdata.Value.ToString() : End If
+                                    If brojac = 7 Then : sPt_X = Xdata.Value.ToString() : End If
+                                    If brojac = 8 Then : sPt_Y = Xdata.Value.ToString() : End If
+                                    brojac = brojac + 1
                                 Next
 
                                 'provjeri jesu li točke ili zareze.. 
@@ -456,25 +456,25 @@ Partial Module Module1_WD
                                 ' This is the same decimal separator conversion as in WDCADCOM4,
                                 ' applied to all eight lists.
                                 If Mid(sVar.ToString, 2, 1) = "." Then
-                                    sStaradaljina = sStaradaljina.Replace(",", ".")
-                                    sSdubina = sSdubina.Replace(",", ".")
-                                    sNtup_ = sNtup_.Replace(",", ".")
-                                    sOsvjetljenje = sOsvjetljenje.Replace(",", ".")
-                                    sprohrada = sprohrada.Replace(",", ".")
-                                    svrsta = svrsta.Replace(",", ".")
-                                    snaziv = snaziv.Replace(",", ".")
-                                    sNPrem = sNPrem.Replace(",", ".")
+                                    sNazivi = sNazivi.Replace(",", ".")
+                                    sVisine = sVisine.Replace(",", ".")
+                                    sPt1_X = sPt1_X.Replace(",", ".")
+                                    sPt1_Y = sPt1_Y.Replace(",", ".")
+                                    sPt2_X = sPt2_X.Replace(",", ".")
+                                    sPt2_Y = sPt2_Y.Replace(",", ".")
+                                    sPt_X = sPt_X.Replace(",", ".")
+                                    sPt_Y = sPt_Y.Replace(",", ".")
 
                                 End If
                                 If Mid(sVar.ToString, 2, 1) = "," Then
-                                    sStaradaljina = sStaradaljina.Replace(".", ",")
-                                    sSdubina = sSdubina.Replace(".", ",")
-                                    sNtup_ = sNtup_.Replace(".", ",")
-                                    sOsvjetljenje = sOsvjetljenje.Replace(".", ",")
-                                    sprohrada = sprohrada.Replace(".", ",")
-                                    svrsta = svrsta.Replace(".", ",")
-                                    snaziv = snaziv.Replace(".", ",")
-                                    sNPrem = sNPrem.Replace(".", ",")
+                                    sNazivi = sNazivi.Replace(".", ",")
+                                    sVisine = sVisine.Replace(".", ",")
+                                    sPt1_X = sPt1_X.Replace(".", ",")
+                                    sPt1_Y = sPt1_Y.Replace(".", ",")
+                                    sPt2_X = sPt2_X.Replace(".", ",")
+                                    sPt2_Y = sPt2_Y.Replace(".", ",")
+                                    sPt_X = sPt_X.Replace(".", ",")
+                                    sPt_Y = sPt_Y.Replace(".", ",")
                                 End If
 
 
@@ -498,7 +498,7 @@ Partial Module Module1_WD
 
 
                                 '======oprez
-                                Dim myarray1() As String = sStaradaljina.Split(";")
+                                Dim myarray1() As String = sNazivi.Split(";")
                                 ' Element i is dropped from each of the eight lists. br counts the
                                 ' kept elements so that ';' goes only between them. For example,
                                 ' "a;b;c" with i = 1 becomes "a;c". If a list has no element at
@@ -508,96 +508,96 @@ Partial Module Module1_WD
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            sStaradaljina = myarray1(k)
+                                            sNazivi = myarray1(k)
                                         Else
-                                            sStaradaljina = sStaradaljina & ";" & myarray1(k)
+                                            sNazivi = sNazivi & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
                                 Next
 
-                                myarray1 = sSdubina.Split(";")
+                                myarray1 = sVisine.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            sSdubina = myarray1(k)
+                                            sVisine = myarray1(k)
                                         Else
-                                            sSdubina = sSdubina & ";" & myarray1(k)
+                                            sVisine = sVisine & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
                                 Next
 
-                                myarray1 = sNtup_.Split(";")
+                                myarray1 = sPt1_X.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            sNtup_ = myarray1(k)
+                                            sPt1_X = myarray1(k)
                                         Else
-                                            sNtup_ = sNtup_ & ";" & myarray1(k)
+                                            sPt1_X = sPt1_X & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
                                 Next
 
-                                myarray1 = sOsvjetljenje.Split(";")
+                                myarray1 = sPt1_Y.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            sOsvjetljenje = myarray1(k)
+                                            sPt1_Y = myarray1(k)
                                         Else
-                                            sOsvjetljenje = sOsvjetljenje & ";" & myarray1(k)
+                                            sPt1_Y = sPt1_Y & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = sprohrada.Split(";")
+                                myarray1 = sPt2_X.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            sprohrada = myarray1(k)
+                                            sPt2_X = myarray1(k)
                                         Else
-                                            sprohrada = sprohrada & ";" & myarray1(k)
+                                            sPt2_X = sPt2_X & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = svrsta.Split(";")
+                                myarray1 = sPt2_Y.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            svrsta = myarray1(k)
+                                            sPt2_Y = myarray1(k)
                                         Else
-                                            svrsta = svrsta & ";" & myarray1(k)
+                                            sPt2_Y = sPt2_Y & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = snaziv.Split(";")
+                                myarray1 = sPt_X.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            snaziv = myarray1(k)
+                                            sPt_X = myarray1(k)
                                         Else
-                                            snaziv = snaziv & ";" & myarray1(k)
+                                            sPt_X = sPt_X & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
                                 Next
-                                myarray1 = sNPrem.Split(";")
+                                myarray1 = sPt_Y.Split(";")
                                 br = 0
                                 For k = 0 To UBound(myarray1)
                                     If Not k = i Then
                                         If br = 0 Then
-                                            sNPrem = myarray1(k)
+                                            sPt_Y = myarray1(k)
                                         Else
-                                            sNPrem = sNPrem & ";" & myarray1(k)
+                                            sPt_Y = sPt_Y & ";" & myarray1(k)
                                         End If
                                         br = br + 1
                                     End If
@@ -608,14 +608,14 @@ Partial Module Module1_WD
                                 Dim acxDataTypedArray(15) As TypedValue
 
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "SolvoZa_INFO"), 0)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sStaradaljina), 1)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sSdubina), 2)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sNtup_), 3)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sOsvjetljenje), 4)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sprohrada), 5)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, svrsta), 6)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, snaziv), 7)
-                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sNPrem), 8)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sNazivi), 1)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sVisine), 2)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt1_X), 3)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt1_Y), 4)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt2_X), 5)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt2_Y), 6)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt_X), 7)
+                                acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, sPt_Y), 8)
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), 9)
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), 10)
                                 acxDataTypedArray.SetValue(New TypedValue(DxfCode.ExtendedDataAsciiString, "0"), 11)

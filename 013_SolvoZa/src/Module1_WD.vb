@@ -62,19 +62,19 @@ Partial Module Module1_WD
                         ' This type check still guards the cast to Line below, even though the
                         ' selection filter already asks for lines.
                         If (TypeOf acEnt Is Line) Then
-                            Dim acText As Line = acEnt
+                            Dim acLine As Line = acEnt
 
                             ' The suffix is reset to "d" for every line. It is replaced only when
                             ' the layer is one of the listed SAN, TEH or HID layers, so the value
                             ' from a previous line never carries over.
                             CIJEV_SUFIKS_PROFILA = "d"
-                            If acText.Layer = "SolvoZa_SAN_HL_VOD" Or acText.Layer = "SolvoZa_SAN_TL_VOD" Or acText.Layer = "SolvoZa_SAN_CIR_VOD" Then
+                            If acLine.Layer = "SolvoZa_SAN_HL_VOD" Or acLine.Layer = "SolvoZa_SAN_TL_VOD" Or acLine.Layer = "SolvoZa_SAN_CIR_VOD" Then
                                 CIJEV_SUFIKS_PROFILA = CIJEV_SUFIKS_PROFILA_SAN
                             End If
-                            If acText.Layer = "SolvoZa_TEH_HL_VOD" Or acText.Layer = "SolvoZa_TEH_TL_VOD" Or acText.Layer = "SolvoZa_TEH_CIR_VOD" Then
+                            If acLine.Layer = "SolvoZa_TEH_HL_VOD" Or acLine.Layer = "SolvoZa_TEH_TL_VOD" Or acLine.Layer = "SolvoZa_TEH_CIR_VOD" Then
                                 CIJEV_SUFIKS_PROFILA = CIJEV_SUFIKS_PROFILA_TEH
                             End If
-                            If acText.Layer = "SolvoZa_HID_VOD" Then
+                            If acLine.Layer = "SolvoZa_HID_VOD" Then
                                 CIJEV_SUFIKS_PROFILA = CIJEV_SUFIKS_PROFILA_HID
                             End If
 
@@ -82,7 +82,7 @@ Partial Module Module1_WD
                             ' is disposed without Commit, so its changes are rolled back, later
                             ' picked lines get no label, and the gasi_lejere step at the end is
                             ' skipped.
-                            Dim rb As ResultBuffer = acText.GetXDataForApplication("SolvoZa")
+                            Dim rb As ResultBuffer = acLine.GetXDataForApplication("SolvoZa")
                             If rb Is Nothing Then
                                 acTrans.Dispose()
                                 Return
@@ -186,18 +186,18 @@ Partial Module Module1_WD
                             ' unlabelled. RB_TACKA2_X is passed as a number and depends on the
                             ' separator swap above.
                             If RB_TACKA2_Y = "JEDNA_LINIJA" Then
-                                ispis_teksta_za_jednu_liniju_cijevi_Bez_checkboxa(acText.StartPoint, acText.EndPoint, acText.Layer.ToString, RB_RDN_TEXT1, CDbl(RB_TACKA2_X))
+                                ispis_teksta_za_jednu_liniju_cijevi_Bez_checkboxa(acLine.StartPoint, acLine.EndPoint, acLine.Layer.ToString, RB_RDN_TEXT1, CDbl(RB_TACKA2_X))
                             End If
 
                             If RB_TACKA2_Y = "DVIJE_LINIJE" Then
 
                                 ' For the HL layers the partner is searched under a "TL" name. For
                                 ' every other layer the partner is searched under an "HL" name.
-                                If acText.Layer = "SolvoZa_SAN_HL_VOD" Or acText.Layer = "SolvoZa_TEH_HL_VOD" Then
-                                    Dim startB As Point3d = acText.StartPoint 'start point linije u konkretnoj while petlji
-                                    Dim endB As Point3d = acText.EndPoint 'endpoint linije u konkretnoj while petlji
+                                If acLine.Layer = "SolvoZa_SAN_HL_VOD" Or acLine.Layer = "SolvoZa_TEH_HL_VOD" Then
+                                    Dim startB As Point3d = acLine.StartPoint 'start point linije u konkretnoj while petlji
+                                    Dim endB As Point3d = acLine.EndPoint 'endpoint linije u konkretnoj while petlji
 
-                                    Dim linijaNazivlayera_mijenja As String = acText.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
+                                    Dim linijaNazivlayera_mijenja As String = acLine.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
                                     ' sadrzi u sebi staru vrijednost naziva layera obe linije
 
                                     Dim linijaNazivlayera_noviHL As String   ' ovaj string koristimo za upijanje cetvornog znaka sa pocetka imena linije jednog texta
@@ -234,8 +234,8 @@ Partial Module Module1_WD
                                                 ' line's start point, on both X and Y. Only start
                                                 ' points are compared, so the partner must be drawn
                                                 ' in the same direction or it is not found.
-                                                If (acLineB.StartPoint.Y < (acText.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acText.StartPoint.Y - 28)) Then
-                                                    If (acLineB.StartPoint.X < (acText.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acText.StartPoint.X - 28)) Then
+                                                If (acLineB.StartPoint.Y < (acLine.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acLine.StartPoint.Y - 28)) Then
+                                                    If (acLineB.StartPoint.X < (acLine.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acLine.StartPoint.X - 28)) Then
 
                                                         Dim startLinijeB As Point3d = acLineB.StartPoint 'Get the start point
                                                         Dim endLinijeB As Point3d = acLineB.EndPoint
@@ -278,12 +278,12 @@ Partial Module Module1_WD
                                     ' line's own points, and the label is placed on that line
                                     ' alone. The original layer is passed twice, along with the
                                     ' picked line's own endpoints.
-                                    ispis_teksta_za_dvije_linije_cijevi_Bez_Checkboxa_ISPIS(startB, endB, acText.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acText.Layer, acText.StartPoint, acText.EndPoint)
+                                    ispis_teksta_za_dvije_linije_cijevi_Bez_Checkboxa_ISPIS(startB, endB, acLine.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acLine.Layer, acLine.StartPoint, acLine.EndPoint)
                                 Else
 
-                                    Dim startB As Point3d = acText.StartPoint 'start point linije u konkretnoj while petlji
-                                    Dim endB As Point3d = acText.EndPoint 'endpoint linije u konkretnoj while petlji
-                                    Dim linijaNazivlayera_mijenja As String = acText.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
+                                    Dim startB As Point3d = acLine.StartPoint 'start point linije u konkretnoj while petlji
+                                    Dim endB As Point3d = acLine.EndPoint 'endpoint linije u konkretnoj while petlji
+                                    Dim linijaNazivlayera_mijenja As String = acLine.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
                                     Dim linijaNazivlayera_noviHL As String   ' ovaj string koristimo za upijanje cetvornog znaka sa pocetka imena linije jednog texta
 
                                     linijaNazivlayera_noviHL = Right(RB_RDN_TEXT1, RB_RDN_TEXT1.Length - 2) '(-2) na velicinu linije vise da bi izbacili HT sa imena texta i uposlimo ga za filtriranje
@@ -303,8 +303,8 @@ Partial Module Module1_WD
                                             If TypeOf acEntB Is Line Then
                                                 Dim acLineB As Line = acEntB
 
-                                                If (acLineB.StartPoint.Y < (acText.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acText.StartPoint.Y - 28)) Then
-                                                    If (acLineB.StartPoint.X < (acText.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acText.StartPoint.X - 28)) Then
+                                                If (acLineB.StartPoint.Y < (acLine.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acLine.StartPoint.Y - 28)) Then
+                                                    If (acLineB.StartPoint.X < (acLine.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acLine.StartPoint.X - 28)) Then
 
                                                         Dim startLinijeB As Point3d = acLineB.StartPoint 'Get the start point
                                                         Dim endLinijeB As Point3d = acLineB.EndPoint
@@ -332,7 +332,7 @@ Partial Module Module1_WD
                                             End If
                                         Next
                                     End If
-                                    ispis_teksta_za_dvije_linije_cijevi_Bez_Checkboxa_ISPIS(startB, endB, acText.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acText.Layer, acText.StartPoint, acText.EndPoint)
+                                    ispis_teksta_za_dvije_linije_cijevi_Bez_Checkboxa_ISPIS(startB, endB, acLine.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acLine.Layer, acLine.StartPoint, acLine.EndPoint)
 
                                 End If
 
@@ -340,13 +340,13 @@ Partial Module Module1_WD
 
                             If RB_TACKA2_Y = "TRI_LINIJE" Then
 
-                                If acText.Layer = "SolvoZa_SAN_HL_VOD" Or acText.Layer = "SolvoZa_TEH_HL_VOD" Then
+                                If acLine.Layer = "SolvoZa_SAN_HL_VOD" Or acLine.Layer = "SolvoZa_TEH_HL_VOD" Then
 
-                                    Dim startC As Point3d = acText.StartPoint 'start point linije u konkretnoj while petlji
-                                    Dim endC As Point3d = acText.EndPoint 'endpoint linije u konkretnoj while petlji
+                                    Dim startC As Point3d = acLine.StartPoint 'start point linije u konkretnoj while petlji
+                                    Dim endC As Point3d = acLine.EndPoint 'endpoint linije u konkretnoj while petlji
 
 
-                                    Dim linijaNazivlayera_mijenjaC As String = acText.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
+                                    Dim linijaNazivlayera_mijenjaC As String = acLine.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
                                     ' sadrzi u sebi staru vrijednost naziva layera obe linije
 
                                     Dim linijaNazivlayera_noviHT As String   ' ovaj string koristimo za upijanje cetvornog znaka sa pocetka imena linije jednog texta
@@ -370,8 +370,8 @@ Partial Module Module1_WD
                                             If TypeOf acEntB Is Line Then
                                                 Dim acLineB As Line = acEntB
 
-                                                If (acLineB.StartPoint.Y < (acText.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acText.StartPoint.Y - 28)) Then
-                                                    If (acLineB.StartPoint.X < (acText.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acText.StartPoint.X - 28)) Then
+                                                If (acLineB.StartPoint.Y < (acLine.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acLine.StartPoint.Y - 28)) Then
+                                                    If (acLineB.StartPoint.X < (acLine.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acLine.StartPoint.X - 28)) Then
 
                                                         ' With three runs the partner's points are taken as
                                                         ' they are, not as a midpoint. If several lines
@@ -384,17 +384,17 @@ Partial Module Module1_WD
                                             End If
                                         Next
                                     End If
-                                    ispis_teksta_za_TRI_linije_cijevi_Bez_Checkboxa_ISPIS(startC, endC, acText.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acText.Layer, acText.StartPoint, acText.EndPoint)
+                                    ispis_teksta_za_TRI_linije_cijevi_Bez_Checkboxa_ISPIS(startC, endC, acLine.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acLine.Layer, acLine.StartPoint, acLine.EndPoint)
 
                                 Else
                                     '**************ovo gore u IF linui pitai sam da li je layer HL pa idem u ovakavu proceduru a za drugacije except layer TL iste selekcije u if line dbelou i onda ide ovakva proc
 
 
-                                    Dim startC As Point3d = acText.StartPoint 'start point linije u konkretnoj while petlji
-                                    Dim endC As Point3d = acText.EndPoint 'endpoint linije u konkretnoj while petlji
+                                    Dim startC As Point3d = acLine.StartPoint 'start point linije u konkretnoj while petlji
+                                    Dim endC As Point3d = acLine.EndPoint 'endpoint linije u konkretnoj while petlji
 
 
-                                    Dim linijaNazivlayera_mijenjaC As String = acText.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
+                                    Dim linijaNazivlayera_mijenjaC As String = acLine.Layer 'posto se kroz whilepetlju mjenja aktivni tekst za cilj nam je da imamo staru vrijednost stringa linije da ne bi rusili postojeci kod, to je ova varijabla
                                     ' sadrzi u sebi staru vrijednost naziva layera obe linije
 
                                     Dim linijaNazivlayera_noviHT As String   ' ovaj string koristimo za upijanje cetvornog znaka sa pocetka imena linije jednog texta
@@ -424,8 +424,8 @@ Partial Module Module1_WD
                                                 If TypeOf acEntB Is Line Then
                                                     Dim acLineB As Line = acEntB
 
-                                                    If (acLineB.StartPoint.Y < (acText.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acText.StartPoint.Y - 28)) Then
-                                                        If (acLineB.StartPoint.X < (acText.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acText.StartPoint.X - 28)) Then
+                                                    If (acLineB.StartPoint.Y < (acLine.StartPoint.Y + 28)) And (acLineB.StartPoint.Y > (acLine.StartPoint.Y - 28)) Then
+                                                        If (acLineB.StartPoint.X < (acLine.StartPoint.X + 28)) And (acLineB.StartPoint.X > (acLine.StartPoint.X - 28)) Then
 
                                                             startC = acLineB.StartPoint 'Get the start point
                                                             endC = acLineB.EndPoint
@@ -436,7 +436,7 @@ Partial Module Module1_WD
                                             Next
                                         End If
                                     End If
-                                    ispis_teksta_za_TRI_linije_cijevi_Bez_Checkboxa_ISPIS(startC, endC, acText.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acText.Layer, acText.StartPoint, acText.EndPoint)
+                                    ispis_teksta_za_TRI_linije_cijevi_Bez_Checkboxa_ISPIS(startC, endC, acLine.Layer, RB_RDN_TEXT1, CDbl(RB_TACKA2_X), acLine.Layer, acLine.StartPoint, acLine.EndPoint)
                                 End If
                             End If
                         End If

@@ -19,7 +19,7 @@ Class EditorSample
         Dim ctx As InputPointContext = eventArgs.Context
 
         Try
-            Dim temp As String = Nothing
+            Dim toolTip As String = Nothing
             Dim fullpath() As FullSubentityPath = eventArgs.Context.GetPickedEntities()
 
             Using acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
@@ -44,7 +44,7 @@ Class EditorSample
                                 ctx.DrawContext.Geometry.Circle(din_pt3_druga_t_crtanje, 3, Vector3d.ZAxis)
                                 objekt = linija
                                 ES_LIN_PM_ID = linija.ObjectId
-                                temp = linija.Layer
+                                toolTip = linija.Layer
                             End If
 
                             ' Only the first Line, by lowest index, is checked. A Line on another
@@ -56,7 +56,7 @@ Class EditorSample
                 acTrans.Commit()
             End Using
 
-            eventArgs.AppendToolTipText(temp)
+            eventArgs.AppendToolTipText(toolTip)
 
         Catch ex As System.Exception
             ed.WriteMessage(vbLf & "Error: {0}" + vbLf + "StackTrace: {1}", ex.Message, ex.StackTrace)

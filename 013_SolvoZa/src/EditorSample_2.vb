@@ -19,7 +19,7 @@ Class EditorSample_2
         Dim ctx As InputPointContext = eventArgs.Context
 
         Try
-            Dim temp As String = Nothing
+            Dim toolTip As String = Nothing
             Dim fullpath() As FullSubentityPath = eventArgs.Context.GetPickedEntities()
 
             Using acTrans As Transaction = acDoc.TransactionManager.StartTransaction()
@@ -43,7 +43,7 @@ Class EditorSample_2
                                 ctx.DrawContext.Geometry.Circle(din_pt3_druga_t_crtanje, 3, Vector3d.ZAxis)
                                 objekt = linija
                                 ES_LIN_PM_ID = linija.ObjectId
-                                temp = linija.Layer
+                                toolTip = linija.Layer
                             End If
 
                             ' The first Line found ends the search, whatever its layer.
@@ -54,7 +54,7 @@ Class EditorSample_2
                 acTrans.Commit()
             End Using
 
-            eventArgs.AppendToolTipText(temp)
+            eventArgs.AppendToolTipText(toolTip)
 
         Catch ex As System.Exception
             ' Errors are caught and written to the command line, so they do not leave the handler.

@@ -94,10 +94,9 @@ Public Class Insert_Block2
 
 
         Dim kutarad_jiga As Double = ((nous_angle * Math.PI) / 180)
-        Dim staviti_u_NUD As Double = kutarad_jiga
 
         ' The flip term is added after folding, so it is never folded itself.
-        Dim ugao_j_if As Double = staviti_u_NUD + FLIP_JIG_IB_ROTACIJA * kut90
+        Dim ugao_j_if As Double = kutarad_jiga + FLIP_JIG_IB_ROTACIJA * kut90
 
         jiggedBlockReference.Position = lastmousePosition
 

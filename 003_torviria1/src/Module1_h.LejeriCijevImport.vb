@@ -180,30 +180,6 @@ Partial Module Module1_h
             End If
 
 
-            ' The coordinates are converted here, before the separator normalisation below, with
-            ' "," read as the decimal separator, the same as ".", whatever the current culture is.
-            Dim ptStart As New Point3d(Double.Parse(tocka_x2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
-            Dim ptEnd As New Point3d(Double.Parse(tocka_x1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
-            ' ptEnd holds (x1, y1) and is passed as the start point, so the line runs from point 1
-            ' to point 2.
-            Dim blkLine As Line = New Line(ptEnd, ptStart)
-
-            blkLine.SetDatabaseDefaults(db)
-            ' The comparison is exact and case-sensitive; only the text "HIDEN" makes the line
-            ' invisible.
-            If Podatak26 = "HIDEN" Then
-                blkLine.Visible = False
-            Else
-                blkLine.Visible = True
-            End If
-
-            ' The layer must already exist, because assigning a name that is not in the layer
-            ' table fails.
-            blkLine.Layer = "TELVILIO_KANAL_" & broj_s
-            ' Add the new object to the block table record and the transaction
-            btr.AppendEntity(blkLine)
-            trans.AddNewlyCreatedDBObject(blkLine, True)
-
             Dim lentx As Double
             lentx = 0.6
             ' Formatting 0.6 yields "0.6" or "0,6", so the second character is the current
@@ -286,6 +262,30 @@ Partial Module Module1_h
                 tocka_x2 = tocka_x2.Replace(".", ",")
                 tocka_y2 = tocka_y2.Replace(".", ",")
             End If
+
+            ' The coordinates are converted here, after the separator normalisation above, so
+            ' "," and "." both read as the decimal separator.
+            Dim ptStart As New Point3d(CType(tocka_x2, Double), CType(tocka_y2, Double), 0)
+            Dim ptEnd As New Point3d(CType(tocka_x1, Double), CType(tocka_y1, Double), 0)
+            ' ptEnd holds (x1, y1) and is passed as the start point, so the line runs from point 1
+            ' to point 2.
+            Dim blkLine As Line = New Line(ptEnd, ptStart)
+
+            blkLine.SetDatabaseDefaults(db)
+            ' The comparison is exact and case-sensitive; only the text "HIDEN" makes the line
+            ' invisible.
+            If Podatak26 = "HIDEN" Then
+                blkLine.Visible = False
+            Else
+                blkLine.Visible = True
+            End If
+
+            ' The layer must already exist, because assigning a name that is not in the layer
+            ' table fails.
+            blkLine.Layer = "TELVILIO_KANAL_" & broj_s
+            ' Add the new object to the block table record and the transaction
+            btr.AppendEntity(blkLine)
+            trans.AddNewlyCreatedDBObject(blkLine, True)
 
             ' The upper bound 30 gives 31 slots: slot 0 is the ESScad application name and slots 1
             ' to 30 hold Podatak1 to Podatak30 in order.

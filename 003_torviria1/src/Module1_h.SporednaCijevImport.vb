@@ -54,28 +54,6 @@ Partial Module Module1_h
             End If
 
 
-            ' Create the line
-            Dim point1 As New Point3d(Double.Parse(tocka_x2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y2.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
-            ' The line is built here, before the separator adjustment below, so the coordinate
-            ' strings are converted to Double with "," read as the decimal separator, the same as
-            ' ".", whatever the current culture is. Changing
-            ' the tocka_ strings afterwards does not move the line.
-            Dim point2 As New Point3d(Double.Parse(tocka_x1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), Double.Parse(tocka_y1.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 0)
-            ' The line starts at the first point (x1, y1) and ends at the second (x2, y2).
-            Dim acLine1 As Line = New Line(point2, point1)
-
-
-            ' Defaults are applied first so that the layer set below is not overwritten by the
-            ' current layer.
-            acLine1.SetDatabaseDefaults(acCurDb)
-            acLine1.Visible = True
-            ' This layer must already exist in the drawing, because assigning a missing layer name
-            ' fails.
-            acLine1.Layer = "TELVILIO_S_CIJEV"
-
-            acBlkTblRec.AppendEntity(acLine1)
-            acTrans.AddNewlyCreatedDBObject(acLine1, True)
-
             ' Create the Extended Entity Data
             Zarez = 0.6
             ' Zarez.ToString gives "0.6" or "0,6" depending on the system culture, so its second
@@ -154,6 +132,26 @@ Partial Module Module1_h
                 tocka_x2 = tocka_x2.Replace(".", ",")
                 tocka_y2 = tocka_y2.Replace(".", ",")
             End If
+
+            ' Create the line
+            Dim point1 As New Point3d(tocka_x2, tocka_y2, 0)
+            ' The line is built here, after the separator adjustment above, so "," and "." in
+            ' the coordinate strings both read as the decimal separator.
+            Dim point2 As New Point3d(tocka_x1, tocka_y1, 0)
+            ' The line starts at the first point (x1, y1) and ends at the second (x2, y2).
+            Dim acLine1 As Line = New Line(point2, point1)
+
+
+            ' Defaults are applied first so that the layer set below is not overwritten by the
+            ' current layer.
+            acLine1.SetDatabaseDefaults(acCurDb)
+            acLine1.Visible = True
+            ' This layer must already exist in the drawing, because assigning a missing layer name
+            ' fails.
+            acLine1.Layer = "TELVILIO_S_CIJEV"
+
+            acBlkTblRec.AppendEntity(acLine1)
+            acTrans.AddNewlyCreatedDBObject(acLine1, True)
 
 
             ' Bound 30 gives 31 slots: slot 0 holds the application name and slots 1 to 30 hold

@@ -861,23 +861,14 @@ Public Class TELVILIOCommands
                                     boja = vrati_boju_lejera("TELVILIO_KANAL_" & vrijednost_broj)
                                     dodaj_upis_u_datoteku("/O" & " " & vrijednost_broj & " " & "@" & vrijednost_td & "@" & boja)
 
-                                    If InStr(1, vrijednost_td, ";") = 0 Then
+                                    For Each tip_okna As String In (vrijednost_td.Split(New Char() {";"c}))
+
                                         For j As Integer = 0 To (listatekst.Count - 1)
-                                            If vrijednost_td = listatekst(j) Then upisi_podatke_ro_ili_cijev(vrijednost_td, vrijednost_broj, listaobjid(j))
+                                            If tip_okna = listatekst(j) Then upisi_podatke_ro_ili_cijev(tip_okna, vrijednost_broj, listaobjid(j))
+
+
                                         Next
-
-
-
-                                    Else
-                                        For Each tip_okna As String In (vrijednost_td.Split(New Char() {";"c}))
-
-                                            For j As Integer = 0 To (listatekst.Count - 1)
-                                                If tip_okna = listatekst(j) Then upisi_podatke_ro_ili_cijev(tip_okna, vrijednost_broj, listaobjid(j))
-
-
-                                            Next
-                                        Next
-                                    End If
+                                    Next
                                 Next
                             End If
 
@@ -1019,23 +1010,14 @@ Public Class TELVILIOCommands
                                     boja = vrati_boju_lejera("TELVILIO_KANAL_" & naz)
                                     dodaj_upis_u_datoteku("/O" & " " & naz & " " & "@" & vrijednost_td & "@" & boja)
 
-                                    If InStr(1, vrijednost_td, ";") = 0 Then
+                                    For Each tip_okna As String In (vrijednost_td.Split(New Char() {";"c}))
+
                                         For j As Integer = 0 To (listatekst.Count - 1)
-                                            If vrijednost_td = listatekst(j) Then upisi_podatke_ro_ili_cijev(vrijednost_td, naz, listaobjid(j))
+                                            If tip_okna = listatekst(j) Then upisi_podatke_ro_ili_cijev(tip_okna, naz, listaobjid(j))
+
+
                                         Next
-
-
-
-                                    Else
-                                        For Each tip_okna As String In (vrijednost_td.Split(New Char() {";"c}))
-
-                                            For j As Integer = 0 To (listatekst.Count - 1)
-                                                If tip_okna = listatekst(j) Then upisi_podatke_ro_ili_cijev(tip_okna, naz, listaobjid(j))
-
-
-                                            Next
-                                        Next
-                                    End If
+                                    Next
                                 Next
                             End If
 

@@ -45,9 +45,9 @@ Public Class StatikaTests
         PoRedu({"Stranica 1 / 1", "Materijal cijevi : PVC", "Promjer cijevi : DN 200",
                 "qv = " & 11.87, "Pvc = " & 36.96, "qv = " & 11.27, "Pvc = " & 36.96,
                 "∆Dv = " & 1.37, "δv = " & 0.71, "< 5%", "U redu", "∆Dv = " & 1.64, "δv = " & 0.85, "< 5%", "U redu",
-                "σ = " & 15.93, "σ = " & 14.7, "σ = " & 17.15, "σ = " & 50, "U redu",
-                "σ = " & 15.82, "σ = " & 14.62, "σ = " & 17.03, "σ = " & 25, "U redu",
-                "η = " & 3.14, "η = " & 3.4, "η = " & 2.91, "η = " & 2, "U redu",
+                "σ = " & 15.95, "σ = " & 14.7, "σ = " & 17.17, "σ = " & 50, "U redu",
+                "σ = " & 15.84, "σ = " & 14.62, "σ = " & 17.05, "σ = " & 25, "U redu",
+                "η = " & 3.13, "η = " & 3.4, "η = " & 2.91, "η = " & 2, "U redu",
                 "η = " & 1.58, "η = " & 1.71, "η = " & 1.47, "η = " & 2, "Nije u redu"}, texts)
         Assert.Equal(New Point3d(10, 20, 0), Entities().OfType(Of Line)().First().StartPoint)
         ' PVC DN 400: the SN class sets the wall (9.63 mm at SN 4, 12.05 mm at SN 8), so the stiffer ring deflects less.
@@ -115,7 +115,7 @@ Public Class StatikaTests
         ' deep), cover 3.0 - 0.3 m. Section 2: profiled 400 of SN 4, trench 0.4 + 0.7 m, cover 3.4 - 0.4 m.
         Dim texts = Crtaj("Button1", {"0,0"}, "NumericUpDown13", 1, "NumericUpDown14", 0.1)
         PoRedu({"Stranica 1 / 2", "ULAZNI PODACI ZA STATIČKI PRORAČUN CIJEVI: DIONICA RO1 do RO2", "Materijal cijevi : PVC",
-                "Promjer cijevi : DN 300", "qv = " & 19.75, "Pvc = " & 9.04, "∆Dv = " & 0.93, "δv = " & 0.32, "η = " & 8.92,
+                "Promjer cijevi : DN 300", "qv = " & 19.75, "Pvc = " & 9.04, "∆Dv = " & 0.93, "δv = " & 0.32, "η = " & 8.9,
                 "Stranica 2 / 2", "ULAZNI PODACI ZA STATIČKI PRORAČUN CIJEVI: DIONICA RO2 do RO3",
                 "Materijal cijevi : PE-HD KOR - KORUGIRANA CIJEV", "Promjer cijevi : DN 400", "Obodna krutost cijevi [Sn] : 4 kN/m2",
                 "qv = " & 23.05, "qv = " & 20.91, "∆Dv = " & 1.66, "δv = " & 0.42, "∆Dv = " & 3.23, "δv = " & 0.81}, texts)

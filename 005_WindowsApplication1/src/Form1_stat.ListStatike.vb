@@ -1105,13 +1105,13 @@ Partial Public Class Form1_stat
                 Dim N_qv_vrh As Double = 0.0
 
                 If kut_lezista_mod = 0.0 Then
-                    N_qv_vrh = 0.08
+                    N_qv_vrh = 0.08 * qv_ukupno * srednji_radijus
                 End If
                 If kut_lezista_mod = 1.0 Then
-                    N_qv_vrh = 0.053
+                    N_qv_vrh = 0.053 * qv_ukupno * srednji_radijus
                 End If
                 If kut_lezista_mod = 2.0 Then
-                    N_qv_vrh = 0.027
+                    N_qv_vrh = 0.027 * qv_ukupno * srednji_radijus
                 End If
                 If kut_lezista_mod = 3.0 Then
                     N_qv_vrh = 0
@@ -1123,13 +1123,13 @@ Partial Public Class Form1_stat
                 Dim N_qv_dno As Double = 0.0
 
                 If kut_lezista_mod = 0.0 Then
-                    N_qv_dno = 0.08
+                    N_qv_dno = 0.08 * qv_ukupno * srednji_radijus
                 End If
                 If kut_lezista_mod = 1.0 Then
-                    N_qv_dno = 0.053
+                    N_qv_dno = 0.053 * qv_ukupno * srednji_radijus
                 End If
                 If kut_lezista_mod = 2.0 Then
-                    N_qv_dno = 0.027
+                    N_qv_dno = 0.027 * qv_ukupno * srednji_radijus
                 End If
                 If kut_lezista_mod = 3.0 Then
                     N_qv_dno = 0

@@ -771,30 +771,30 @@ Partial Public Class Form1_stat
                     Dim rsigmaDno As Double = msigmak1 + zsigmak11 + wsigmaK + W21 + W31 + zknsigma
                     Dim fcl As Double = 0
                     If rov_dno1 = 0 Then
-                        fcl = 0.08
+                        fcl = 0.08 * rsigma1 * Rsr1
                     End If
                     If rov_dno1 = 1 Then
-                        fcl = 0.053
+                        fcl = 0.053 * rsigma1 * Rsr1
                     End If
                     If rov_dno1 = 2 Then
-                        fcl = 0.027
+                        fcl = 0.027 * rsigma1 * Rsr1
                     End If
                     If rov_dno1 = 3 Then
                         fcl = 0
                     End If
                     ' The normal force at Strana is driven by the vertical pressure rsigma1,
                     ' while at Vrh and Dno it is driven by the horizontal pressure zsigma1
-                    ' (fzsigmad, fzsigmak).
+                    ' (fzsigmad, fzsigmak), the vertical one adding only fcl, fcd.
                     Dim fzsigmal As Double = -1 * rsigma1 * Rsr1
                     Dim fcd As Double = 0
                     If rov_dno1 = 0 Then
-                        fcd = 0.08
+                        fcd = 0.08 * rsigma1 * Rsr1
                     End If
                     If rov_dno1 = 1 Then
-                        fcd = 0.053
+                        fcd = 0.053 * rsigma1 * Rsr1
                     End If
                     If rov_dno1 = 2 Then
-                        fcd = 0.027
+                        fcd = 0.027 * rsigma1 * Rsr1
                     End If
                     If rov_dno1 = 3 Then
                         fcd = 0

@@ -27,5 +27,23 @@ Public Class MiravioTests
                End Sub)
         Assert.Equal({picked.ObjectId}, ed.SelectImplied().Value.GetObjectIds())
         Assert.Contains("1 objects selected", Bricscad.ApplicationServices.CadHost.Output.ToString())
+        ' A picked circle whose centre and radius have more decimals than LUPREC shows them rounded, and
+        ' still selects itself and its equal, not the circle of the rounded radius.
+        Dim equal As Entity = Nothing
+        Ui.Run(Sub()
+                   NewDrawing(GetType(miravio.MiravioCommands))
+                   picked = Add(New Circle(New Point3d(0.123456, 0, 0), Vector3d.ZAxis, 1.23456))
+                   equal = Add(New Circle(New Point3d(0.123456, 0, 0), Vector3d.ZAxis, 1.23456))
+                   Add(New Circle(New Point3d(0.1235, 0, 0), Vector3d.ZAxis, 1.2346))
+                   OnForm(Sub(f)
+                              Bricscad.ApplicationServices.CadHost.Type(picked.Handle.ToString())
+                              Click(f, "Button4")
+                              Bricscad.ApplicationServices.CadHost.Type("ALL")
+                              Click(f, "Button9")
+                          End Sub)
+                   Command("FormFilter")
+                   ed = Bricscad.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
+               End Sub)
+        Assert.Equal({picked.ObjectId, equal.ObjectId}, ed.SelectImplied().Value.GetObjectIds())
     End Sub
 End Class

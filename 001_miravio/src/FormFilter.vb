@@ -83,6 +83,7 @@ Public Class FormFilter
                         lPickItem4.SubItems(3).Text = "Z = " + g_z.ToString
                         lPickItem4.SubItems(2).Text = "Y = " + g_y.ToString
                         lPickItem4.SubItems(1).Text = "X = " + g_x.ToString
+                        lPickItem4.Tag = g_blkref.Position
 
                         Dim g_rot As Double = g_blkref.Rotation
                         lPickItem5 = ListView1.Items.Add("Block Rotation")
@@ -101,6 +102,7 @@ Public Class FormFilter
                         lPickItem6.SubItems(3).Text = "Z = " + g_z1.ToString
                         lPickItem6.SubItems(2).Text = "Y = " + g_y1.ToString
                         lPickItem6.SubItems(1).Text = "X = " + g_x1.ToString
+                        lPickItem6.Tag = New Point3d(g_blkref.Normal.ToArray())
 
                         Dim lpickItem7 As ListViewItem
                         lpickItem7 = ListView1.Items.Add("Color")
@@ -147,6 +149,7 @@ Public Class FormFilter
                         lPickItem3.SubItems(3).Text = "Z = " + g_z.ToString
                         lPickItem3.SubItems(2).Text = "Y = " + g_y.ToString
                         lPickItem3.SubItems(1).Text = "X = " + g_x.ToString
+                        lPickItem3.Tag = g_line.StartPoint
 
 
                         Dim g_x1 As Double = Math.Round(g_line.EndPoint.X, nr_dezim)
@@ -159,6 +162,7 @@ Public Class FormFilter
                         lPickItem4.SubItems(3).Text = "Z = " + g_z1.ToString
                         lPickItem4.SubItems(2).Text = "Y = " + g_y1.ToString
                         lPickItem4.SubItems(1).Text = "X = " + g_x1.ToString
+                        lPickItem4.Tag = g_line.EndPoint
 
 
                         Dim g_x2 As Double = Math.Round(g_line.Normal.X, nr_dezim)
@@ -171,6 +175,7 @@ Public Class FormFilter
                         lPickItem5.SubItems(3).Text = "Z = " + g_z2.ToString
                         lPickItem5.SubItems(2).Text = "Y = " + g_y2.ToString
                         lPickItem5.SubItems(1).Text = "X = " + g_x2.ToString
+                        lPickItem5.Tag = New Point3d(g_line.Normal.ToArray())
 
                         Dim lpickItem6 As ListViewItem
                         lpickItem6 = ListView1.Items.Add("Color")
@@ -218,6 +223,7 @@ Public Class FormFilter
                         lPickItem3.SubItems(3).Text = "Z = " + g_z.ToString
                         lPickItem3.SubItems(2).Text = "Y = " + g_y.ToString
                         lPickItem3.SubItems(1).Text = "X = " + g_x.ToString
+                        lPickItem3.Tag = g_circle.Center
 
                         Dim g_rad As Double = Math.Round(g_circle.Radius, nr_dezim)
                         lPickItem4 = ListView1.Items.Add("Circle Radius")
@@ -225,6 +231,7 @@ Public Class FormFilter
                         lPickItem4.SubItems.Add(String.Empty)
                         lPickItem4.SubItems.Add(String.Empty)
                         lPickItem4.SubItems(1).Text = "= " + g_rad.ToString
+                        lPickItem4.Tag = g_circle.Radius
 
                         Dim g_x1 As Double = Math.Round(g_circle.Normal.X, nr_dezim)
                         Dim g_y1 As Double = Math.Round(g_circle.Normal.Y, nr_dezim)
@@ -236,6 +243,7 @@ Public Class FormFilter
                         lPickItem5.SubItems(3).Text = "Z = " + g_z1.ToString
                         lPickItem5.SubItems(2).Text = "Y = " + g_y1.ToString
                         lPickItem5.SubItems(1).Text = "X = " + g_x1.ToString
+                        lPickItem5.Tag = New Point3d(g_circle.Normal.ToArray())
 
                         lPickItem6 = ListView1.Items.Add("Color")
                         lPickItem6.SubItems.Add(String.Empty)
@@ -282,6 +290,7 @@ Public Class FormFilter
                         lPickItem3.SubItems(3).Text = "Z = " + g_z.ToString
                         lPickItem3.SubItems(2).Text = "Y = " + g_y.ToString
                         lPickItem3.SubItems(1).Text = "X = " + g_x.ToString
+                        lPickItem3.Tag = g_arc.Center
 
                         Dim g_rad As Double = Math.Round(g_arc.Radius, nr_dezim)
                         lPickItem4 = ListView1.Items.Add("Arc Radius")
@@ -289,6 +298,7 @@ Public Class FormFilter
                         lPickItem4.SubItems.Add(String.Empty)
                         lPickItem4.SubItems.Add(String.Empty)
                         lPickItem4.SubItems(1).Text = "= " + g_rad.ToString
+                        lPickItem4.Tag = g_arc.Radius
 
                         Dim g_x1 As Double = Math.Round(g_arc.Normal.X, nr_dezim)
                         Dim g_y1 As Double = Math.Round(g_arc.Normal.Y, nr_dezim)
@@ -300,6 +310,7 @@ Public Class FormFilter
                         lPickItem5.SubItems(3).Text = "Z = " + g_z1.ToString
                         lPickItem5.SubItems(2).Text = "Y = " + g_y1.ToString
                         lPickItem5.SubItems(1).Text = "X = " + g_x1.ToString
+                        lPickItem5.Tag = New Point3d(g_arc.Normal.ToArray())
 
                         lPickItem6 = ListView1.Items.Add("Color")
                         lPickItem6.SubItems.Add(String.Empty)
@@ -341,6 +352,7 @@ Public Class FormFilter
                         lPickItem3.SubItems.Add(String.Empty)
                         lPickItem3.SubItems.Add(String.Empty)
                         lPickItem3.SubItems(1).Text = "= " + g_elev.ToString
+                        lPickItem3.Tag = g_poly.Elevation
 
                         Dim g_thick As Double = Math.Round(g_poly.Thickness, nr_dezim)
                         lPickItem4 = ListView1.Items.Add("Thickness")
@@ -348,6 +360,7 @@ Public Class FormFilter
                         lPickItem4.SubItems.Add(String.Empty)
                         lPickItem4.SubItems.Add(String.Empty)
                         lPickItem4.SubItems(1).Text = "= " + g_thick.ToString
+                        lPickItem4.Tag = g_poly.Thickness
 
                         Dim lpickItem6 As ListViewItem
                         lpickItem6 = ListView1.Items.Add("Color")
@@ -404,6 +417,7 @@ Public Class FormFilter
                         lPickItem5.SubItems(3).Text = "Z = " + g_z.ToString
                         lPickItem5.SubItems(2).Text = "Y = " + g_y.ToString
                         lPickItem5.SubItems(1).Text = "X = " + g_x.ToString
+                        lPickItem5.Tag = g_dbtext.Position
 
                         Dim g_hieght As Double = Math.Round(g_dbtext.Height, nr_dezim)
                         lPickItem6 = ListView1.Items.Add("Text Height")
@@ -411,6 +425,7 @@ Public Class FormFilter
                         lPickItem6.SubItems.Add(String.Empty)
                         lPickItem6.SubItems.Add(String.Empty)
                         lPickItem6.SubItems(1).Text = "= " + g_hieght.ToString
+                        lPickItem6.Tag = g_dbtext.Height
 
                         lPickItem7 = ListView1.Items.Add("Text Value")
                         lPickItem7.SubItems.Add(String.Empty)
@@ -441,6 +456,7 @@ Public Class FormFilter
                         lPickItem4.SubItems(3).Text = "Z = " + g_z1.ToString
                         lPickItem4.SubItems(2).Text = "Y = " + g_y1.ToString
                         lPickItem4.SubItems(1).Text = "X = " + g_x1.ToString
+                        lPickItem4.Tag = New Point3d(g_dbtext.Normal.ToArray())
 
                     End If
 
@@ -711,6 +727,8 @@ Public Class FormFilter
                     tvs.SetValue(New TypedValue(DxfCode.Operator, "NOT>"), i)
                 End If
             End If
+            ' A value taken from a picked object is shown rounded to LUPREC; the filter takes the exact one.
+            If ListView1.Items(i).Tag IsNot Nothing Then tvs(i) = New TypedValue(tvs(i).TypeCode, ListView1.Items(i).Tag)
 
         Next
 
@@ -1157,6 +1175,7 @@ Public Class FormFilter
                 ListView1.SelectedItems(0).SubItems(3).Text = "Z = " + TextBox3.Text
             End If
         End If
+        ListView1.SelectedItems(0).Tag = Nothing
     End Sub
 
 End Class

@@ -216,6 +216,9 @@ Public Class TorviriaTests
         Dim prije As Point3d
         Ui.Run(Sub()
                    Uvoz()
+                   ' RO2 is rectangular; it gets the same size as the round RO1 below.
+                   Dim ro2 = Vrste("REVIZIJSKO OKNO").Single(Function(o) Esscad(o)(5) = "RO2")
+                   ro2.XData = New ResultBuffer(ro2.GetXDataForApplication("ESScad").AsArray().Select(Function(v, i) If(i = 17, New TypedValue(1000, "PRAVOKUTNO"), v)).ToArray())
                    prije = Ishodiste()
                    OnForm(Sub(f)
                               Kontrola(Of TextBox)(f, "TextBox4").Text = "PVC"
@@ -233,7 +236,9 @@ Public Class TorviriaTests
         Dim ro1 = CType(Vrste("REVIZIJSKO OKNO").Single(Function(o) Esscad(o)(5) = "RO1"), BlockReference)
         Dim p = Esscad(ro1)
         Assert.Equal({"PVC", "80", "60"}, {p(4), p(11), p(12)})
-        Assert.Equal("TELVILIOOro_80x60m", ro1.Name)
+        Assert.Equal("TELVILIOOro_80x60mOKRUGLO", ro1.Name)
+        Dim oblik = Function(o As Entity) String.Join(" ", CType(CType(o, BlockReference).BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Select(Function(i) i.GetObject(OpenMode.ForRead).GetType().Name).Distinct())
+        Assert.Equal({"Circle", "Line"}, {oblik(ro1), oblik(Vrste("REVIZIJSKO OKNO").Single(Function(o) Esscad(o)(5) = "RO2"))})
         Assert.Equal(New Point3d(10, 20, 0), ro1.Position)
         Assert.NotNull(ro1.GetXDataForApplication(p(1)))
         Assert.Equal({"Neispravno upisan podatak!"}, Messages)

@@ -82,15 +82,14 @@ Partial Module Module1_h
 
             Tablica_simbola = Tx.GetObject(Baza.BlockTableId, OpenMode.ForRead) '-------------- OTVARANJE TABLICE SIMBOLA
 
-            ' The block name is built from width, height and unit only, not the shape in
-            ' G_PODATAK_17. A round and a rectangular opening with the same values therefore share
-            ' one definition, and whichever is created first fixes the geometry for both.
-            If Not Tablica_simbola.Has("TELVILIOOro_" + G_PODATAK_11 + "x" + G_PODATAK_12 + G_PODATAK_18) Then '"TELVILIOOro_"
+            ' The block name is built from width, height, unit and the shape in G_PODATAK_17, so a
+            ' round and a rectangular opening with the same values get definitions of their own.
+            If Not Tablica_simbola.Has("TELVILIOOro_" + G_PODATAK_11 + "x" + G_PODATAK_12 + G_PODATAK_18 + G_PODATAK_17) Then '"TELVILIOOro_"
                 Tablica_simbola.UpgradeOpen()
 
                 Slog_tablice_simbola = New BlockTableRecord() '------------------------------- SLOG TABLICE SIMBOLA
                 '----------------------------------------- CRTANJE BLOKA U SLOJ "TELVILIO_RO"
-                Slog_tablice_simbola.Name = "TELVILIOOro_" + G_PODATAK_11 + "x" + G_PODATAK_12 + G_PODATAK_18 '---------------> "TELVILIOOro_" naziv Bloka
+                Slog_tablice_simbola.Name = "TELVILIOOro_" + G_PODATAK_11 + "x" + G_PODATAK_12 + G_PODATAK_18 + G_PODATAK_17 '---------------> "TELVILIOOro_" naziv Bloka
 
                 Slog_tablice_simbola.Explodable = True
 
@@ -286,7 +285,7 @@ Partial Module Module1_h
                 Tx.Commit()
                 Tx.Dispose()
             Else
-                naziv_bloka = "TELVILIOOro_" + G_PODATAK_11 + "x" + G_PODATAK_12 + G_PODATAK_18
+                naziv_bloka = "TELVILIOOro_" + G_PODATAK_11 + "x" + G_PODATAK_12 + G_PODATAK_18 + G_PODATAK_17
                 Dim SP_blok_Id As ObjectId = Tablica_simbola(naziv_bloka) '-----------------------  NOVI BLOK
                 Dim SP_blok As BlockReference = New BlockReference(TocStoSvi, SP_blok_Id)
                 '-------------------------------------------------- DEFINICIJA APLIKACIJE NA DWG ----------------------

@@ -105,6 +105,16 @@ Public Class WelnoNoTests
                    Click(Paleta(), "Button34")
                    Nadji(Of ListView)("ListView2").Items(3).Selected = True
                    Nadji(Of RadioButton)("RadioButton11").Checked = True
+                   ' Without its file in the library the user is told, and nothing is added.
+                   Dim datoteka = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "3D_Blokovi", "Blokovi", "PVC", "Luk_451.dwg")
+                   File.Move(datoteka, datoteka & ".x")
+                   Try
+                       Gumb("Button46")
+                   Finally
+                       File.Move(datoteka & ".x", datoteka)
+                   End Try
+                   Assert.StartsWith("Nije moguće ubaciti blok ", Ui.Messages.Single())
+                   Assert.Empty(Entities().OfType(Of BlockReference)())
                    Gumb("Button46", "100,50")
                    ' The same in vertical: the V1_ block, its legs in the XZ plane.
                    Nadji(Of CheckBox)("CheckBox1").Checked = False

@@ -56,9 +56,9 @@ Partial Module Module1_n
     ''' the drag is not accepted.
     ''' </summary>
     Public Sub crtaj_blok(ByVal ime_bloka As String, ByVal ime_foldera As String)
-        ' Every error in this routine is passed over, so each COM read below is followed by an
-        ' Err.Number check and reset; without the reset, a later check would still see the earlier
-        ' error.
+        ' Every error in this routine is passed over (one inside the Using blocks below is reported
+        ' after them), so each COM read below is followed by an Err.Number check and reset; without
+        ' the reset, a later check would still see the earlier error.
         On Error Resume Next
         ' Defaults are set again on every call, so a failed read falls back to them instead of
         ' keeping the previous call's value.
@@ -404,6 +404,10 @@ Partial Module Module1_n
 
 
         End Using 'blok dokumenta
+        ' An error inside the Using blocks (a block file that can't be read, an insert or another
+        ' call that fails) leaves them at once, discarding a transaction not yet committed; the
+        ' user is told here.
+        If Err.Number <> 0 Then MsgBox("Nije moguće ubaciti blok " & Putanja & "! " & Err.Description, MsgBoxStyle.OkOnly, Naziv_aplikacije)
         ' This is the final INSUNITS restore on the new-definition path, and on any path where an
         ' error was passed over before an Exit Sub.
         Bricscad.ApplicationServices.Application.SetSystemVariable("INSUNITS", vObjInsUnits)

@@ -129,6 +129,19 @@ Public Class SolvoZaTests
                    Fixture("UMIVAONIK", db)
                    Assert.Equal("CIJEV d32=3 CIJEV d25=0 LUK d32=2 T komad d32=1 T komad d25=1 Redukcija d32/25=1 WC=1 UMIVAONIK=1", Count("RadioButton1", "ALL"))
                    Assert.Equal("CIJEV d32=3 CIJEV d25=3 LUK d32=2 T komad d32=1 T komad d25=1 Redukcija d32/25=1 WC=1 UMIVAONIK=1", Count("RadioButton2", "ALL"))
+                   ' A 32 tee with a 25 branch and a 32 cross with 25 and 20 branches, at either end of the first pipe: no 32/32 reducer.
+                   For Each x In {0, 100}
+                       GstarCad.NewDrawing(GetType(SolvoZaCommands))
+                       Pipe(New Point3d(x, 0, 0), New Point3d(100 - x, 0, 0), "32")
+                       Pipe(New Point3d(0, 0, 0), New Point3d(-100, 0, 0), "32")
+                       Pipe(New Point3d(0, 0, 0), New Point3d(0, 100, 0), "25")
+                       Pipe(New Point3d(100, 0, 0), New Point3d(200, 0, 0), "32")
+                       Pipe(New Point3d(100, 0, 0), New Point3d(100, 100, 0), "25")
+                       Pipe(New Point3d(100, 0, 0), New Point3d(100, -100, 0), "20")
+                       For Each mode In {"RadioButton1", "RadioButton2"}
+                           Assert.Equal("CIJEV d32=3 CIJEV d25=2 CIJEV d20=1 T komad d32=3 T komad d25=2 T komad d20=1 X komad d32=1 Redukcija d32/25=2 Redukcija d32/20=1", Count(mode, "ALL"))
+                       Next
+                   Next
                End Sub)
     End Sub
 

@@ -738,7 +738,7 @@ Partial Public Class Form_brojac1
                             End If
 
                             ' Three pipes at one point: a tee under the largest size, plus a
-                            ' reduction from that size to each of the other two branches.
+                            ' reduction from that size to each smaller branch.
                             If cijevid1 = 2 Then
                                 If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_3D
                                 Dim iastring() As String = tablice.Split(CChar(";"))
@@ -763,7 +763,8 @@ Partial Public Class Form_brojac1
                                         ' With a tie for largest, more than one of these three
                                         ' tests is true. SO10 then takes the last match, and SORT
                                         ' gets the entries of every matching test. Only the first
-                                        ' two of those are read below.
+                                        ' two of those are read below; the tied branch among them
+                                        ' is as large as SO10 and books no reducer.
                                         If CDbl(iastring(0)) >= CDbl(iastring(1)) And CDbl(iastring(0)) >= CDbl(iastring(2)) Then
                                             SO10 = iastring(0)
                                             SORT.Add(iastring(1))
@@ -781,13 +782,15 @@ Partial Public Class Form_brojac1
                                         End If
                                         lista_t_komad.Add(SO10)
                                         Dim ij As Integer = 0
-                                        ' Runs twice, for ij 0 and 1, once per smaller branch.
+                                        ' Runs twice, for ij 0 and 1, once per other branch.
                                         ' Each pass repeats the direct-pair, chain and fallback
                                         ' steps used for the elbow, so one tee can add several
-                                        ' reducer entries.
+                                        ' reducer entries. A branch of SO10's size sets ik at
+                                        ' once and adds none.
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)
@@ -918,6 +921,7 @@ Partial Public Class Form_brojac1
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)
@@ -1182,6 +1186,7 @@ Partial Public Class Form_brojac1
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)
@@ -1306,6 +1311,7 @@ Partial Public Class Form_brojac1
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)
@@ -2297,7 +2303,7 @@ Partial Public Class Form_brojac1
                                 End If
                             End If
 
-                            ' Tee under the largest size, plus reductions to both other branches.
+                            ' Tee under the largest size, plus reductions to the smaller branches.
                             If cijevid1 = 2 Then
                                 If InStr(1, tablice, ";", 0) = 0 Then GoTo kraj_pocetka_tlocrt
                                 Dim iastring() As String = tablice.Split(CChar(";"))
@@ -2331,6 +2337,7 @@ Partial Public Class Form_brojac1
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)
@@ -2455,6 +2462,7 @@ Partial Public Class Form_brojac1
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)
@@ -2715,6 +2723,7 @@ Partial Public Class Form_brojac1
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)
@@ -2839,6 +2848,7 @@ Partial Public Class Form_brojac1
                                         Do
                                             SO11 = SORT.Item(ij)
                                             Dim ik As Integer = 0
+                                            If CDbl(SO11) = CDbl(SO10) Then ik = 1
                                             For i = 0 To (lista_tdpa30.Count - 1)
                                                 If SO10 = lista_tdpa30(i) And SO11 = lista_tdpa60(i) Then
                                                     lista_redukcije.Add(SO10 & "/" & SO11)

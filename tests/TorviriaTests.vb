@@ -74,6 +74,11 @@ Public Class TorviriaTests
         Return Entities().Where(Function(e) Esscad(e)(2) = vrsta).ToList()
     End Function
 
+    ''' <summary>The kinds of entity in a manhole's block.</summary>
+    Private Shared Function Oblik(ByVal o As Entity) As String
+        Return String.Join(" ", CType(CType(o, BlockReference).BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Select(Function(i) i.GetObject(OpenMode.ForRead).GetType().Name).Distinct())
+    End Function
+
     <Fact>
     Public Sub ExportWritesBackTheImportedRecords()
         Dim izvoz = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".esscad")
@@ -120,6 +125,19 @@ Public Class TorviriaTests
                End Sub)
         Assert.Equal({"(10.5,20,0)-(40,60.5,0)", "(70,60,0)-(40,60,0)", "(1.5,2,0)-(3,4.5,0)"},
                      Entities().OfType(Of Line)().Select(Function(l) l.StartPoint.ToString() & "-" & l.EndPoint.ToString()).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ImportDrawsARoundAndARectangularManholeOfOneSizeInTheirShapes()
+        Dim datoteka = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".esscad")
+        File.WriteAllLines(datoteka, Zapisi.Select(Function(l) If(l.StartsWith("-R"), l.Replace("ß#ß", "ß80ß"), l)).
+                           Select(Function(l) If(l.Contains("RO2"), l.Replace("OKRUGLO", "PRAVOKUTNO"), l)))
+        Ui.Run(Sub()
+                   NewDrawing(GetType(torviria_1.TELVILIOCommands))
+                   AnswerFiles(datoteka)
+                   Command("ESSIMPORT")
+               End Sub)
+        Assert.Equal({"Circle", "Line", "Circle"}, Vrste("REVIZIJSKO OKNO").Select(AddressOf Oblik).ToArray())
     End Sub
 
     <Fact>
@@ -237,8 +255,7 @@ Public Class TorviriaTests
         Dim p = Esscad(ro1)
         Assert.Equal({"PVC", "80", "60"}, {p(4), p(11), p(12)})
         Assert.Equal("TELVILIOOro_80x60mOKRUGLO", ro1.Name)
-        Dim oblik = Function(o As Entity) String.Join(" ", CType(CType(o, BlockReference).BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId)().Select(Function(i) i.GetObject(OpenMode.ForRead).GetType().Name).Distinct())
-        Assert.Equal({"Circle", "Line"}, {oblik(ro1), oblik(Vrste("REVIZIJSKO OKNO").Single(Function(o) Esscad(o)(5) = "RO2"))})
+        Assert.Equal({"Circle", "Line"}, {Oblik(ro1), Oblik(Vrste("REVIZIJSKO OKNO").Single(Function(o) Esscad(o)(5) = "RO2"))})
         Assert.Equal(New Point3d(10, 20, 0), ro1.Position)
         Assert.NotNull(ro1.GetXDataForApplication(p(1)))
         Assert.Equal({"Neispravno upisan podatak!"}, Messages)

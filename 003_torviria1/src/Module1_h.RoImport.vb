@@ -5,7 +5,7 @@ Imports Bricscad.ApplicationServices
 Module Module1_h
 
     ''' <summary>
-    ''' Places one opening as a reference to a block named after its size and stores the inputs
+    ''' Places one opening as a reference to a block named after its size and shape (Podatak17) and stores the inputs
     ''' as extended data on it. All inputs arrive as text. Podatak11 is the width or diameter
     ''' and Podatak12 the height, both in hundredths of a drawing unit: "40" gives 0.4. rotacija
     ''' is the block rotation in radians. broj_s is appended to the target layer name.
@@ -24,7 +24,7 @@ Module Module1_h
         Dim acCurDb As Database = acDoc.Database
 
         Dim smjer As String
-        ' Fixed suffix at the end of every block name built below.
+        ' Fixed suffix after the size in every block name built below.
         smjer = "m"
 
         Dim mjerilo As Integer
@@ -145,12 +145,12 @@ Module Module1_h
             '* ACAD BLOCK KREIRANJE    Provjerava se postoji li trazeni blok                                                        *
             '************************************************************************************************************************
 
-            If Not acBlkTbl.Has("TELVILIOOro_" & Podatak11 & "x" & Podatak12 & smjer) Then
+            If Not acBlkTbl.Has("TELVILIOOro_" & Podatak11 & "x" & Podatak12 & smjer & Podatak17) Then
                 acBlkTbl.UpgradeOpen()
 
                 Dim acBlkTblRec As BlockTableRecord
                 acBlkTblRec = New BlockTableRecord
-                acBlkTblRec.Name = "TELVILIOOro_" & Podatak11 & "x" & Podatak12 & smjer
+                acBlkTblRec.Name = "TELVILIOOro_" & Podatak11 & "x" & Podatak12 & smjer & Podatak17
                 ' References to this block cannot be exploded, so the extended data stays on
                 ' one object.
                 acBlkTblRec.Explodable = False
@@ -391,7 +391,7 @@ Module Module1_h
             Else
                 ' Same placement and data steps as the branch above, without the geometry. The
                 ' extended data layout must be kept the same in both branches.
-                Dim acBlkName As String = "TELVILIOOro_" & Podatak11 & "x" & Podatak12 & smjer
+                Dim acBlkName As String = "TELVILIOOro_" & Podatak11 & "x" & Podatak12 & smjer & Podatak17
                 Dim acTblId As ObjectId = acBlkTbl.Item(acBlkName)
 
                 Dim oKanal As BlockReference

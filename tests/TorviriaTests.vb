@@ -45,9 +45,10 @@ Public Class TorviriaTests
         Uvezi()
     End Sub
 
-    Private Shared Sub Uvezi()
+    ''' <summary>ESSIMPORT of a file holding the records given, else Zapisi.</summary>
+    Private Shared Sub Uvezi(Optional ByVal zapisi As IEnumerable(Of String) = Nothing)
         Dim datoteka = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".esscad")
-        File.WriteAllLines(datoteka, Zapisi)
+        File.WriteAllLines(datoteka, If(zapisi, TorviriaTests.Zapisi))
         AnswerFiles(datoteka)
         Command("ESSIMPORT")
     End Sub
@@ -115,13 +116,10 @@ Public Class TorviriaTests
 
     <Fact>
     Public Sub ImportReadsPipeEndsWrittenWithDecimalCommas()
-        Dim datoteka = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".esscad")
-        File.WriteAllLines(datoteka, Zapisi.Select(Function(l) l.Replace("@10@20@40@60", "@10,5@20@40@60,5")).
-                           Concat({"-S 1 @" & Polja("0") & "@1,5@2@3@4,5"}))
         Ui.Run(Sub()
                    NewDrawing(GetType(torviria_1.TELVILIOCommands))
-                   AnswerFiles(datoteka)
-                   Command("ESSIMPORT")
+                   Uvezi(Zapisi.Select(Function(l) l.Replace("@10@20@40@60", "@10,5@20@40@60,5")).
+                         Concat({"-S 1 @" & Polja("0") & "@1,5@2@3@4,5"}))
                End Sub)
         Assert.Equal({"(10.5,20,0)-(40,60.5,0)", "(70,60,0)-(40,60,0)", "(1.5,2,0)-(3,4.5,0)"},
                      Entities().OfType(Of Line)().Select(Function(l) l.StartPoint.ToString() & "-" & l.EndPoint.ToString()).ToArray())
@@ -129,13 +127,10 @@ Public Class TorviriaTests
 
     <Fact>
     Public Sub ImportDrawsARoundAndARectangularManholeOfOneSizeInTheirShapes()
-        Dim datoteka = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".esscad")
-        File.WriteAllLines(datoteka, Zapisi.Select(Function(l) If(l.StartsWith("-R"), l.Replace("ß#ß", "ß80ß"), l)).
-                           Select(Function(l) If(l.Contains("RO2"), l.Replace("OKRUGLO", "PRAVOKUTNO"), l)))
         Ui.Run(Sub()
                    NewDrawing(GetType(torviria_1.TELVILIOCommands))
-                   AnswerFiles(datoteka)
-                   Command("ESSIMPORT")
+                   Uvezi(Zapisi.Select(Function(l) If(l.StartsWith("-R"), l.Replace("ß#ß", "ß80ß"), l)).
+                         Select(Function(l) If(l.Contains("RO2"), l.Replace("OKRUGLO", "PRAVOKUTNO"), l)))
                End Sub)
         Assert.Equal({"Circle", "Line", "Circle"}, Vrste("REVIZIJSKO OKNO").Select(AddressOf Oblik).ToArray())
     End Sub
